@@ -2,6 +2,7 @@ Imports System.ComponentModel
 
 Public Interface ISystemelement
     Property ID As Integer
+    Property ID_unbebauterZustand As Integer
     Property EntwaessertIn As Integer
     Property ElementTyp As String
     Property ElementTypCaption As String

@@ -1169,7 +1169,7 @@ Public Class clsSystemelement
     End Property
 
     <Browsable(False)>
-    Public Property ID_unbebauterZustand As Integer
+    Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
         Get
             Return Me._ISystemel.ID_unbebauterZustand
         End Get

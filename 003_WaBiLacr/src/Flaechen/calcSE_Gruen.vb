@@ -120,7 +120,7 @@ Namespace Flaechen
         Public Property SystemVariante As clsSystemVariante Implements ISystemelement.SystemVariante
 
         Public Property BerechnungsSchleife As Integer Implements ISystemelement.BerechnungsSchleife
-        Public Property ID_unbebauterZustand As Integer
+        Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
     End Class
 
     ''' <summary>
@@ -230,7 +230,7 @@ Namespace Flaechen
 
         Public Property BerechnungsSchleife As Integer Implements ISystemelement.BerechnungsSchleife
 
-        Public Property ID_unbebauterZustand As Integer
+        Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 
     End Class
 

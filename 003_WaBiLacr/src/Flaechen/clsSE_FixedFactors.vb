@@ -130,7 +130,7 @@ Public Class clsSE_FixedFactors
     Public Property Fehlermeldung As String = "" Implements ISystemelement.Fehlermeldung
     Public Property BerechnungsSchleife As Integer Implements ISystemelement.BerechnungsSchleife
     Public Property SystemVariante As clsSystemVariante Implements ISystemelement.SystemVariante
-    Public Property ID_unbebauterZustand As Integer
+    Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 
 #End Region
 

@@ -164,7 +164,7 @@ Public Class clsSE_Flachdach
 
     Public Property SystemVariante As clsSystemVariante Implements ISystemelement.SystemVariante
 
-    Public Property ID_unbebauterZustand As Integer
+    Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 
 #End Region
 

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.ComponentModel
-Imports WaBiLa_cr.Flaechen.clsSystemelement
+Imports WaBiLa_cr.clsSystemelement
 
 
 Namespace Flaechen
@@ -46,7 +46,7 @@ Namespace Flaechen
         Public Property Fehlermeldung As String = "" Implements ISystemelement.Fehlermeldung
         Public Property SystemVariante As clsSystemVariante Implements ISystemelement.SystemVariante
         Public Property BerechnungsSchleife As Integer Implements ISystemelement.BerechnungsSchleife
-        Public Property ID_unbebauterZustand As Integer
+        Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 
         Public Function CalculateAufteilungsfaktoren() As String Implements ISystemelement.CalculateAufteilungsfaktoren
             Try

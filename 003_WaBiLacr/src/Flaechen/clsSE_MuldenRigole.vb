@@ -217,7 +217,7 @@ Public Class clsSE_MuldenRigole
 
     Public Property BerechnungsSchleife As Integer Implements ISystemelement.BerechnungsSchleife
 
-    Public Property ID_unbebauterZustand As Integer
+    Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 
 #End Region
 End Class

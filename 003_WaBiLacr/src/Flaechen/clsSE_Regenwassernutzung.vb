@@ -193,6 +193,6 @@ Namespace Flaechen
         Public Property Fehlermeldung As String Implements ISystemelement.Fehlermeldung
         Public Property SystemVariante As clsSystemVariante Implements ISystemelement.SystemVariante
         Public Property BerechnungsSchleife As Integer Implements ISystemelement.BerechnungsSchleife
-        Public Property ID_unbebauterZustand As Integer
+        Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
     End Class
 End Namespace

@@ -98,7 +98,7 @@ Public Class clsSE_Teich
     Public Property BerechnungsSchleife As Integer Implements ISystemelement.BerechnungsSchleife
 
     Public Property SystemVariante As clsSystemVariante Implements ISystemelement.SystemVariante
-    Public Property ID_unbebauterZustand As Integer
+    Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 #End Region
 
 End Class

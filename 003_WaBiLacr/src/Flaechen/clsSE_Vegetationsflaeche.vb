@@ -117,7 +117,7 @@ Public Class clsSE_Vegetationsflaeche
     Public Property ElementTypCaption As String Implements ISystemelement.ElementTypCaption
     Public Property EntwaessertIn As Integer Implements ISystemelement.EntwaessertIn
     Public Property Gleichung As String Implements ISystemelement.Gleichung
-    Public Property ID_unbebauterZustand As Integer
+    Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 
 #End Region
 

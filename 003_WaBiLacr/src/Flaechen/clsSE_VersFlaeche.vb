@@ -228,6 +228,6 @@ Public Class clsSE_VersFlaeche : Implements ISystemelement
 
     Public Property BerechnungsSchleife As Integer Implements ISystemelement.BerechnungsSchleife
 
-    Public Property ID_unbebauterZustand As Integer
+    Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 End Class
 End Namespace

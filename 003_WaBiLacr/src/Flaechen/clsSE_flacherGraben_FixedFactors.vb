@@ -66,7 +66,7 @@ Namespace Flaechen
 
         Public Property SystemVariante As clsSystemVariante Implements ISystemelement.SystemVariante
 
-        Public Property ID_unbebauterZustand As Integer
+        Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 
         Public Function CalculateAufteilungsfaktoren() As String Implements ISystemelement.CalculateAufteilungsfaktoren
             Try

@@ -135,6 +135,6 @@ Namespace Flaechen
             Return strTMP
         End Function
 
-        Public Property ID_unbebauterZustand As Integer
+        Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
     End Class
 End Namespace

@@ -80,6 +80,6 @@ Public Class clsSE_teildurchlaessig_fugenarm
             Return ex.ToString
         End Try
     End Function
-    Public Property ID_unbebauterZustand As Integer
+    Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 End Class
 End Namespace

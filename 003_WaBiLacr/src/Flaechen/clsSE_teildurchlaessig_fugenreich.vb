@@ -83,6 +83,6 @@ Public Class clsSE_teildurchlaessig_fugenreich
         End Try
     End Function
 
-    Public Property ID_unbebauterZustand As Integer
+    Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
 End Class
 End Namespace

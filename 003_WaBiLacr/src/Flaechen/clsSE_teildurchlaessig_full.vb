@@ -127,7 +127,7 @@ Namespace Flaechen
         End Function
 
 
-        Public Property ID_unbebauterZustand As Integer
+        Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
     End Class
 
 

@@ -597,7 +597,7 @@ Public Class clsUnbebauterZustand
     ''' Alias of ID. Reading or writing it reads or writes ID.
     ''' </summary>
     <Browsable(False)>
-    Public Property ID_unbebauterZustand As Integer
+    Public Property ID_unbebauterZustand As Integer Implements ISystemelement.ID_unbebauterZustand
         Set(value As Integer)
             ID = value
         End Set

@@ -1,0 +1,8 @@
+#!/bin/sh
+# Builds everything and runs all tests (Mono, Xvfb, German culture): see README.md.
+set -e
+cd "$(dirname "$0")"
+dotnet build WaBiLa.sln -nologo -v q
+export LANG=de_DE.UTF-8 LC_ALL=de_DE.UTF-8 MONO_IOMAP=all
+RUNNER="$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe)"
+xvfb-run -a mono "$RUNNER" tests/WaBiLa.Tests/bin/Debug/net48/WaBiLa.Tests.dll -noshadow -parallel none
