@@ -15,3 +15,9 @@ namespace C1.Win.C1Input
         public void EndInit() { }
     }
 }
+
+namespace C1.Win.C1Input
+{
+    public class C1Label : Label { }
+    public class C1PictureBox : PictureBox { }
+}

@@ -61,6 +61,15 @@ namespace C1.Win.C1InputPanel
         }
     }
 
+    public class InputButton : InputComponent { }
+    public class InputCheckBox : InputComponent { }
+    public class InputComboBox : InputComponent { public event EventHandler ChangeCommitted; public event EventHandler SelectedIndexChanged; }
+    public class InputDataNavigator : InputComponent { }
+    public class InputGroupHeader : InputComponent { }
+    public class InputImage : InputComponent { }
+    public class InputNumericBox : InputComponent { public event EventHandler ChangeCommitted; }
+    public class InputRadioButton : InputComponent { public event EventHandler CheckedChanged; public event EventHandler SelectedIndexChanged; }
+
     public class InputComponentCollection : Collection<InputComponent>
     {
         private readonly C1InputPanel panel;

@@ -1,0 +1,5 @@
+// Stand-in for the outside report engine (C1.Win.FlexReport): see README.md. Written from its callers.
+namespace C1.Win.FlexReport
+{
+    public partial class C1FlexReport : System.ComponentModel.Component { }
+}
