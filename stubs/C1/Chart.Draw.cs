@@ -1,6 +1,5 @@
 // Stand-in for the outside UI library (C1.Win.C1Chart): see README.md. Drawing of the chart, plain GDI+.
 using System;
-using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Text;
@@ -30,6 +29,8 @@ namespace C1.Win.C1Chart
             double mag = Math.Pow(10, Math.Floor(Math.Log10(raw))), f = raw / mag;
             return (f <= 1 ? 1 : f <= 2 ? 2 : f <= 5 ? 5 : 10) * mag;
         }
+
+        static bool Finite(double v) => !double.IsNaN(v) && !double.IsInfinity(v);
 
         // Size of a data label's box; rotated labels stand upright.
         static SizeF LabelSize(Graphics g, Label l)
@@ -73,7 +74,8 @@ namespace C1.Win.C1Chart
                 }
 
                 // Value ranges: Y always includes 0, X spans the data (and value labels) by a half step either side.
-                var pts = Enumerable.Range(0, list.Count).Select(i => list[i].PointData).ToList();
+                // Points that are not finite numbers are left out.
+                var pts = Enumerable.Range(0, list.Count).Select(i => list[i].PointData.Where(q => Finite(q.X) && Finite(q.Y)).ToArray()).ToList();
                 var ys = pts.SelectMany(p => p.Select(q => (double)q.Y)).Concat(new[] { 0.0 }).ToList();
                 double ymin = ys.Min(), ymax = ys.Max();
                 if (ymax - ymin <= 0) ymax = ymin + 1;
@@ -90,7 +92,7 @@ namespace C1.Win.C1Chart
                 double x0 = xs[0] - unit / 2, x1 = xs[xs.Count - 1] + unit / 2;
 
                 // Plot rectangle: room for the Y numbers at the left, the X annotation below, and the data labels.
-                var labels = ChartLabels.LabelsCollection.Where(l => l.Visible && l.AttachMethodData.GroupIndex == 0).ToList();
+                var labels = ChartLabels.LabelsCollection.Where(l => l.Visible && l.AttachMethodData.GroupIndex == 0 && Finite(l.AttachMethodData.Y)).ToList();
                 float north = labels.Where(l => l.Compass == LabelCompassEnum.North).Select(l => LabelSize(g, l).Height + l.Offset + 2).DefaultIfEmpty(0).Max();
                 float south = labels.Where(l => l.Compass == LabelCompassEnum.South).Select(l => LabelSize(g, l).Height + l.Offset + 2).DefaultIfEmpty(0).Max();
                 Func<double, string> fmt = v => Math.Round(v, 10).ToString("G");
@@ -151,9 +153,11 @@ namespace C1.Win.C1Chart
                 foreach (var l in labels)
                 {
                     var d = l.AttachMethodData;
-                    if (d.SeriesIndex < 0 || d.SeriesIndex >= list.Count || d.PointIndex < 0 || d.PointIndex >= pts[d.SeriesIndex].Length) continue;
+                    if (d.SeriesIndex < 0 || d.SeriesIndex >= list.Count) continue;
+                    var all = list[d.SeriesIndex].PointData;
+                    if (d.PointIndex < 0 || d.PointIndex >= all.Length || !Finite(all[d.PointIndex].X)) continue;
                     var size = LabelSize(g, l);
-                    float cx = barX(pts[d.SeriesIndex][d.PointIndex].X, d.SeriesIndex), y = py(d.Y);
+                    float cx = barX(all[d.PointIndex].X, d.SeriesIndex), y = py(d.Y);
                     float top = l.Compass == LabelCompassEnum.North ? y - l.Offset - 2 - size.Height : y + l.Offset + 2;
                     var r = new RectangleF(cx - size.Width / 2, top, size.Width, size.Height);
                     if (l.Style.BackColor.A > 0)
