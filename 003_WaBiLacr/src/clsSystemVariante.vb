@@ -140,6 +140,14 @@ Public Class clsSystemVariante
 
     Public Property MissingArea As Double = 0
     Public Property VolFehler As Double = 0
+    ''' <summary>
+    ''' Abweichung vom unbebauten Zustand (Abweichungsdiagramm), von Calculation gesetzt:
+    ''' WBsumme_mm = |ΔRD| + |ΔGWN| + |ΔETa| in mm/a, windex = |Δa| + |Δg| + |Δv|, aAbflusssumme = Δa
+    ''' (je bebaut minus unbebaut).
+    ''' </summary>
+    Public Property WBsumme_mm As Double = 0
+    Public Property windex As Double = 0
+    Public Property aAbflusssumme As Double = 0
     Private _FehlerInBerechnung As String = ""
     Public ReadOnly Property FehlerInBerechnung As String
         Get
@@ -349,6 +357,12 @@ Public Class clsSystemVariante
                     .Entnahme_m3 = Double.NaN
                 End With
             End If
+            ' Example: a 0.255 developed against 0.1 undeveloped gives aAbflusssumme +0.155.
+            With Me.BebauterZustand
+                aAbflusssumme = .aAbfluss - UnbebauterZustand.aAbfluss
+                windex = Math.Abs(aAbflusssumme) + Math.Abs(.aGWN - UnbebauterZustand.aGWN) + Math.Abs(.aVerdunstung - UnbebauterZustand.aVerdunstung)
+                WBsumme_mm = Math.Abs(.Abfluss_mm - UnbebauterZustand.Abfluss_mm) + Math.Abs(.GWN_mm - UnbebauterZustand.GWN_mm) + Math.Abs(.Verdunstung_mm - UnbebauterZustand.Verdunstung_mm)
+            End With
         End Try
     End Function
 
