@@ -146,10 +146,11 @@ Public Class clsWABILAOptions
             Else
                 company_logo = Nothing
             End If
-            kf_value = CDbl(doc.<wabila_options>.<kf_value>.Value)
+            ' SaveOptions writes numbers invariant ("12.5"), so they are read with Val, not CDbl.
+            kf_value = Val(doc.<wabila_options>.<kf_value>.Value)
             ' Neue Werte für die Klimadaten
-            Dim precipitationValue As Double = CDbl(doc.<wabila_options>.<precipitation>.Value)
-            Dim potEvaporationValue As Double = CDbl(doc.<wabila_options>.<pot_evaporation>.Value)
+            Dim precipitationValue As Double = Val(doc.<wabila_options>.<precipitation>.Value)
+            Dim potEvaporationValue As Double = Val(doc.<wabila_options>.<pot_evaporation>.Value)
 
             ' Validate precipitation value
             If precipitationValue < 500 Or precipitationValue > 1700 Then
