@@ -676,6 +676,8 @@ Public Class clsUnbebauterZustand
         ' refreshed DefaultP.
         Definitionen.DefaultP = clsWABILAOptions.settings.precipitation
         Definitionen.DefaultETp_value = clsWABILAOptions.settings.pot_evaporation
+        ' The field initialiser ran before the line above.
+        _Verdunstung_mm_pot = Definitionen.DefaultETp_value
 
         ' Default split 10/30/60 % of P adds up to P. Example: P=800 gives 80, 240 and 480 mm, so
         ' the 1 % check passes with zero withdrawal.
