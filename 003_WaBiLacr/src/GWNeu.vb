@@ -3,7 +3,7 @@ Public Class GWNeu
     Private _BodenBeschreibung As String = "Sand nFK gering"
     Private _NutzungBeschreibung As String = "Acker"
     Private _GWFlurBeschreibung As String = "2 - 3"
-    Private _GWFlurabstand_m As Double = 1
+    Private _GWFlurabstand_m As Double = 2.5
     Private _ReliefBeschreibung As String = "0 - 20"
     Private _ReliefEnergie_mkm2 As Double = 10
     Private _KlimaBeschreibung As String = ""
