@@ -33,6 +33,8 @@ Public Class clsSystem
         If Not onlyBaseClass Then
             VariantenListe = New List(Of clsSystemVariante)
             UnbebauterZustand = New clsUnbebauterZustand(Definitionen.BerechnungUnbebauterZustand.EineFläche_fixedFactors)
+            ' The list is Shared: drop the entries of the previous project.
+            UnbebauterZustand.ListeUnbebauterZustand.Clear()
             UnbebauterZustand.ListeUnbebauterZustand.AddNew()
 
             VarianteAdd("bebaut")
@@ -409,6 +411,7 @@ Public Class clsSystem
                 Case Definitionen.BerechnungUnbebauterZustand.ListeFlächen
                     Dim kfs As IEnumerable(Of XElement) = From xel In xdoc.Descendants(XName.Get("unbebauterZustand", "WaBiLa"))
                                                           Select xel
+                    _UnbebauterZustand.ListeUnbebauterZustand.Clear()
                     For Each x In kfs
                         _UnbebauterZustand.ListeUnbebauterZustand.Add(ImportUnbebauterZustand(x))
                     Next
