@@ -224,8 +224,11 @@ Public Class clsSystemVariante
                                                                        Where el.ID = se.EntwaessertIn).Single
                                                                ' The target is in a lower level and is only
                                                                ' computed in a later pass of the outer loop.
-                                                               seEntwaessert.AddZufluss(se.Abfluss_m3)
-                                                               seEntwaessert.EZGGroesse_m2 += se.EZGGroesse_m2
+                                                               ' Several elements of this level may feed it at once.
+                                                               SyncLock seEntwaessert
+                                                                   seEntwaessert.AddZufluss(se.Abfluss_m3)
+                                                                   seEntwaessert.EZGGroesse_m2 += se.EZGGroesse_m2
+                                                               End SyncLock
                                                            End If
                                                        End Sub)
             Next
