@@ -326,9 +326,9 @@ Public Class clsSystemVariante
                     .Verdunstung_m3 = (From se As clsSystemelement In Me._SystemelementeListe Select se.Verdunstung_m3).Sum + Verdunstung
                     .Abfluss_m3 = (From se As clsSystemelement In Me._SystemelementeListe _
                                     Where se.EntwaessertIn < 0 Select se.Abfluss_m3).Sum + Abfluss
-                    ' Withdrawal is taken from the outlets only, like outflow.
+                    ' Withdrawal leaves the system wherever it is taken, like GWN and ETa.
                     .Entnahme_m3 = (From se As clsSystemelement In Me._SystemelementeListe _
-                                    Where se.EntwaessertIn < 0 Select se.Entnahme_m3).Sum
+                                    Select se.Entnahme_m3).Sum
                     Me._FehlerInBerechnung = .CalculateAufteilungsfaktoren()
                     Me.VolFehler = (.Abfluss_mm + .GWN_mm + .Verdunstung_mm + .Entnahme_mm - .Zufluss_mm) / .Zufluss_mm
                 End With
