@@ -91,7 +91,7 @@ Public Class CoreCalculationTests
         Dim p = NewProject()
         Dim v = p.VariantenListe(0)
         Dim veg = AddElement(v, Definitionen.FlRWB.Fläche, "Vegetation: Hausgärten", 1000)
-        ' Site codes come from the undeveloped state: Sand 1, relief 1, GW class 3.
+        ' Site codes as in the undeveloped state: Sand 1, relief 1, GW class 3.
         Assert.Equal({1.0, 1.0, 3.0}, {veg.Parameter(7).Wert, veg.Parameter(8).Wert, veg.Parameter(9).Wert})
         Assert.Equal("", p.BerechnungBebauterZustand())
         ' Every land use: ETa 360, RD 12 % of 440 → a 0.066, g 0.484, v 0.45.
