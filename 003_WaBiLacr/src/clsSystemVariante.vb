@@ -140,6 +140,14 @@ Public Class clsSystemVariante
 
     Public Property MissingArea As Double = 0
     Public Property VolFehler As Double = 0
+    ''' <summary>
+    ''' Abweichung vom unbebauten Zustand (Abweichungsdiagramm), von Calculation gesetzt:
+    ''' WBsumme_mm = |ΔRD| + |ΔGWN| + |ΔETa| in mm/a, windex = |Δa| + |Δg| + |Δv|, aAbflusssumme = Δa
+    ''' (je bebaut minus unbebaut).
+    ''' </summary>
+    Public Property WBsumme_mm As Double = 0
+    Public Property windex As Double = 0
+    Public Property aAbflusssumme As Double = 0
     Private _FehlerInBerechnung As String = ""
     Public ReadOnly Property FehlerInBerechnung As String
         Get
@@ -216,8 +224,11 @@ Public Class clsSystemVariante
                                                                        Where el.ID = se.EntwaessertIn).Single
                                                                ' The target is in a lower level and is only
                                                                ' computed in a later pass of the outer loop.
-                                                               seEntwaessert.AddZufluss(se.Abfluss_m3)
-                                                               seEntwaessert.EZGGroesse_m2 += se.EZGGroesse_m2
+                                                               ' Several elements of this level may feed it at once.
+                                                               SyncLock seEntwaessert
+                                                                   seEntwaessert.AddZufluss(se.Abfluss_m3)
+                                                                   seEntwaessert.EZGGroesse_m2 += se.EZGGroesse_m2
+                                                               End SyncLock
                                                            End If
                                                        End Sub)
             Next
@@ -315,9 +326,9 @@ Public Class clsSystemVariante
                     .Verdunstung_m3 = (From se As clsSystemelement In Me._SystemelementeListe Select se.Verdunstung_m3).Sum + Verdunstung
                     .Abfluss_m3 = (From se As clsSystemelement In Me._SystemelementeListe _
                                     Where se.EntwaessertIn < 0 Select se.Abfluss_m3).Sum + Abfluss
-                    ' Withdrawal is taken from the outlets only, like outflow.
+                    ' Withdrawal leaves the system wherever it is taken, like GWN and ETa.
                     .Entnahme_m3 = (From se As clsSystemelement In Me._SystemelementeListe _
-                                    Where se.EntwaessertIn < 0 Select se.Entnahme_m3).Sum
+                                    Select se.Entnahme_m3).Sum
                     Me._FehlerInBerechnung = .CalculateAufteilungsfaktoren()
                     Me.VolFehler = (.Abfluss_mm + .GWN_mm + .Verdunstung_mm + .Entnahme_mm - .Zufluss_mm) / .Zufluss_mm
                 End With
@@ -349,6 +360,12 @@ Public Class clsSystemVariante
                     .Entnahme_m3 = Double.NaN
                 End With
             End If
+            ' Example: a 0.255 developed against 0.1 undeveloped gives aAbflusssumme +0.155.
+            With Me.BebauterZustand
+                aAbflusssumme = .aAbfluss - UnbebauterZustand.aAbfluss
+                windex = Math.Abs(aAbflusssumme) + Math.Abs(.aGWN - UnbebauterZustand.aGWN) + Math.Abs(.aVerdunstung - UnbebauterZustand.aVerdunstung)
+                WBsumme_mm = Math.Abs(.Abfluss_mm - UnbebauterZustand.Abfluss_mm) + Math.Abs(.GWN_mm - UnbebauterZustand.GWN_mm) + Math.Abs(.Verdunstung_mm - UnbebauterZustand.Verdunstung_mm)
+            End With
         End Try
     End Function
 
