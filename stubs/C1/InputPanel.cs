@@ -31,7 +31,11 @@ namespace C1.Win.C1InputPanel
         internal C1InputPanel Panel;
         internal bool GroupEnabled = true;
 
-        public InputComponent() { SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
+        public InputComponent()
+        {
+            SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true);
+            Margin = Padding.Empty;
+        }
 
         public new int Width { get => width > 0 ? width : NaturalWidth; set { width = value; Relayout(); } }
         public new int Height { get => height > 0 ? height : NaturalHeight; set { height = value; Relayout(); } }
@@ -135,6 +139,7 @@ namespace C1.Win.C1InputPanel
             Point scroll = AutoScrollPosition;
             int right = ClientSize.Width - Pad, x = Pad, y = Pad, rowHeight = 0, maxX = 0;
             var row = new List<InputComponent>();
+            var fullWidth = new List<InputComponent>();
             InputGroupHeader group = null;
 
             void EndRow()
@@ -159,7 +164,8 @@ namespace C1.Win.C1InputPanel
                     group = header;
                     header.Visible = header.Visibility == Visibility.Visible;
                     if (header.Visibility == Visibility.Collapsed) continue;
-                    header.SetBounds(Pad + scroll.X, y + scroll.Y, Math.Max(header.Width, right - Pad), header.Height);
+                    header.SetBounds(Pad + scroll.X, y + scroll.Y, header.Width, header.Height);
+                    fullWidth.Add(header);
                     y += header.Height + Gap;
                     continue;
                 }
@@ -169,6 +175,7 @@ namespace C1.Win.C1InputPanel
                 if (!inGroup || item.Visibility == Visibility.Collapsed) continue;
 
                 int w = item is InputSeparator && item.Width <= 0 ? right - Pad : item.Width, h = item.Height;
+                if (item is InputSeparator && item.Width <= 0) fullWidth.Add(item);
                 if (item is InputSeparator || (row.Count > 0 && x + w > right && right > 4 * Pad)) EndRow();
                 item.SetBounds(x + scroll.X, y + scroll.Y, w, h);
                 row.Add(item);
@@ -179,15 +186,21 @@ namespace C1.Win.C1InputPanel
                 else if (item.Break != BreakType.None || item is InputSeparator) EndRow();
             }
             EndRow();
+            // Headers and plain separators span the panel, less a vertical scroll bar if the rows need one.
+            int full = Width - 2 * Pad - (y + Pad > Height ? SystemInformation.VerticalScrollBarWidth : 0);
+            foreach (InputComponent c in fullWidth) ((Control)c).Width = Math.Max(c.Width, full);
             AutoScrollMinSize = new Size(maxX + Pad, y + Pad);
         }
     }
 
     public partial class InputLabel : InputComponent
     {
-        public int ElementWidth { get; set; }
+        private int elementWidth;
+        public int ElementWidth { get => elementWidth; set { elementWidth = value; Relayout(); } }
         protected override int NaturalWidth => ElementWidth > 0 ? ElementWidth : TextWidth(Text, 6);
-        protected override int NaturalHeight => 20;
+        /// <summary>One line, or as many as the text needs when it wraps in the label's width.</summary>
+        protected override int NaturalHeight =>
+            Math.Max(20, TextRenderer.MeasureText(Text ?? "", Font, new Size(Width, 0), TextFormatFlags.WordBreak).Height + 4);
         protected override BreakType DefaultBreak => BreakType.None;
 
         protected override void OnPaint(PaintEventArgs e)

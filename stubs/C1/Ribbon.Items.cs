@@ -283,12 +283,16 @@ namespace C1.Win.Ribbon
 
         public RibbonItemCollection Items { get; }
         public event EventHandler SelectedIndexChanged;
-        public RibbonComboBoxStyle DropDownStyle { get; set; }
-        public string Label { get; set; }
-        public int LabelWidth { get; set; }
-        public int TextAreaWidth { get; set; }
-        public int MaxLength { get; set; }
-        public bool ReadOnly { get; set; }
+        private RibbonComboBoxStyle dropDownStyle;
+        private string label;
+        private int labelWidth, textAreaWidth, maxLength;
+        private bool readOnly;
+        public RibbonComboBoxStyle DropDownStyle { get => dropDownStyle; set { dropDownStyle = value; Update(); } }
+        public string Label { get => label; set { label = value; Update(); } }
+        public int LabelWidth { get => labelWidth; set { labelWidth = value; Update(); } }
+        public int TextAreaWidth { get => textAreaWidth; set { textAreaWidth = value; Update(); } }
+        public int MaxLength { get => maxLength; set { maxLength = value; Update(); } }
+        public bool ReadOnly { get => readOnly; set { readOnly = value; Update(); } }
 
         public int SelectedIndex
         {
@@ -369,10 +373,13 @@ namespace C1.Win.Ribbon
         public event EventHandler ValueChanged;
         public double Minimum { get; set; }
         public double Maximum { get; set; } = 100;
-        public int DecimalPlaces { get; set; } = 2;
-        public string Label { get; set; }
-        public int LabelWidth { get; set; }
-        public bool ReadOnly { get; set; }
+        private int decimalPlaces = 2, labelWidth;
+        private string label;
+        private bool readOnly;
+        public int DecimalPlaces { get => decimalPlaces; set { decimalPlaces = value; Update(); } }
+        public string Label { get => label; set { label = value; Update(); } }
+        public int LabelWidth { get => labelWidth; set { labelWidth = value; Update(); } }
+        public bool ReadOnly { get => readOnly; set { readOnly = value; Update(); } }
         public bool CanBeAddedToQat { get; set; } = true;
 
         protected override Control CreateView()
