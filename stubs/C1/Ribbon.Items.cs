@@ -232,7 +232,7 @@ namespace C1.Win.Ribbon
             var r = new RadioButton { Appearance = Appearance.Button, FlatStyle = FlatStyle.Flat, TextAlign = ContentAlignment.MiddleCenter };
             r.FlatAppearance.BorderSize = 0;
             r.FlatAppearance.CheckedBackColor = Color.FromArgb(245, 246, 248);
-            r.Click += (s, e) => { if (r.Parent?.Parent?.Parent is C1Ribbon ribbon) Select(ribbon); };
+            r.CheckedChanged += (s, e) => { if (r.Checked && r.Parent?.Parent?.Parent is C1Ribbon ribbon) Select(ribbon); };
             return Register(r);
         }
 
