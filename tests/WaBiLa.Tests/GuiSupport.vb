@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Windows.Forms
 Imports WaBiLa_cr
 Imports WaBiLa_dt
 
@@ -37,3 +36,52 @@ Public Module GuiSupport
         Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(target)
     End Function
 End Module
+
+''' <summary>
+''' Answers the modal dialogs (MsgBox, the program's own dialogs) that a job opens, so no dialog is
+''' left open: each time one shows, the next answer is applied to it, and its text is recorded.
+''' </summary>
+Public Class DialogAnswerer
+    Implements IDisposable
+    Private ReadOnly _answers As New Queue(Of Action(Of Form))
+    Private WithEvents _timer As New Timer With {.Interval = 50}
+    Public ReadOnly Seen As New List(Of String)
+
+    ''' <summary>Each answer is a DialogResult (the message box button to press) or an Action(Of Form).</summary>
+    Public Sub New(ParamArray answers() As Object)
+        For Each a In answers
+            If TypeOf a Is DialogResult Then
+                Dim r As DialogResult = a
+                _answers.Enqueue(Sub(f) Press(f, r))
+            Else
+                _answers.Enqueue(CType(a, Action(Of Form)))
+            End If
+        Next
+        _timer.Start()
+    End Sub
+
+    Public Shared Sub Press(f As Form, result As DialogResult)
+        Dim b = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(x) x.DialogResult = result)
+        If b IsNot Nothing Then b.PerformClick() Else f.DialogResult = result
+    End Sub
+
+    Public Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    Private Sub Tick() Handles _timer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.Modal AndAlso f.Visible Then
+                _timer.Stop()
+                Seen.Add(f.Text & ": " & String.Join(" ", AllControls(f).Select(Function(x) x.Text)))
+                If _answers.Count > 0 Then _answers.Dequeue()(f) Else f.Close()
+                _timer.Start()
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _timer.Dispose()
+    End Sub
+End Class
