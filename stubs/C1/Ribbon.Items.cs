@@ -422,6 +422,7 @@ namespace C1.Win.Ribbon
             foreach (Control c in Controls)
             {
                 if (c.Tag is RibbonItem item && !item.Visible) continue;
+                if (c.AutoSize) c.Size = c.GetPreferredSize(Size.Empty); // Mono sizes an AutoSize button only in a layout engine
                 c.Location = new Point(x, center ? Math.Max(0, (Height - c.Height) / 2) : 0);
                 x += c.Width + 2;
             }
@@ -468,6 +469,7 @@ namespace C1.Win.Ribbon
             foreach (Control c in Controls)
             {
                 if (c.Tag is RibbonItem item && !item.Visible) continue;
+                if (c.AutoSize) c.Size = c.GetPreferredSize(Size.Empty);
                 int h = c is SeparatorView ? Rows : c.Height;
                 if (y > 0 && y + h > Rows) { x += col + 3; y = 0; col = 0; }
                 c.SetBounds(x, y, c.Width, h);
