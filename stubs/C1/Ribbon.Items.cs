@@ -54,6 +54,7 @@ namespace C1.Win.Ribbon
         internal Control Register(Control v)
         {
             v.Tag = this;
+            v.MouseUp += (s, e) => { if (e.Button == MouseButtons.Right) C1Ribbon.Of(v)?.ShowLayoutMenu(v, e.Location, this); };
             views.Add(v);
             v.Disposed += (s, e) => views.Remove(v);
             Sync(v);

@@ -87,6 +87,32 @@ namespace C1.Win.Ribbon
             Controls.Add(header);
             Controls.Add(body);
             Height = PreferredRibbonHeight;
+            MouseUp += (s, e) => { if (e.Button == MouseButtons.Right) ShowLayoutMenu(this, e.Location, null); };
+            foreach (Control c in new Control[] { header, tabHeads, body })
+                c.MouseUp += (s, e) => { if (e.Button == MouseButtons.Right) ShowLayoutMenu(c, e.Location, null); };
+        }
+
+        internal static C1Ribbon Of(Control c)
+        {
+            while (c != null && !(c is C1Ribbon)) c = c.Parent;
+            return (C1Ribbon)c;
+        }
+
+        /// <summary>The ribbon's right-click menu: the item to or from the quick-access toolbar, the toolbar above or below, minimized.</summary>
+        internal void ShowLayoutMenu(Control at, Point p, RibbonItem item)
+        {
+            var m = new ContextMenuStrip();
+            if (qat != null && item is RibbonButton && !string.IsNullOrEmpty(item.Name))
+            {
+                bool linked = qat.ItemLinks.Contains(item);
+                m.Items.Add(linked ? "Aus Schnellzugriff entfernen" : "Zum Schnellzugriff hinzufügen", null,
+                    (s, e) => { if (linked) qat.ItemLinks.Remove(item); else qat.ItemLinks.Add(item); });
+            }
+            if (qat != null)
+                m.Items.Add(qat.BelowRibbon ? "Schnellzugriff über dem Menüband" : "Schnellzugriff unter dem Menüband", null,
+                    (s, e) => { qat.BelowRibbon = !qat.BelowRibbon; PerformLayout(); });
+            m.Items.Add(new ToolStripMenuItem("Menüband minimieren", null, (s, e) => Minimized = !Minimized) { Checked = minimized });
+            m.Show(at, p);
         }
 
         public RibbonItemCollection Tabs { get; }
