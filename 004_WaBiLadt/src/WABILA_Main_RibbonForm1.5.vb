@@ -506,6 +506,8 @@ Partial Public Class WABILA_Main_RibbonForm1
         ' Runs for both registered and demo mode so the interface reflects the new IsDemoModus
         ' value.
         DemoModusIni()
+        ' The element limit is set again for the current variant, as after the start.
+        DemoModusCheck()
 
     End Sub
 
