@@ -30,7 +30,7 @@ Public Class clslic
     Public Shared Sub NeueNachricht(recipient As String, subject As String, body As String)
         Dim address As String = "mailto:" & recipient & "?subject=" & System.Uri.EscapeDataString(subject) & "&body=" & System.Uri.EscapeDataString(body)
         Try
-            Process.Start(address)
+            Process.Start("xdg-open", address) ' the desktop's opener (Process.Start of a URL fails under Mono 6.8)
         Catch ex As Exception
             MsgBox("Kein Mailprogramm gefunden: " & address, MsgBoxStyle.Exclamation)
         End Try
