@@ -168,6 +168,20 @@ internal class BarCodeFieldDesigner : DesignSourceItem
         Field.ForeColor = foreColor;
     }
 
+    /// <summary>
+    /// The bar code's Align is a box position; its nine values are numbered as the field
+    /// alignments, so the text alignment commands act on it through them.
+    /// </summary>
+    public override void MergeAlign(FieldAlignEnum mask, bool turnOn, bool turnOnAlways)
+    {
+        Field.Align = (PictureAlignEnum)DesignerUtil.MergeFieldAlign((FieldAlignEnum)Field.Align, mask, turnOn, turnOnAlways);
+    }
+
+    public override DesignerUtil.TextAlignHorz? GetHorizontalAlign()
+    {
+        return DesignerUtil.GetHorzAlign((FieldAlignEnum)Field.Align);
+    }
+
     public override string GetFontName()
     {
         return Field.Font.Name;

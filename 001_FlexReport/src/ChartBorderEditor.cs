@@ -18,21 +18,21 @@ internal class ChartBorderEditor : ComboButton
 	private const int RoundingLimit = -1;
 
 	/// <summary>
-	/// Hides the base IsPressed and is write-only: assigning a style loads its border into the
+	/// Write-only: assigning a style loads its border into the
 	/// fields and refreshes the caption; the base pressed state is reached through base.IsPressed.
 	/// </summary>
-	public new ChartStyle IsPressed
+	public ChartStyle Style
 	{
 		set
 		{
 			ChartBorder border = value.Border;
 			borderColor = border.Color;
 			borderStyle = border.BorderStyle;
-			thickness = FillBrushFactory.c(border.Thickness);
-			roundingLeftTop = FillBrushFactory.c(border.Rounding.LeftTop);
-			roundingRightTop = FillBrushFactory.c(border.Rounding.RightTop);
-			roundingRightBottom = FillBrushFactory.c(border.Rounding.RightBottom);
-			roundingLeftBottom = FillBrushFactory.c(border.Rounding.LeftBottom);
+			thickness = FillBrushFactory.ToUnitInfo(border.Thickness);
+			roundingLeftTop = FillBrushFactory.ToUnitInfo(border.Rounding.LeftTop);
+			roundingRightTop = FillBrushFactory.ToUnitInfo(border.Rounding.RightTop);
+			roundingRightBottom = FillBrushFactory.ToUnitInfo(border.Rounding.RightBottom);
+			roundingLeftBottom = FillBrushFactory.ToUnitInfo(border.Rounding.LeftBottom);
 			Text = "Border: " + borderStyle;
 		}
 	}
@@ -57,23 +57,23 @@ internal class ChartBorderEditor : ComboButton
 		{
 			// Fields hold values converted by FillBrushFactory.c; d converts them back before
 			// assignment.
-			chartBorder.Thickness = FillBrushFactory.d(thickness);
+			chartBorder.Thickness = FillBrushFactory.ToFloat(thickness);
 		}
 		if (rounding.LeftTop != roundingLeftTop)
 		{
-			rounding.LeftTop = FillBrushFactory.d(roundingLeftTop);
+			rounding.LeftTop = FillBrushFactory.ToFloat(roundingLeftTop);
 		}
 		if (rounding.RightTop != roundingRightTop)
 		{
-			rounding.RightTop = FillBrushFactory.d(roundingRightTop);
+			rounding.RightTop = FillBrushFactory.ToFloat(roundingRightTop);
 		}
 		if (rounding.RightBottom != roundingRightBottom)
 		{
-			rounding.RightBottom = FillBrushFactory.d(roundingRightBottom);
+			rounding.RightBottom = FillBrushFactory.ToFloat(roundingRightBottom);
 		}
 		if (rounding.LeftBottom != roundingLeftBottom)
 		{
-			rounding.LeftBottom = FillBrushFactory.d(roundingLeftBottom);
+			rounding.LeftBottom = FillBrushFactory.ToFloat(roundingLeftBottom);
 		}
 	}
 

@@ -26,7 +26,7 @@ internal class ChartFieldDesigner2 : DesignSourceItem
         });
     }
 
-    public ChartField Chart { get { return (ChartField)Report; } }
+    public ChartField Chart { get { return (ChartField)Field; } }
     public override ContextActionCollection GetContextActions()
     {
         var collection = new ContextActionCollection();
@@ -93,7 +93,7 @@ internal class ChartFieldDesigner2 : DesignSourceItem
         }
     }
 
-    public override bool IsDataMissing
+    public bool IsDataMissing
     {
         get
         {
@@ -113,15 +113,15 @@ internal class ChartFieldDesigner2 : DesignSourceItem
         }
     }
 
-    public override void EditData()
+    public void EditData()
     {
         this.EditDataWithUndo();
     }
 
-    protected override void DrawChart(C1DXGraphics graphics, ref DrawArgs args)
+    protected override void OnDrawContent(C1DXGraphics graphics, ref DrawArgs args)
     {
         // With a zero or negative size nothing is drawn and the cache is cleared.
-        if (Report.Width <= 0 || Report.Height <= 0)
+        if (Field.Width <= 0 || Field.Height <= 0)
         {
             _chartImage = null;
             return;
@@ -136,7 +136,7 @@ internal class ChartFieldDesigner2 : DesignSourceItem
             {
                 // Rendering happens only on a cache miss, since building a chart image costs far
                 // more than drawing it.
-                chartImage = ChartRenderer.RenderDesignTimeImage(Chart, Report.Width, Report.Height);
+                chartImage = ChartRenderer.RenderDesignTimeImage(Chart, Field.Width, Field.Height);
             }
             catch (Exception ex)
             {
@@ -152,23 +152,23 @@ internal class ChartFieldDesigner2 : DesignSourceItem
         if (_chartImage == null)
             return;
 
-        graphics.DrawImage(new C1Image(chartImage), args.RenderRect, args.RenderRect, ImageAlign.StretchImage);
+        graphics.DrawImage(new C1Image(chartImage), args.ContentBounds, args.ContentBounds, ImageAlign.StretchImage);
     }
 
     private void RenderException(C1DXGraphics graphics, DrawArgs args, Exception ex)
     {
         var layout = graphics.TextLayout;
 
-        SetTextProperties(graphics, layout, args.RenderRect.Width, args.RenderRect.Height,
-            AlignHorzEnum.Left, AlignVertEnum.Top, WritingMode.Default, Report.ActualRightToLeft,
-            wordWrap: true);
+        ApplyTextLayout(graphics, layout, args.ContentBounds.Width, args.ContentBounds.Height,
+            AlignHorzEnum.Left, AlignVertEnum.Top, WritingMode.Default, Field.ActualRightToLeft,
+            true, 100, 0);
 
         string exMsg = string.Format(ExceptionOccurs, ex.ToString());
-        layout.AddText(exMsg, CreateRTFormat(Report.ParentReport.Font, SystemColors.WindowText));
+        layout.AddText(exMsg, CreateTextFormat(Field.ParentReport.Font, SystemColors.WindowText));
 
-        using (graphics.SetClip(args.RenderRect))
+        using (graphics.SetClip(args.ContentBounds))
         {
-            layout.MeasureAndDraw(graphics, args.RenderRect.Left, args.RenderRect.Top);
+            layout.MeasureAndDraw(graphics, args.ContentBounds.Left, args.ContentBounds.Top);
         }
     }
 
@@ -327,7 +327,7 @@ internal class ChartFieldDesigner2 : DesignSourceItem
 
             // A fit type applies only to charts with lines or to scatter charts.
             if (wizardProps.Lines || wizardProps.ChartType == Chart2DType.Scatter)
-                series.FitType = wizardProps.Fit;
+                series.FitType = (C1.Win.C1Chart.FitTypeEnum)wizardProps.Fit;
 
             // When Offset>0, the chart is exploded. else it is unexploded.
             series.Offset = (wizardProps.Sliced) ? UnboundSliceOffset : 0;
@@ -343,7 +343,7 @@ internal class ChartFieldDesigner2 : DesignSourceItem
             C1.Win.C1Chart.ChartDataSeries series0 = group0.ChartData.SeriesList[0];
             wizardProps.Lines = (series0.LineStyle.Pattern != C1.Win.C1Chart.LinePatternEnum.None);
             wizardProps.Symbols = (series0.SymbolStyle.Shape != C1.Win.C1Chart.SymbolShapeEnum.None);
-            wizardProps.Fit = series0.FitType;
+            wizardProps.Fit = (ChartFitType)series0.FitType;
             // When Offset>0, the chart is exploded. else it is unexploded.
             wizardProps.Sliced = (series0.Offset > 0);
         }
@@ -360,7 +360,7 @@ internal class ChartFieldDesigner2 : DesignSourceItem
             int groupIndex)
         {
             group.Visible = winGroup.Visible;
-            group.ChartType = winGroup.ChartType;
+            group.ChartType = (Chart2DType)winGroup.ChartType;
             group.Stacked = winGroup.Stacked;
             group.Is100Percent = winGroup.Is100Percent;
             group.Use3D = winGroup.Use3D;
@@ -418,8 +418,8 @@ internal class ChartFieldDesigner2 : DesignSourceItem
             ChartDataSeries boundSeries)
         {
             boundSeries.LineStyle.Pattern = winSeries.LineStyle.Pattern;
-            boundSeries.SymbolStyle.Shape = winSeries.SymbolStyle.Shape;
-            boundSeries.FitType = winSeries.FitType;
+            boundSeries.SymbolStyle.Shape = (ChartSymbolShape)winSeries.SymbolStyle.Shape;
+            boundSeries.FitType = (ChartFitType)winSeries.FitType;
             boundSeries.Offset = winSeries.Offset;
         }
 
@@ -429,7 +429,7 @@ internal class ChartFieldDesigner2 : DesignSourceItem
             // even if WizardProps doesn't include the Label property,
             // we copy it as default.
             unboundSeries.Label = winSeries.Label;
-            unboundSeries.FitType = winSeries.FitType;
+            unboundSeries.FitType = (ChartFitType)winSeries.FitType;
             unboundSeries.Offset = winSeries.Offset;
             UnboundLineWinProperties(winSeries.LineStyle, unboundSeries.LineStyle);
             UnboundSymbolWinProperties(winSeries.SymbolStyle, unboundSeries.SymbolStyle);
@@ -457,18 +457,18 @@ internal class ChartFieldDesigner2 : DesignSourceItem
             unboundSymbol.Color = winSymbol.Color;
             unboundSymbol.OutlineColor = winSymbol.OutlineColor;
             unboundSymbol.OutlineWidth = winSymbol.OutlineWidth * ParentLineThickness;
-            unboundSymbol.Shape = winSymbol.Shape;
+            unboundSymbol.Shape = (ChartSymbolShape)winSymbol.Shape;
             unboundSymbol.Size = winSymbol.Size * ParentLineThickness;
         }
 
         private void UnboundFillWinProperties(C1.Win.C1Chart.FillStyle winFill, ChartFillStyle unboundFill)
         {
-            unboundFill.FillType = winFill.FillType;
+            unboundFill.FillType = (ChartFillType)winFill.FillType;
             unboundFill.Color1 = winFill.Color1;
             unboundFill.Color2 = winFill.Color2;
             unboundFill.Alpha = winFill.Alpha;
-            unboundFill.GradientStyle = winFill.GradientStyle;
-            unboundFill.HatchStyle = winFill.HatchStyle;
+            unboundFill.GradientStyle = (ChartGradientStyle)winFill.GradientStyle;
+            unboundFill.HatchStyle = (ChartHatchStyle)winFill.HatchStyle;
         }
 
         //
@@ -607,8 +607,8 @@ internal class ChartFieldDesigner2 : DesignSourceItem
             if (winPlotArea.ShouldSerializeBackColor())
                 plotArea.BackColor = winPlotArea.BackColor;
             plotArea.BackColor2 = winPlotArea.BackColor2;
-            plotArea.GradientStyle = winPlotArea.GradientStyle;
-            plotArea.HatchStyle = winPlotArea.HatchStyle;
+            plotArea.GradientStyle = (ChartGradientStyle)winPlotArea.GradientStyle;
+            plotArea.HatchStyle = (ChartHatchStyle)winPlotArea.HatchStyle;
             View3DWinProperties(winPlotArea.View3D, plotArea.View3D);
         }
 
@@ -628,8 +628,8 @@ internal class ChartFieldDesigner2 : DesignSourceItem
             if (winStyle.ShouldSerializeBackColor())
                 style.BackColor = winStyle.BackColor;
             style.BackColor2 = winStyle.BackColor2;
-            style.GradientStyle = winStyle.GradientStyle;
-            style.HatchStyle = winStyle.HatchStyle;
+            style.GradientStyle = (ChartGradientStyle)winStyle.GradientStyle;
+            style.HatchStyle = (ChartHatchStyle)winStyle.HatchStyle;
             if (winStyle.ShouldSerializeBorder())
                 BorderWinProperties(winStyle.Border, style.Border);
             if (winStyle.ShouldSerializeFont())
@@ -639,7 +639,7 @@ internal class ChartFieldDesigner2 : DesignSourceItem
         private void BorderWinProperties(C1.Win.C1Chart.Border winBorder, ChartBorder border)
         {
             if (winBorder.ShouldSerializeBorderStyle())
-                border.BorderStyle = winBorder.BorderStyle;
+                border.BorderStyle = (ChartBorderStyle)winBorder.BorderStyle;
             border.Color = winBorder.Color;
             border.Thickness = winBorder.Thickness * ParentLineThickness;
             RoundingWinProperties(winBorder.Rounding, border.Rounding);
@@ -880,7 +880,7 @@ internal class ChartFieldDesigner2 : DesignSourceItem
         }
         private void ChartGroup3DWinProperties(C3.Chart3DGroup winGroup, Chart3DGroup chartGroup)
         {
-            chartGroup.ChartType = winGroup.ChartType;
+            chartGroup.ChartType = (Chart3DType)winGroup.ChartType;
             chartGroup.Elevation.IsMeshed = winGroup.Elevation.IsMeshed;
             chartGroup.Elevation.IsShaded = winGroup.Elevation.IsShaded;
             chartGroup.Elevation.DropLines = winGroup.Elevation.DropLines;

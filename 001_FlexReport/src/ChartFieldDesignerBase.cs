@@ -39,11 +39,11 @@ abstract class ChartFieldDesignerBase : DesignSourceItem
         BuildChart();
 	}
 
-    protected override void Render(C1DXGraphics painter, ref DrawArgs element)
+    protected override void OnDrawContent(C1DXGraphics painter, ref DrawArgs element)
     {
 		// After ResetChart nothing is drawn until a new Chart is assigned; the dirty flag is kept
 		// so the rebuild happens then.
-		if(Chart == null || element.Rectangle.IsEmpty)
+		if(Chart == null || element.ContentBounds.IsEmpty)
 			return;
 
 
@@ -53,7 +53,7 @@ abstract class ChartFieldDesignerBase : DesignSourceItem
 			foField = false;
 		}
 
-        using(painter.SetClip(element.Rectangle))
+        using(painter.SetClip(element.ContentBounds))
         {
 			if(string.IsNullOrEmpty(chartMessage))
 			{
@@ -61,12 +61,12 @@ abstract class ChartFieldDesignerBase : DesignSourceItem
 				// current transform and restored afterwards.
 				Matrix oldTransform = painter.Transform;
 				Matrix translate = Matrix.Identity;
-				translate.OffsetX += element.Rectangle.X;
-				translate.OffsetY += element.Rectangle.Y;
+				translate.OffsetX += element.ContentBounds.X;
+				translate.OffsetY += element.ContentBounds.Y;
 				translate = translate.Multiply(oldTransform);
 				painter.Transform = translate;
 
-				Chart.Draw(painter, element.Rectangle.Width, element.Rectangle.Height);
+				Chart.Draw(painter, element.ContentBounds.Width, element.ContentBounds.Height);
 
 				painter.Transform = oldTransform;
 			}
@@ -76,8 +76,8 @@ abstract class ChartFieldDesignerBase : DesignSourceItem
 				textLayout.Init(false,
 					Field.ActualRightToLeft, true, 100, 0);
 				textLayout.AddText(chartMessage, _bgTextFormat);
-				using(painter.SetClip(element.Rectangle))
-					textLayout.MeasureAndDraw(painter, element.Rectangle.Left, element.Rectangle.Top);
+				using(painter.SetClip(element.ContentBounds))
+					textLayout.MeasureAndDraw(painter, element.ContentBounds.Left, element.ContentBounds.Top);
 			}
 
 		}

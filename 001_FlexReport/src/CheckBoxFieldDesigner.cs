@@ -26,7 +26,7 @@ internal class CheckBoxFieldDesigner : DesignSourceItem
         var result = new ContextActionCollection();
 
         var cmdExpr = CreateEditExpressionCommand(Field, "Text");
-        result._actions.Add(cmdExpr);
+        result.Items.Add(cmdExpr);
 
         return result;
     }
@@ -231,7 +231,7 @@ internal class CheckBoxFieldDesigner : DesignSourceItem
         var textBounds = Rect.Empty;
         // This splits args.Bounds into the check-mark rectangle (cr) and the caption rectangle
         // (textBounds). Both are filled by reference.
-        Field.GetBounds(checkMarkSize, args.Bounds, Utils.FromTwips(36, gr.DpiX), ref cr, ref textBounds);
+        Field.GetBounds(checkMarkSize, args.ContentBounds, Utils.FromTwips(36, gr.DpiX), ref cr, ref textBounds);
 
         var tl = gr.TextLayout;
 

@@ -3,7 +3,7 @@ using System.Windows.Forms;
 
 using C1.Win.FlexReport;
 using C1.Win.FlexReport.FlexDesigner;
-using C1.Win.FlexReport.FlexDesigner.ImageStore;
+using static C1.Win.FlexReport.FlexDesigner.ImageStore;
 using C1.Util.DX;
 using C1.Util.DX.Direct2D;
 using C1.Win;
@@ -62,7 +62,7 @@ using C1.Win;
         // whole surface from painting.
         try
         {
-          _item.Designer.Draw(dc, rcSec, rp);
+          _item.Designer.Render(dc, rcSec, rp);
         }
         catch
         {
@@ -142,7 +142,7 @@ using C1.Win;
       // draw ItemDataBound symbol:
       if (_item.Designer != null)
       {
-        if (_item.Designer.ItemDataBound)
+        if (_item.Designer.IsDatabound)
         {
           Icon icon = rp.ImageStore.GetIcon(Icons.ItemDataBound);
           // The icon is scaled by zoom and drawn square, with width used for both sides, in the

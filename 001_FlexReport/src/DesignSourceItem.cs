@@ -78,6 +78,20 @@ internal class DesignSourceItem : VisualObjectDesigner2
     {
     }
 
+    /// <summary>
+    /// The designer item of a field: the one the designer shows, or, without a designer, a new one
+    /// for the field. Null for no field.
+    /// </summary>
+    public static DesignSourceItem GetDesignerInfo(C1FlexReportDesigner designer, FieldBase field)
+    {
+        if (field == null)
+            return null;
+        VisualObjectDesigner2 view;
+        if (designer != null && designer.VisualObjectViews.TryGetValue(field, out view))
+            return view as DesignSourceItem;
+        return Create(designer, field);
+    }
+
     public FieldBase Field => (FieldBase)VisualObject;
 
     /// <summary>
@@ -281,7 +295,7 @@ internal class DesignSourceItem : VisualObjectDesigner2
         BarcodeAlign bcAlign, bcTextAlign;
         Utils.PictureAlignToBarCodeAlign(txtAlign, out bcAlign, out bcTextAlign);
 
-        renderer.Draw(args.Bounds, txt, C1.Win.C1Document.Utils.BarCodeEnumToCodeType(codeType), bcAlign, bcTextAlign, null);
+        renderer.Draw(args.ContentBounds, txt, C1.Win.C1Document.Utils.BarCodeEnumToCodeType(codeType), bcAlign, bcTextAlign, null);
     }
 
     /// <summary>
@@ -296,7 +310,7 @@ internal class DesignSourceItem : VisualObjectDesigner2
         if (img != null)
         {
             var ci = new C1Image(img);
-            gr.DrawImage(ci, args.Bounds, args.Bounds, ia);
+            gr.DrawImage(ci, args.ContentBounds, args.ContentBounds, ia);
         }
         else if (picture != null)
         {
@@ -304,7 +318,7 @@ internal class DesignSourceItem : VisualObjectDesigner2
             // The resource name must match a manifest resource in this assembly. Otherwise
             // GetManifestResourceStream returns null and Image.FromStream throws.
             var image = System.Drawing.Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("C1.Win.FlexReport.Images.PictureHolderDefaultImage.png"));
-            gr.DrawImage(new C1Image(image), args.Bounds, args.Bounds, ia);
+            gr.DrawImage(new C1Image(image), args.ContentBounds, args.ContentBounds, ia);
 
             var format = new C1TextFormat();
             format.FontName = Field.ParentReport.Font.Font.Name;
@@ -319,7 +333,7 @@ internal class DesignSourceItem : VisualObjectDesigner2
 
             var tl = gr.TextLayout;
 
-            ApplyTextLayout(gr, tl, args.Bounds.Width, args.Bounds.Height, C1.Win.C1Document.AlignHorzEnum.Left,
+            ApplyTextLayout(gr, tl, args.ContentBounds.Width, args.ContentBounds.Height, C1.Win.C1Document.AlignHorzEnum.Left,
                 C1.Win.C1Document.AlignVertEnum.Center, C1.Win.C1Document.WritingMode.LeftToRightTopToBottom,
                 Field.ActualRightToLeft, true, 100, 0);
 
@@ -347,9 +361,9 @@ internal class DesignSourceItem : VisualObjectDesigner2
                     break;
             }
 
-            using (gr.SetClip(args.Bounds))
+            using (gr.SetClip(args.ContentBounds))
             {
-                tl.MeasureAndDraw(gr, args.Bounds.Left, args.Bounds.Top);
+                tl.MeasureAndDraw(gr, args.ContentBounds.Left, args.ContentBounds.Top);
             }
         }
     }
@@ -381,7 +395,7 @@ internal class DesignSourceItem : VisualObjectDesigner2
 
         var tl = gr.TextLayout;
 
-        ApplyTextLayout(gr, tl, args.Bounds.Width, args.Bounds.Height, C1.Win.C1Document.AlignHorzEnum.Left,
+        ApplyTextLayout(gr, tl, args.ContentBounds.Width, args.ContentBounds.Height, C1.Win.C1Document.AlignHorzEnum.Left,
             C1.Win.C1Document.AlignVertEnum.Center, C1.Win.C1Document.WritingMode.LeftToRightTopToBottom,
             Field.ActualRightToLeft, true, 100, 0);
 
@@ -410,16 +424,16 @@ internal class DesignSourceItem : VisualObjectDesigner2
             tl.AddText(string.Format(Strings.FieldDesigners.Field.SubreportParameterValues, paramValues.Count), format);
         }
 
-        using (gr.SetClip(args.Bounds))
+        using (gr.SetClip(args.ContentBounds))
         {
-            tl.MeasureAndDraw(gr, args.Bounds.Left, args.Bounds.Top);
+            tl.MeasureAndDraw(gr, args.ContentBounds.Left, args.ContentBounds.Top);
         }
     }
 
     /// <summary>
     /// Returns a command labelled for linking a subreport. No Click handler is attached here.
     /// </summary>
-    protected C1Command GetBorderStyle()
+    protected C1Command CreateLinkCommand()
     {
         var cmd = new C1Command()
         {
@@ -431,7 +445,7 @@ internal class DesignSourceItem : VisualObjectDesigner2
     /// <summary>
     /// Returns a command labelled for going to the subreport. No Click handler is attached here.
     /// </summary>
-    protected C1Command GetBorderWidth()
+    protected C1Command CreateGoToCommand()
     {
         var cmd = new C1Command()
         {

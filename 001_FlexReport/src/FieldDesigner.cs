@@ -48,7 +48,7 @@ internal class FieldDesigner : DesignSourceItem
 		
 		//add the edit text
 		C1Command c = CreateEditExpressionCommand(Field, "Text");
-		collection.Actions.Add(c);
+		collection.Items.Add(c);
 
 		//give link or go to cmd
 		bool hasLinked = Field.Subreport != null;
@@ -75,8 +75,8 @@ internal class FieldDesigner : DesignSourceItem
 			link.Enabled = go.Enabled = false;
 		}
 
-		collection.Actions.Add(link);
-		collection.Actions.Add(go);
+		collection.Items.Add(link);
+		collection.Items.Add(go);
 		
 		return collection;
 	}
@@ -359,7 +359,7 @@ internal class FieldDesigner : DesignSourceItem
 			line = Field.Border.Bottom;
 
 		//draw
-		Field.Shape.Draw(gra, drawContext.Bounds, line.Color, Unit.Convert(line.Width, UnitTypeEnum.Document, 96),
+		Field.Shape.Draw(gra, drawContext.ContentBounds, line.Color, Unit.Convert(line.Width, UnitTypeEnum.Document, 96),
 			line.Style, Field.Background);
     }
 

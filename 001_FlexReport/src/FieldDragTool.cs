@@ -17,14 +17,14 @@ internal class FieldDragTool : SnappingTool
 		_startPoint = Point2F.Empty;
 		_isMouseDown = isMouseDown;
 		_startPoint = designer.ToContentPoint(e.X, e.Y);
-		Point2F mouseLocation = toolboxItem.f.Value;
+		Point2F mouseLocation = toolboxItem.ClientPoint.Value;
 		mouseLocation.Scale(1f / designer.ZoomFactor);
 
-		designer.Selection.h.d(designer, out var pageIndex, out var fieldIndex);
+		designer.Selection.PrimarySelection.GetBandAndModelIndices(designer, out var pageIndex, out var fieldIndex);
 		DragOffset offsetter = new DragOffset
 		{
-			b = pageIndex,
-			c = mouseLocation
+			BandIndex = pageIndex,
+			Location = mouseLocation
 		};
 		EndState = offsetter;
 		StartState = offsetter;
@@ -45,8 +45,8 @@ internal class FieldDragTool : SnappingTool
                 if (isMouseDown)
                 {
 					Single toleranceDistance = SnapTolerance;
-					designer.Selection.h.d(designer, out var pageIndex, out var fieldIndex);
-					RectF logicalRect = designer.Bands[pageIndex].k[fieldIndex].Bounds;
+					designer.Selection.PrimarySelection.GetBandAndModelIndices(designer, out var pageIndex, out var fieldIndex);
+					RectF logicalRect = designer.Bands[pageIndex].Items[fieldIndex].Bounds;
 					RectF adjustedRect = logicalRect;
 					adjustedRect.Offset(dx, dy);
 					RectF convertedRect = ComputeSnap(adjustedRect, true, true);
@@ -63,18 +63,18 @@ internal class FieldDragTool : SnappingTool
 							// When both edges are equally close to a guide, the left edge decides
 							// the offset and both vertical guides are shown.
 							dx = convertedRect.Left - logicalRect.Left;
-							Guides.vz = true;
-							Guides.g = true;
+							Guides.SnappedLeft = true;
+							Guides.SnappedRight = true;
 						}
 						else if (distanceToSnapLeft < distanceToSnapRight)
 						{
 							dx = convertedRect.Left - logicalRect.Left;
-							Guides.vz = true;
+							Guides.SnappedLeft = true;
 						}
 						else if (distanceToSnapRight < distanceToSnapLeft)
 						{
 							dx = convertedRect.Right - logicalRect.Right;
-							Guides.g = true;
+							Guides.SnappedRight = true;
 						}
 					}
 					Single distanceToSnapTop = System.Math.Abs(convertedRect.Top - adjustedRect.Top);
@@ -84,18 +84,18 @@ internal class FieldDragTool : SnappingTool
 						if (distanceToSnapTop == distanceToSnapBottom)
 						{
 							dy = convertedRect.Top - logicalRect.Top;
-							Guides.f = true;
-							Guides.h = true;
+							Guides.SnappedTop = true;
+							Guides.SnappedBottom = true;
 						}
 						else if (distanceToSnapTop < distanceToSnapBottom)
 						{
 							dy = convertedRect.Top - logicalRect.Top;
-							Guides.f = true;
+							Guides.SnappedTop = true;
 						}
 						else if (distanceToSnapBottom < distanceToSnapTop)
 						{
 							dy = convertedRect.Bottom - logicalRect.Bottom;
-							Guides.h = true;
+							Guides.SnappedBottom = true;
 						}
 					}
                 }
@@ -127,12 +127,12 @@ internal class FieldDragTool : SnappingTool
 		{
 			List<FieldBase> addedFields = new List<FieldBase>();
 
-			foreach (var item in designer.Selection.j.Where(target => target.e))
+			foreach (var item in designer.Selection.SelectedBands.Where(target => target.IsField))
 			{
-				if (item.d(designer, out var pageIndex, out var index))
+				if (item.GetBandAndModelIndices(designer, out var pageIndex, out var index))
 				{
-					var fieldInfo = designer.Bands[pageIndex].k[index];
-					FieldBase newField = ((PlaceholderItem)fieldInfo.Item).Section.j.Clone();
+					var fieldInfo = designer.Bands[pageIndex].Items[index];
+					FieldBase newField = ((PlaceholderItem)fieldInfo.Item).Section.Field.Clone();
 					// Give the clone a unique name before it joins the report's fields, so it
 					// cannot duplicate an existing name.
 					newField.Name = DesignerUtil.MakeUniqueFieldName(designer.Report, newField.Name, false);
@@ -141,7 +141,7 @@ internal class FieldDragTool : SnappingTool
 					newField.Top = DesignerUtil.DipsToTwips(fieldInfo.Bounds.Top);
 					newField.Width = DesignerUtil.DipsToTwips(fieldInfo.Bounds.Width);
 					newField.Height = DesignerUtil.DipsToTwips(fieldInfo.Bounds.Height);
-					designer.Bands[pageIndex].f.a.Fields.Add(newField);
+					designer.Bands[pageIndex].Layout.Section.Fields.Add(newField);
 					addedFields.Add(newField);
 				}
 			}
@@ -149,7 +149,7 @@ internal class FieldDragTool : SnappingTool
 			// Refresh from the report first, so the new fields exist in the designer before they
 			// are selected.
 			designer.UpdateFromReport();
-			designer.Selection.k();
+			designer.Selection.ClearSelection();
 
 			addedFields.Reverse();
 			addedFields.ForEach(field => { designer.SelectField(field, false, true, true); });
@@ -160,7 +160,7 @@ internal class FieldDragTool : SnappingTool
 	{
 		if (_isMouseDown)
 		{
-			designer.Selection.k();
+			designer.Selection.ClearSelection();
 			designer.RemoveSelectedFields();
 		}
 		base.Cancel();

@@ -43,7 +43,7 @@ internal class ImageFieldDesigner : DesignSourceItem
         C1Command cmd = new C1Command();
         cmd.Text = Strings.FieldDesigners.ImageField.ContextMenu_EditPicture;
         cmd.Click += (s_, e_) => { EditPicture(); };
-        actions.CommandList.Add(cmd);
+        actions.Items.Add(cmd);
 
         cmd = new C1Command();
         cmd.Text = Strings.FieldDesigners.ImageField.ContextMenu_ClearPicture;
@@ -58,7 +58,7 @@ internal class ImageFieldDesigner : DesignSourceItem
         {
             cmd.Enabled = false;
         }
-        actions.CommandList.Add(cmd);
+        actions.Items.Add(cmd);
 
         return actions;
     }

@@ -39,14 +39,14 @@ using C1.Util.DX.Direct2D;
       int iSecIdx; int fieldIdx;
       // Editing only starts when the target hits a field in a detail band whose designer allows
       // editing.
-      if (!ua.HitTestFieldInDetail(_designer, out iSecIdx, out fieldIdx))
+      if (!ua.GetBandAndModelIndices(_designer, out iSecIdx, out fieldIdx))
         return;
 
-      DesignItemPainter sv = _designer.Bands[iSecIdx].Fields[fieldIdx];
+      DesignItemPainter sv = _designer.Bands[iSecIdx].Items[fieldIdx];
       _fld = (FieldLayoutItem)sv.Item;
       DesignSourceItem fieldModel = _fld.Designer;
 
-      if (!fieldModel.IsEditable)
+      if (!fieldModel.CanEditText)
         return;
 
       _editing = true;
@@ -55,7 +55,7 @@ using C1.Util.DX.Direct2D;
       _closeHalf = false;
 
       DragOffset hr = new DragOffset();
-      hr.SectionIndex = iSecIdx;
+      hr.BandIndex = iSecIdx;
       hr.Location = sv.Bounds.Location;
       Point2F ptTopLeft = _designer.GetLocationPoint(hr);
 
@@ -101,7 +101,7 @@ using C1.Util.DX.Direct2D;
         Font = UserPrefs.InplaceFont;
       }
       else
-        fieldModel.ApplyInplaceEditFontAndColors(this);
+        fieldModel.ApplyFontAndColor(this);
 
       // A printable key that started editing replaces the text with that character; otherwise the
       // current expression is loaded fully selected.
@@ -112,7 +112,7 @@ using C1.Util.DX.Direct2D;
       }
       else
       {
-        Text = fieldModel.Expression;
+        Text = fieldModel.Text;
         SelectAll();
       }
 
@@ -133,11 +133,11 @@ using C1.Util.DX.Direct2D;
 			_editing = false;
 
 			if (!cancel && _fld != null && _fld.Designer != null && 
-          _fld.Designer.IsEditable && 
-          Text != _fld.Designer.Expression)
+          _fld.Designer.CanEditText && 
+          Text != _fld.Designer.Text)
 			{
 				_designer.UndoSaveState();
-				_fld.Designer.Expression = Text;
+				_fld.Designer.Text = Text;
 				_designer.OnValuesChanged(ValuesChangedEventArgs.Default);
 			}
 

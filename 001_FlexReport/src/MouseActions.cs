@@ -6,7 +6,6 @@ using System.Windows.Forms;
 using C1.Util.DX;
 using C1.Win.FlexReport;
 using C1.Win.FlexReport.FlexDesigner;
-using C1.Win.FlexReport.FlexDesigner.Fields;
 using C1.Win.Interop;
 using Point = C1.Util.DX.Point2F;
 using Rect = C1.Util.DX.RectF;
@@ -53,20 +52,20 @@ internal abstract class MouseTool
   {
     // A SectionIndex of -1 means the point lies outside every band; EndState is then left as it
     // was and false is returned.
-    if (hitTestInfo.SectionIndex != -1)
+    if (hitTestInfo.BandIndex != -1)
     {
       Point pt;
-      if (hitTestInfo.StripNodeHitPoint.HasValue)
+      if (hitTestInfo.ClientPoint.HasValue)
       {
-        pt = hitTestInfo.StripNodeHitPoint.Value;
+        pt = hitTestInfo.ClientPoint.Value;
         pt.Scale(1.0f / designer.ZoomFactor);
       } 
-      else if (hitTestInfo.LogicalHitPoint.HasValue)
+      else if (hitTestInfo.CaptionPoint.HasValue)
       {
-        var x = hitTestInfo.LogicalHitPoint.Value.X / designer.ZoomFactor;
+        var x = hitTestInfo.CaptionPoint.Value.X / designer.ZoomFactor;
         // Y becomes relative to the top of the hit band; unlike X it is not divided by the zoom
         // factor.
-        var y = hitTestInfo.LogicalHitPoint.Value.Y - designer.Bands[hitTestInfo.SectionIndex].SectionLocationInDips;
+        var y = hitTestInfo.CaptionPoint.Value.Y - designer.Bands[hitTestInfo.BandIndex].CaptionHeight;
         pt = new Point(x, y);
       }
       else
@@ -74,7 +73,7 @@ internal abstract class MouseTool
         // A hit in a band with neither hit point falls back to the band's origin.
         pt = Point.Empty;
       }
-      EndState = new DragOffset { SectionIndex = hitTestInfo.SectionIndex, Location = pt };
+      EndState = new DragOffset { BandIndex = hitTestInfo.BandIndex, Location = pt };
       return true;
     }
     return false;
@@ -88,9 +87,9 @@ internal class SelectionTool : MouseTool
 {
   public SelectionTool(C1FlexReportDesigner designer, HitTestResult hitTestInfo) : base(designer)
   {
-    var pt = hitTestInfo.StripNodeHitPoint.Value;
+    var pt = hitTestInfo.ClientPoint.Value;
     pt.Scale(1.0f / this.designer.ZoomFactor);
-    this.StartState = this.EndState = new DragOffset { SectionIndex = hitTestInfo.SectionIndex, Location = pt };
+    this.StartState = this.EndState = new DragOffset { BandIndex = hitTestInfo.BandIndex, Location = pt };
   }
 
   public override void Complete()
@@ -237,7 +236,7 @@ internal abstract class SnappingTool : MouseTool
     var sectionVisibility = selection.PrimarySelection;
 
     int selectedSection, selectedSubSection;
-    sectionVisibility.LocateIsolatedSection(designer, out selectedSection, out selectedSubSection);
+    sectionVisibility.GetBandAndModelIndices(designer, out selectedSection, out selectedSubSection);
 
     for (int irow = 0; irow < sectionRow.Items.Count; ++irow)
     {
@@ -303,7 +302,7 @@ internal abstract class SnappingTool : MouseTool
     }
 
     int sectionIndex, subSectionIndex;
-    gridLayout.LocateIsolatedSection(designer, out sectionIndex, out subSectionIndex);
+    gridLayout.GetBandAndModelIndices(designer, out sectionIndex, out subSectionIndex);
     // Starts infinitely far away so that any candidate is closer; edges that no candidate matched
     // stay infinite, and the tolerance check in ResizeTool then rejects them.
     Rect r = Rect.Infinite;
@@ -323,7 +322,7 @@ internal abstract class SnappingTool : MouseTool
 
     if (designer.GridControl.Snap)
     {
-      Rect snappedRect = designer.GridControl.SnapRect(rc, sectionIndex);
+      Rect snappedRect = designer.GridControl.SnapRectToGrid(rc, sectionIndex);
       if (isHor)
       {
         VerList(ref r, rc, snappedRect.Left, snappedRect.Right, SnapKind.Grid);
@@ -337,7 +336,7 @@ internal abstract class SnappingTool : MouseTool
     var sectionRow = designer.Bands[sectionIndex];
     if (isHor)
     {
-      var w = sectionRow.Layout.Column.Width;
+      var w = sectionRow.Layout.Context.Width;
       VerList(ref r, rc, 0, w, SnapKind.Edge, sectionIndex);
       if (UserPrefs.ShowAlignsToBands)
       {
@@ -462,7 +461,7 @@ internal class ResizeTool : SnappingTool
     int sectionIndex, subSectionIndex;
 
     var gridLayout = designer.Selection.PrimarySelection;
-    gridLayout.LocateIsolatedSection(designer, out sectionIndex, out subSectionIndex);
+    gridLayout.GetBandAndModelIndices(designer, out sectionIndex, out subSectionIndex);
     var sectionRow = designer.Bands[sectionIndex];
     if (designer.Selection.PrimarySelection.IsIsolatedSection)
     {
@@ -490,16 +489,16 @@ internal class ResizeTool : SnappingTool
         s.Y = rc.Top;
         e.Y = rc.Bottom;
       }
-      this.StartState.SectionIndex = this.EndState.SectionIndex = sectionIndex;
+      this.StartState.BandIndex = this.EndState.BandIndex = sectionIndex;
       this.StartState.Location = s;
       this.EndState.Location = e;
     }
     else
     {
-      this.StartState.SectionIndex = this.EndState.SectionIndex = sectionIndex;
+      this.StartState.BandIndex = this.EndState.BandIndex = sectionIndex;
       this.StartState.Location = new Point(0, 0);
       // Without an isolated item the band itself is resized from its origin to its far corner.
-      this.EndState.Location = new Point(sectionRow.Layout.Column.Width, sectionRow.Height);
+      this.EndState.Location = new Point(sectionRow.Layout.Context.Width, sectionRow.Height);
     }
   }
 
@@ -517,7 +516,7 @@ internal class ResizeTool : SnappingTool
     Point endScreen = designer.GetLocationPoint(EndState);
 
     int sectionIndex, subSectionIndex;
-    gridLayout.LocateIsolatedSection(designer, out sectionIndex, out subSectionIndex);
+    gridLayout.GetBandAndModelIndices(designer, out sectionIndex, out subSectionIndex);
 
     var sectionRow = designer.Bands[sectionIndex];
     if (gridLayout.IsIsolatedSection)
@@ -628,11 +627,11 @@ internal class ResizeTool : SnappingTool
     {
       // A band cannot be made narrower than the rightmost item of any related band, nor shorter
       // than the lowest item in itself.
-      var maxWidth = sectionRow.GetRelatedBands(designer)
+      var maxWidth = sectionRow.GetSectionBands(designer)
         .SelectMany(band_ => band_.Items)
         .Aggregate(0f, (maxWidth_, item_) => Math.Max(maxWidth_, item_.Bounds.Right));
 
-      var deltaWidth = (Math.Max(((endScreen.X - startScreen.X) / designer.ZoomFactor * m_resizeDirectionX), maxWidth) - sectionRow.Layout.Column.Width) * Math.Abs(m_resizeDirectionX);
+      var deltaWidth = (Math.Max(((endScreen.X - startScreen.X) / designer.ZoomFactor * m_resizeDirectionX), maxWidth) - sectionRow.Layout.Context.Width) * Math.Abs(m_resizeDirectionX);
 
       var maxHeight = sectionRow.Items
         .Aggregate(0f, (maxHeight_, item_) => Math.Max(maxHeight_, item_.Bounds.Bottom));
@@ -655,12 +654,12 @@ internal class ResizeTool : SnappingTool
       if (gridLayout.IsIsolatedSection)
       {
         int sectionIndex, subSectionIndex;
-        if (gridLayout.LocateIsolatedSection(designer, out sectionIndex, out subSectionIndex))
+        if (gridLayout.GetBandAndModelIndices(designer, out sectionIndex, out subSectionIndex))
         {
           // Bounds are in DIPs and the field is created from twips.
           var ar = designer.Bands[sectionIndex].Items[subSectionIndex].Bounds;
           var r = new C1.Win.Interop.Rect(DesignerUtil.DipsToTwips(ar.Left), DesignerUtil.DipsToTwips(ar.Top), DesignerUtil.DipsToTwips(ar.Width), DesignerUtil.DipsToTwips(ar.Height));
-          var eventArgs = new CreateFieldEventArgs(designer.Bands[sectionIndex].Layout.SectionIndex, r, designer.CreateFieldInfo);
+          var eventArgs = new CreateFieldEventArgs(designer.Bands[sectionIndex].Layout.Section, r, designer.CreateFieldInfo);
           designer.OnCreateField(eventArgs);
           designer.CreateFieldInfo = null;
         }
@@ -677,7 +676,7 @@ internal class ResizeTool : SnappingTool
       if (gridLayout.IsIsolatedSection)
       {
         int sectionIndex, subSectionIndex;
-        if (gridLayout.LocateIsolatedSection(designer, out sectionIndex, out subSectionIndex))
+        if (gridLayout.GetBandAndModelIndices(designer, out sectionIndex, out subSectionIndex))
         {
           // Cancelling a draw-to-create removes the placeholder item and reloads the view from the
           // report.

@@ -270,7 +270,7 @@ internal class ParagraphEditor : RichTextBox
 		}
 		else
 		{
-			string value = _curEditableProxy.Designer.a.ParentReport.ValueToString(pg.Text.Value);
+			string value = _curEditableProxy.Designer.Field.ParentReport.ValueToString(pg.Text.Value);
 			value = value.Replace("\r\n", "\n");
 			bkLen += value.Length;
 			sb.Append(ValueToRtfString(value));
@@ -343,7 +343,7 @@ internal class ParagraphEditor : RichTextBox
 		d.Font f = new d.Font(pgField.Font.Name, pgField.Font.Size, pgField.Font.Font.Style);
 		Font = f;
 		ForeColor = pgField.ForeColor;
-		DesignSourceItem.b(pgField, pgField.ForeColor, this);
+		DesignSourceItem.ApplyDesignerColors(pgField, pgField.ForeColor, this);
 		
 		foreach (ParagraphText pg in pgField.Content)
 		{
@@ -1176,9 +1176,9 @@ internal class ParagraphEditor : RichTextBox
 	public void ShowInPlaceEditor(DesignTarget curTarget, char activateChar)
 	{
 		int recordIndex, fieldIndex;
-		if (!curTarget.d(_owner, out recordIndex, out fieldIndex))
+		if (!curTarget.GetBandAndModelIndices(_owner, out recordIndex, out fieldIndex))
 			return;// 字段对象选择点无效
-		DesignItemPainter curCell = _owner.Bands[recordIndex].k[fieldIndex];
+		DesignItemPainter curCell = _owner.Bands[recordIndex].Items[fieldIndex];
 		_curEditableProxy = (FieldLayoutItem)curCell.Item;
 		PictureObject pgObject = _curEditableProxy.Designer as PictureObject;
 		if (pgObject == null)
@@ -1186,10 +1186,10 @@ internal class ParagraphEditor : RichTextBox
 
 		_inplaceEditing = true;
 		_cancelActionFalg = false;
-		DragOffset pgc = new DragOffset { b = recordIndex, c = curCell.Bounds.Location };
+		DragOffset pgc = new DragOffset { BandIndex = recordIndex, Location = curCell.Bounds.Location };
 		Point2F leftTop = _owner.GetLocationPoint(pgc);
-		pgc.c.X = curCell.Bounds.Right;
-		pgc.c.Y = curCell.Bounds.Bottom;
+		pgc.Location.X = curCell.Bounds.Right;
+		pgc.Location.Y = curCell.Bounds.Bottom;
 		Point2F rightBottom = _owner.GetLocationPoint(pgc);
 		Rectangle vmr = new Rectangle((int)leftTop.X + 1, (int)leftTop.Y + 1, (int)(rightBottom.X - leftTop.X), (int)(rightBottom.Y - leftTop.Y));
 		if (!_owner.Preferences.UseInPlaceFixedFont)
@@ -1212,7 +1212,7 @@ internal class ParagraphEditor : RichTextBox
 		vmr.Offset(-Bounds.X, -Bounds.Y);
 		Region = new d.Region(vmr);
 
-		SetParagraphField(pgObject.a);
+		SetParagraphField(pgObject.Field);
 		ClearUndo();
 		_saveRtf = this.Rtf;
 
@@ -1243,7 +1243,7 @@ internal class ParagraphEditor : RichTextBox
 				PictureObject pgObject = (PictureObject)_curEditableProxy.Designer;
 				_owner.UndoSaveState();
 				// 写入报表对象！
-				ConvertFromRtfText(pgObject.a);
+				ConvertFromRtfText(pgObject.Field);
 				// 通知属性窗口字段值发生了变化
 				_owner.OnValuesChanged(ValuesChangedEventArgs.Default);
 			}
@@ -1315,7 +1315,7 @@ internal class ParagraphEditor : RichTextBox
 		{
 			cmdEdit.Enabled = false;
 		}
-		return new ContextActionCollection() { b = { cmdNew, cmdEdit } };
+		return new ContextActionCollection() { Items = { cmdNew, cmdEdit } };
 	}
 
 	/// <summary>

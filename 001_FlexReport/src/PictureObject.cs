@@ -31,8 +31,8 @@ internal class PictureObject : DesignSourceItem
 
         C1Command cmd = new C1Command();
         cmd.Text = Strings.FieldDesigners.Common.Edit;
-        cmd.Click += (s_, e_) => { Designer.EditParagraph(); };
-        actions.CommandList.Add(cmd);
+        cmd.Click += (s_, e_) => { Designer.HandleEmptyKey(); };
+        actions.Items.Add(cmd);
 
         return actions;
     }
@@ -325,11 +325,11 @@ internal class PictureObject : DesignSourceItem
         // align:
         AlignHorzEnum ah;
         AlignVertEnum av;
-        Utils.FieldAlignEnumToDocAlign(this.Field.Align, null, out ah, out av);
+        C1.Win.FlexReport.Utils.FieldAlignEnumToDocAlign(this.Field.Align, null, out ah, out av);
 
         // actual layout:
         C1TextLayout tl = g.TextLayout;
-        this.ApplyTextLayout(g, tl, context.Rect.Width, context.Rect.Height, ah, av, this.Field.WritingMode, this.Field.ActualRightToLeft, this.Field.WordWrap, this.Field.LineSpacing, this.Field.TextAngle);
+        this.ApplyTextLayout(g, tl, context.ContentBounds.Width, context.ContentBounds.Height, ah, av, this.Field.WritingMode, this.Field.ActualRightToLeft, this.Field.WordWrap, this.Field.LineSpacing, this.Field.TextAngle);
         // ApplyTextLayout takes no fit mode, so it is set on the layout separately.
         tl.TextFitMode = this.Field.TextFitMode;
         foreach (ParagraphItem i_ in this.Field.Content)
@@ -355,9 +355,9 @@ internal class PictureObject : DesignSourceItem
             }
         }
         // The clip keeps text that overflows the field from painting outside its rectangle.
-        using (g.SetClip(context.Rect))
+        using (g.SetClip(context.ContentBounds))
         {
-            tl.MeasureAndDraw(g, context.Rect.Left, context.Rect.Top);
+            tl.MeasureAndDraw(g, context.ContentBounds.Left, context.ContentBounds.Top);
         }
     }
 }

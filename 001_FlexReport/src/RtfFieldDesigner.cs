@@ -27,7 +27,7 @@ internal class RtfFieldDesigner : DesignSourceItem
         ContextActionCollection actions = new ContextActionCollection();
 
         C1Command cmd = CreateEditExpressionCommand(this.Field, "Text");
-        actions.CommandList.Add(cmd);
+        actions.Items.Add(cmd);
 
         return actions;
     }
@@ -186,7 +186,7 @@ internal class RtfFieldDesigner : DesignSourceItem
             return;
         }
 
-        using (g.SetClip(context.Rect))
+        using (g.SetClip(context.ContentBounds))
         {
             // DrawRtf needs a measurement graphics object, which is disposed once drawing ends.
             using (GraphicsHolder gh = C1FlexReport.CreateMeasurementGraphics())
@@ -195,11 +195,11 @@ internal class RtfFieldDesigner : DesignSourceItem
                 // field's font, colour and alignment.
                 if (this.Field.Text.IsExpression)
                 {
-                    g.DrawRtf(gh.Graphics, RtfField.GetRichTextString(this.Field.Text.Expression, this.Field.Font.Font, this.Field.ForeColor, this.Field.Align), 0, -1, context.Rect, this.Field.DetectUrls, this.Field.BackColor);
+                    g.DrawRtf(gh.Graphics, RtfField.GetRichTextString(this.Field.Text.Expression, this.Field.Font.Font, this.Field.ForeColor, this.Field.Align), 0, -1, context.ContentBounds, this.Field.DetectUrls, this.Field.BackColor);
                 }
                 else
                 {
-                    g.DrawRtf(gh.Graphics, RtfField.GetRichTextString(this.Field.Text.Value, this.Field.Font.Font, this.Field.ForeColor, this.Field.Align), 0, -1, context.Rect, this.Field.DetectUrls, this.Field.BackColor);
+                    g.DrawRtf(gh.Graphics, RtfField.GetRichTextString(this.Field.Text.Value, this.Field.Font.Font, this.Field.ForeColor, this.Field.Align), 0, -1, context.ContentBounds, this.Field.DetectUrls, this.Field.BackColor);
                 }
             }
         }

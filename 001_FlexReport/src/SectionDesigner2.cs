@@ -7,9 +7,9 @@ using C1.Util.DX;
 using C1.Util.DX.Direct2D;
 using C1.Win.Interop;
 
-internal class SectionDesigner2 : VisualObjectDesigner2
+internal class InsertionMarkersForRow : VisualObjectDesigner2
 {
-    public SectionDesigner2(C1FlexReportDesigner r, Section s)
+    public InsertionMarkersForRow(C1FlexReportDesigner r, Section s)
         : base(r, s)
     {
     }
@@ -42,7 +42,7 @@ internal class SectionDesigner2 : VisualObjectDesigner2
 
         // Finds the first band whose subsection belongs to this section. Commands use it to reach
         // all sub-bands of the section.
-        ReportBand band = this.Designer.Bands.Find(b_ => b_.Element.Parent.Element == this);
+        ReportBand band = this.Designer.Bands.Find(b_ => b_.Layout.Context.Handler == this);
 
         C1Command cmdAddSubSection = new C1Command();
         cmdAddSubSection.Text = Strings.SectionDesigner.AddSubSection;
@@ -55,8 +55,8 @@ internal class SectionDesigner2 : VisualObjectDesigner2
         cmdExpandAll.Text = Strings.VisualObjectDesigner.Expand;
         // Expand is enabled only if some sub-band is collapsed (Expanded true). Clicking clears
         // the flag on every sub-band.
-        if (band.GetSubBands(this.Designer).Any(b_ => b_.Expanded))
-            cmdExpandAll.Click += (s_, e_) => band.GetSubBands(this.Designer).ToList().ForEach(b_ => b_.Expanded = false);
+        if (band.GetSectionBands(this.Designer).Any(b_ => b_.IsCollapsed))
+            cmdExpandAll.Click += (s_, e_) => band.GetSectionBands(this.Designer).ToList().ForEach(b_ => b_.IsCollapsed = false);
         else
             cmdExpandAll.Enabled = false;
 
@@ -64,8 +64,8 @@ internal class SectionDesigner2 : VisualObjectDesigner2
         cmdCollapseAll.Text = Strings.VisualObjectDesigner.Collapse;
         // Collapse is enabled only if some sub-band is open. Clicking sets Expanded on every
         // sub-band.
-        if (band.GetSubBands(this.Designer).Any(b_ => !b_.Expanded))
-            cmdCollapseAll.Click += (s_, e_) => band.GetSubBands(this.Designer).ToList().ForEach(b_ => b_.Expanded = true);
+        if (band.GetSectionBands(this.Designer).Any(b_ => !b_.IsCollapsed))
+            cmdCollapseAll.Click += (s_, e_) => band.GetSectionBands(this.Designer).ToList().ForEach(b_ => b_.IsCollapsed = true);
         else
             cmdCollapseAll.Enabled = false;
 
@@ -73,13 +73,13 @@ internal class SectionDesigner2 : VisualObjectDesigner2
         cmdCollapseAllButThis.Text = Strings.VisualObjectDesigner.CollapseAllButThis;
         // The "others" are every band outside this section, so all subsections of this section
         // stay as they are.
-        if (!band.Expanded && this.Designer.Bands.Where(b_ => b_.Element.Parent.Element != this)
-            .Any(b__ => !b__.Expanded))
+        if (!band.IsCollapsed && this.Designer.Bands.Where(b_ => b_.Layout.Context.Handler != this)
+            .Any(b__ => !b__.IsCollapsed))
         {
             cmdCollapseAllButThis.Click += (s_, e_) =>
             {
-                this.Designer.Bands.Where(b_ => b_.Element.Parent.Element != this)
-                    .ToList().ForEach(b__ => b__.Expanded = true);
+                this.Designer.Bands.Where(b_ => b_.Layout.Context.Handler != this)
+                    .ToList().ForEach(b__ => b__.IsCollapsed = true);
                 this.Designer.ScrollToSelection();
             };
         }

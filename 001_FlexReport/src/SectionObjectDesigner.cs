@@ -61,32 +61,32 @@ internal class SectionObjectDesigner : VisualObjectDesigner2
 
         // Bands must hold a band for this subsection when the menu is built. The lambdas below
         // keep this band instance.
-        ReportBand band = this.Designer.Bands.Find(b_ => b_.Element.Element == this);
+        ReportBand band = this.Designer.Bands.Find(b_ => b_.Layout.Designer == this);
         // Here Expand clears Expanded and Collapse sets it, so Expanded stands for the collapsed
         // state throughout these menus.
-        if (band.Expanded)
+        if (band.IsCollapsed)
         {
             cmdExpand.Text = Strings.VisualObjectDesigner.Expand;
-            cmdExpand.Click += (s_, e_) => { band.Expanded = false; };
+            cmdExpand.Click += (s_, e_) => { band.IsCollapsed = false; };
         }
         else
         {
             cmdExpand.Text = Strings.VisualObjectDesigner.Collapse;
-            cmdExpand.Click += (s_, e_) => { band.Expanded = true; };
+            cmdExpand.Click += (s_, e_) => { band.IsCollapsed = true; };
         }
 
         C1Command cmdCollapseAllButThis = new C1Command();
         cmdCollapseAllButThis.Text = Strings.VisualObjectDesigner.CollapseAllButThis;
         // Enabled only when this band is not collapsed and at least one other band is still open.
-        if (!band.Expanded && this.Designer.Bands.Where(b_ => b_.Element.Element != this)
-            .Any(b__ => !b__.Expanded))
+        if (!band.IsCollapsed && this.Designer.Bands.Where(b_ => b_.Layout.Designer != this)
+            .Any(b__ => !b__.IsCollapsed))
         {
             cmdCollapseAllButThis.Click += (s_, e_) =>
             {
                 // ToList snapshots the bands before any flags change. The view is then scrolled
                 // back because the layout heights change.
-                this.Designer.Bands.Where(b_ => b_.Element.Element != this)
-                    .ToList().ForEach(b__ => b__.Expanded = true);
+                this.Designer.Bands.Where(b_ => b_.Layout.Designer != this)
+                    .ToList().ForEach(b__ => b__.IsCollapsed = true);
                 this.Designer.ScrollToSelection();
             };
         }

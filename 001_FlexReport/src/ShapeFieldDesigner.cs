@@ -54,7 +54,7 @@ internal class ShapeFieldDesigner : DesignSourceItem
         if (this.Field.Shape != null)
         {
             Line line = this.Field.Line;
-            this.Field.Shape.Draw(g, renderInfo.Bounds, line.Color,
+            this.Field.Shape.Draw(g, renderInfo.ContentBounds, line.Color,
                 Unit.Convert(line.Width, UnitTypeEnum.Pixel, 96), line.Style, this.Field.ShapeBackground);
         }
     }

@@ -33,8 +33,8 @@ internal class SubreportFieldDesigner : DesignSourceItem
 
         // Both commands need a subreport already assigned; otherwise they are shown but disabled.
         bool link = this.Field.Subreport != null;
-        C1Command cmdLink = CreateLinkAction();
-        C1Command cmdGoto = CreateGoToAction();
+        C1Command cmdLink = CreateLinkCommand();
+        C1Command cmdGoto = CreateGoToCommand();
 
         if (link)
         {

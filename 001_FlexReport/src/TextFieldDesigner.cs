@@ -183,23 +183,23 @@ internal class TextFieldDesigner : DesignSourceItem
             v = sv.Value;
             // Literals are formatted with the field's Format and the report culture, as at render
             // time.
-            s = Utils.FormatValueC1Report(this.Field.Format, this.Field.ParentReport.ActualCulture, v);
+            s = C1.Win.C1Document.Utils.FormatValueC1Report(this.Field.Format, this.Field.ParentReport.ActualCulture, v);
         }
         // An empty result draws nothing, so no layout or clip is set up.
         if (s == null || s.Length == 0) return;
 
         C1TextLayout layout = g.TextLayout;
         this.ApplyFieldTextLayout(g, layout,
-            renderInfo.Bounds.Width, renderInfo.Bounds.Height,
+            renderInfo.ContentBounds.Width, renderInfo.ContentBounds.Height,
             Field.Align, v, Field.WritingMode, Field.ActualRightToLeft, Field.WordWrap, Field.LineSpacing, Field.TextAngle);
         // Set after ApplyFieldTextLayout, so the field's own fit mode is what the layout uses.
         layout.TextFitMode = Field.TextFitMode;
         layout.AddText(s, this.CreateTextFormat(Field.Font, Field.ForeColor));
 
         // Clipping keeps text that does not fit from drawing outside the field bounds.
-        using (g.SetClip(renderInfo.Bounds))
+        using (g.SetClip(renderInfo.ContentBounds))
         {
-            layout.MeasureAndDraw(g, renderInfo.Bounds.Left, renderInfo.Bounds.Top);
+            layout.MeasureAndDraw(g, renderInfo.ContentBounds.Left, renderInfo.ContentBounds.Top);
         }
     }
 }

@@ -153,7 +153,7 @@ internal class FieldLayoutItem : LayoutItem
         var designer = owner.Context.Owner.Designer;
         // The field's designer is registered in the report designer's view map, so each field
         // should get exactly one FieldLayoutItem. A second one would add the same key again.
-        Designer = DesignSourceItem.a(designer, item);
+        Designer = DesignSourceItem.Create(designer, item);
         designer.VisualObjectViews.Add((VisualReportObject)item, (VisualObjectDesigner2)Designer);
 	}
 

@@ -103,12 +103,12 @@ internal class BandSelection
             // Subsections and fields are never mixed in _selbands: adding one kind drops the
             // other. When the list is empty the primary is DesignTarget.Empty, which is compared
             // the same way.
-            if (bandId.IsSubSection != this.PrimarySelection.IsSubSection)
+            if (bandId.IsBand != this.PrimarySelection.IsBand)
                 _selbands.Clear();
 
             // A subsection is either selected or highlighted, not both, so its section highlight
             // is removed without raising the event; the event is raised once at the end.
-            if (bandId.IsSubSection && IsHighlighted(bandId))
+            if (bandId.IsBand && IsHighlighted(bandId))
                 RemoveHighlight(bandId);
 
             if (addToBegin)
@@ -139,7 +139,7 @@ internal class BandSelection
     public bool SelectBandGroup(DesignTarget bandId, bool clear, bool addToBegin)
     {
         // Returns false when the id matches no band, and the selection is left unchanged.
-        int sectionIndex = _designer.Bands.FindIndex(band => band.Id == bandId);
+        int sectionIndex = _designer.Bands.FindIndex(band => band.Target == bandId);
 
         if (sectionIndex < 0)
             return false;
@@ -154,15 +154,15 @@ internal class BandSelection
 
         // remove bands of added section
         foreach (var band in _designer.Bands[sectionIndex].GetSectionBands(_designer))
-            _selbands.Remove(band.Id);
+            _selbands.Remove(band.Target);
 
         // get the newly added section.
         var addedSection = _designer.Bands[sectionIndex].GetSection(_designer);
 
         if (addToBegin)
-            _selsections.Insert(0, addedSection.Id);
+            _selsections.Insert(0, addedSection.Target);
         else
-            _selsections.Add(addedSection.Id);
+            _selsections.Add(addedSection.Target);
 
         this.OnCheckSelection();
 
@@ -196,14 +196,14 @@ internal class BandSelection
             return true;
         }
 
-        int sectionIndex = _designer.Bands.FindIndex(band => band.Id == bandId);
+        int sectionIndex = _designer.Bands.FindIndex(band => band.Target == bandId);
 
         if (sectionIndex < 0)
             return false;
 
         var section = _designer.Bands[sectionIndex].GetSection(_designer);
 
-        _selsections.Remove(section.Id);
+        _selsections.Remove(section.Target);
         return true;
     }
 
@@ -241,14 +241,14 @@ internal class BandSelection
         if (_selsections.Contains(bandId))
             return true;
 
-        int sectionIndex = _designer.Bands.FindIndex(band => band.Id == bandId);
+        int sectionIndex = _designer.Bands.FindIndex(band => band.Target == bandId);
 
         if (sectionIndex < 0)
             return false;
 
         var section = _designer.Bands[sectionIndex].GetSection(_designer);
 
-        return _selsections.Contains(section.Id);
+        return _selsections.Contains(section.Target);
     }
 
     // Properties ====================================================
@@ -317,7 +317,7 @@ internal class BandSelection
             lp_min = lp1;
             lp_max = lp0;
         }
-        else if (lp0.Position.Y <= lp1.Position.Y)
+        else if (lp0.Location.Y <= lp1.Location.Y)
         {
             lp_min = lp0;
             lp_max = lp1;
@@ -335,16 +335,16 @@ internal class BandSelection
         int band_max = Math.Min(bands.Count - 1, lp_max.BandIndex);
 
         // consider the strip
-        float x_left = Math.Min(lp_min.Position.X, lp_max.Position.X);
-        float x_right = Math.Max(lp_min.Position.X, lp_max.Position.X);
+        float x_left = Math.Min(lp_min.Location.X, lp_max.Location.X);
+        float x_right = Math.Max(lp_min.Location.X, lp_max.Location.X);
 
         for (int iband = band_min; iband <= band_max; iband++)
         {
             var band = bands[iband];
 
             // vertical start and end of the strip
-            float y_top = iband == band_min ? lp_min.Position.Y : 0;
-            float y_bottom = iband == band_max ? lp_max.Position.Y : band.Height;
+            float y_top = iband == band_min ? lp_min.Location.Y : 0;
+            float y_bottom = iband == band_max ? lp_max.Location.Y : band.Height;
 
             var rcstrip = new RectF()
             {
@@ -407,7 +407,7 @@ internal class BandSelection
 
         var done = false;
 
-        var width = band.Layout.SectionLayout.Width;
+        var width = band.Layout.Context.Width;
 
         // Width of bands is scaled during zoom. Width of selection is not.
         // This is an attempt to draw selection border as constant while zooming.
@@ -419,7 +419,7 @@ internal class BandSelection
         foreach (var bandId in _selbands)
         {
             int bandIndex_, itemIndex;
-            bandId.GetIndices(_designer, out bandIndex_, out itemIndex);
+            bandId.GetBandAndModelIndices(_designer, out bandIndex_, out itemIndex);
 
             // Only targets that belong to the band being drawn are painted; a subsection target
             // only sets done, so the section frame is drawn once after the loop.
@@ -492,14 +492,14 @@ internal class BandSelection
             graphics.DrawRectangle(rcSection, brush, 1 / zoomFac, null);
 
             // draw indicators of the section
-            DrawSelectionIndicator(graphics, rcSection, indicatorpt_2, band.Id == activeItem, rrp);
+            DrawSelectionIndicator(graphics, rcSection, indicatorpt_2, band.Target == activeItem, rrp);
         }
 
         // draw selected sections
         if (_selsections.Count > 0)
         {
-            int sectionIndex = band.GetSectionIndex(_designer);
-            if (_selsections.Contains(bands[sectionIndex].Id))
+            int sectionIndex = band.GetSectionStartIndex(_designer);
+            if (_selsections.Contains(bands[sectionIndex].Target))
             {
                 brush.SetColor(SelectionTheme.SecondaryLight);
 
@@ -631,24 +631,24 @@ internal class BandSelection
 
             foreach (var item in selection._selsections)
             {
-                ReportBand info = item.FindBand(designer);
+                ReportBand info = item.GetBand(designer);
                 if (info != null)
-                    sectionsInfo.Add(Tuple.Create(info.Layout.SectionLayout.Section.Type, -1));
+                    sectionsInfo.Add(Tuple.Create(info.Layout.Context.ReportSection.Type, -1));
             }
 
             foreach (var item in selection._selbands)
             {
                 int bandIndex, itemIndex;
-                if (item.GetIndices(selection._designer, out bandIndex, out itemIndex))
+                if (item.GetBandAndModelIndices(selection._designer, out bandIndex, out itemIndex))
                 {
                     var band = designer.Bands[bandIndex];
-                    if (item.IsSubSection)
+                    if (item.IsBand)
                     {
-                        sectionsInfo.Add(Tuple.Create(band.Layout.SectionLayout.Section.Type, band.Layout.SubSection.Index));
+                        sectionsInfo.Add(Tuple.Create(band.Layout.Context.ReportSection.Type, band.Layout.Section.Index));
                     }
                     else if (!band.Items[itemIndex].Item.IsPlaceholder)
                     {
-                        sectionsObjectsIndxs.Add(((ReportObject)band.Items[itemIndex].Item.Value).Name);
+                        sectionsObjectsIndxs.Add(((ReportObject)band.Items[itemIndex].Item.Field).Name);
                     }
                 }
             }

@@ -134,12 +134,12 @@ namespace C1.Win.FlexReport
                     // Each band above the anchor band is re-measured at the new zoom, so the top
                     // offset is expressed in post-zoom coordinates rather than scaled from the old
                     // scroll position.
-                    topOffset = bands.Take(bIndex).Aggregate(0f, (s, b) => s + b.CalcHeight(value));
+                    topOffset = bands.Take(bIndex).Aggregate(0f, (s, b) => s + b.GetHeight(value));
                     if (brickOffset.HasValue)
                         topOffset += brickOffset.Value.Y;
                     else
                     {
-                        topOffset += bands[bIndex].Top;
+                        topOffset += bands[bIndex].CaptionHeight;
                         // With no brick at the view top, the distance into the band is scaled by
                         // the zoom ratio. Going from 1 to 2 with 15 units into the band gives 30,
                         // rounded to a whole unit.
@@ -240,7 +240,7 @@ namespace C1.Win.FlexReport
                             var item = bands[pair.Item1].Items[pair.Item2];
                             // The band index is passed so the snap can use that band's grid
                             // origin.
-                            var destination = GridControl.SnapToGrid(item.Bounds, pair.Item1);
+                            var destination = GridControl.SnapRectToGrid(item.Bounds, pair.Item1);
                             item.Item.SetLocation(destination.Left, destination.Top);
                         }
                         break;
@@ -301,7 +301,7 @@ namespace C1.Win.FlexReport
                         foreach (var pair in bricks)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
-                            var destination = GridControl.SnapToGrid(item.Bounds, pair.Item1);
+                            var destination = GridControl.SnapRectToGrid(item.Bounds, pair.Item1);
                             item.Item.ApplyBounds(destination);
                         }
                         break;
@@ -439,12 +439,12 @@ namespace C1.Win.FlexReport
             // style and is not itself modified.
             if (fields.Count < 2) return;
 
-            var src = fields[0].FieldToModify;
+            var src = fields[0].Field;
             UndoSaveState();
             suspendDepth++;
             try
             {
-                for (var i = 1; i < fields.Count; i++) fields[i].ApplyStyle(src);
+                for (var i = 1; i < fields.Count; i++) fields[i].CopyPropertiesFrom(src);
             }
             finally
             {
@@ -504,7 +504,7 @@ namespace C1.Win.FlexReport
             suspendDepth++;
             try
             {
-                fields.ForEach(d_ => d_.SetFontSize(size, absolute));
+                fields.ForEach(d_ => d_.ApplyFontSize(size, absolute));
             }
             finally
             {
@@ -531,7 +531,7 @@ namespace C1.Win.FlexReport
             suspendDepth++;
             try
             {
-                fields.ForEach(d_ => d_.SetFontStyle(bold, italic, underline));
+                fields.ForEach(d_ => d_.ApplyFontStyle(bold, italic, underline));
             }
             finally
             {
@@ -577,7 +577,7 @@ namespace C1.Win.FlexReport
             suspendDepth++;
             try
             {
-                fields.ForEach(d_ => d_.SetTextAlign(align, horizontal, vertical));
+                fields.ForEach(d_ => d_.MergeAlign(align, horizontal, vertical));
             }
             finally
             {
@@ -717,7 +717,7 @@ namespace C1.Win.FlexReport
         /// </summary>
         public bool CanSetTextStyles()
         {
-            return GetSelectedObjects().Any(d_ => d_.SupportsTextStyles);
+            return GetSelectedObjects().Any(d_ => d_.CanEditFont);
         }
 
         /// <summary>
@@ -830,7 +830,7 @@ namespace C1.Win.FlexReport
             DesignerUtil.TextAlignHorz? align = null;
             foreach (var d in GetSelectedObjects())
             {
-                var al = d.GetTextAlignHorz();
+                var al = d.GetHorizontalAlign();
                 if (al.HasValue)
                 {
                     if (align.HasValue) { if (align != al) return null; }
@@ -946,7 +946,7 @@ namespace C1.Win.FlexReport
             var dBrick = FindItemForField(field);
             // Returns null when the field has no item in this designer or the item has no
             // designer.
-            return dBrick != null && dBrick.Item.Designer != null ? dBrick.Item.Designer.GetSubreport() : null;
+            return dBrick != null && dBrick.Item.Designer != null ? dBrick.Item.Designer.GetReport() : null;
         }
 
         public static C1FlexReport MetaGetSubreport(FieldBase field)
@@ -955,13 +955,13 @@ namespace C1.Win.FlexReport
             // the field has no designer info.
             DesignSourceItem dField = DesignSourceItem.GetDesignerInfo(null, field);
             if (dField == null) return null;
-            return dField.GetSubreport();
+            return dField.GetReport();
         }
         public static void MetaSetSubreport(FieldBase field, C1FlexReport subreport)
         {
             DesignSourceItem dField = DesignSourceItem.GetDesignerInfo(null, field);
             if (dField == null) return;
-            dField.SetSubreport(subreport);
+            dField.AssignReport(subreport);
         }
 
         #endregion Queries

@@ -238,7 +238,7 @@ namespace C1.Win.FlexReport
             // Captions of the remaining siblings are rebuilt with fresh indices, because index 0
             // decides which band shows the section name and group text.
             int capIndex = 0;
-            foreach (var otherBand in band.GetSiblings(this))
+            foreach (var otherBand in band.GetSectionBands(this))
             {
                 this.UpdateCaption(otherBand, band.Layout.Context, otherBand.Layout, capIndex++);
             }
@@ -269,7 +269,7 @@ namespace C1.Win.FlexReport
             this.bands.Insert(lastIndexOfSameBand + 1, band);
 
             int capIndex = 0;
-            foreach (var otherBand in band.GetSiblings(this))
+            foreach (var otherBand in band.GetSectionBands(this))
             {
                 this.UpdateCaption(otherBand, section, otherBand.Layout, capIndex++);
             }
@@ -1092,9 +1092,9 @@ namespace C1.Win.FlexReport
                 return Point2F.Empty;
             }
 
-            float x = ContentRect.X + this.scrollOffset.X + offset.Offset.X * ZoomFactor;
+            float x = ContentRect.X + this.scrollOffset.X + offset.Location.X * ZoomFactor;
             float vertOffset = this.GetBandsOffset(offset.BandIndex);
-            float y = ContentRect.Y + this.scrollOffset.Y + vertOffset + this.bands[offset.BandIndex].CaptionHeight + offset.Offset.Y * ZoomFactor;
+            float y = ContentRect.Y + this.scrollOffset.Y + vertOffset + this.bands[offset.BandIndex].CaptionHeight + offset.Location.Y * ZoomFactor;
             return new Point2F(x, y);
         }
 
@@ -1237,7 +1237,7 @@ namespace C1.Win.FlexReport
                 if (showResize)
                 {
                     LayoutItem item = this.bands[bandIdx].Items[itemIdx].Item;
-                    if (item != null && item.Designer != null && item.Designer.HasText)
+                    if (item != null && item.Designer != null && item.Designer.CanEditText)
                     {
                         var insetRect = rect;
                         insetRect.Inflate(-12, -8);

@@ -56,14 +56,14 @@ namespace C1.Win.FlexReport
             {
                 DrawBands(dc, matrix, (dc_, tr_, i_, oy_, d_) => InvokeBandPainter(dc_, tr_, i_, oy_, d_), (dc_, i_) =>
                 {
-                    grid.Draw(i_, dc_, this);
+                    grid.DrawGrid(i_, dc_, this);
                 }, true);
             }
 
             //Draw unselected items
             DrawBands(dc, matrix, (dc_, tr_, i_, oy_, d_) => InvokeBandPainter(dc_, tr_, i_, oy_, d_), (dc_, i_) =>
             {
-                bands[i_].sections.ForEach(sect_ =>
+                bands[i_].Items.ForEach(sect_ =>
                 {
                     if (!selectionManager.IsSelected(sect_.Content))
                         sect_.Paint(dc_, false, this);
@@ -77,7 +77,7 @@ namespace C1.Win.FlexReport
             //Draw selected items
             DrawBands(dc, matrix, (dc_, tr_, i_, oy_, d_) => InvokeBandPainter(dc_, tr_, i_, oy_, d_), (dc_, i_) =>
             {
-                bands[i_].sections.ForEach(sect_ =>
+                bands[i_].Items.ForEach(sect_ =>
                 {
                     if (selectionManager.IsSelected(sect_.Content))
                         sect_.Paint(dc_, true, this);
@@ -171,7 +171,7 @@ namespace C1.Win.FlexReport
                     // The plain form crosses to the far edge.
                     p1 = new Point2F(drawStopperLine ? innerRect.Left : innerRect.Right, mergeY);
                     break;
-                case EdgeSide.Up:
+                case EdgeSide.Top:
                     p0 = new Point2F(mergeX, pageRect.Top);
                     p1 = new Point2F(mergeX, drawStopperLine ? innerRect.Top : innerRect.Bottom);
                     break;
@@ -179,7 +179,7 @@ namespace C1.Win.FlexReport
                     p0 = new Point2F(pageRect.Right, mergeY);
                     p1 = new Point2F(drawStopperLine ? innerRect.Right : innerRect.Left, mergeY);
                     break;
-                case EdgeSide.Down:
+                case EdgeSide.Bottom:
                     p0 = new Point2F(mergeX, pageRect.Bottom);
                     p1 = new Point2F(mergeX, drawStopperLine ? innerRect.Bottom : innerRect.Top);
                     break;
@@ -205,7 +205,7 @@ namespace C1.Win.FlexReport
                     p0 = new Point2F(pageRect.Left, ContentRect.Top);
                     p1 = new Point2F(pageRect.Left, ContentRect.Bottom);
                     break;
-                case EdgeSide.Up:
+                case EdgeSide.Top:
                     p0 = new Point2F(ContentRect.Left, pageRect.Top);
                     p1 = new Point2F(ContentRect.Right, pageRect.Top);
                     break;
@@ -213,7 +213,7 @@ namespace C1.Win.FlexReport
                     p0 = new Point2F(pageRect.Right, ContentRect.Top);
                     p1 = new Point2F(pageRect.Right, ContentRect.Bottom);
                     break;
-                case EdgeSide.Down:
+                case EdgeSide.Bottom:
                     p0 = new Point2F(ContentRect.Left, pageRect.Bottom);
                     p1 = new Point2F(ContentRect.Right, pageRect.Bottom);
                     break;
@@ -299,9 +299,9 @@ namespace C1.Win.FlexReport
             {
                 var rect = GetTargetItemRect(target);
                 DrawSideGuide(dc, rect, EdgeSide.Left);
-                DrawSideGuide(dc, rect, EdgeSide.Up);
+                DrawSideGuide(dc, rect, EdgeSide.Top);
                 DrawSideGuide(dc, rect, EdgeSide.Right);
-                DrawSideGuide(dc, rect, EdgeSide.Down);
+                DrawSideGuide(dc, rect, EdgeSide.Bottom);
             }
 
             // The snap lines are measured against the primary selection only. The cast is valid
@@ -313,11 +313,11 @@ namespace C1.Win.FlexReport
                 if (guides.SnappedLeft)
                     DrawLineEntries(dc, guides.LeftLines, EdgeSide.Left, primaryRect);
                 if (guides.SnappedTop)
-                    DrawLineEntries(dc, guides.TopLines, EdgeSide.Up, primaryRect);
+                    DrawLineEntries(dc, guides.TopLines, EdgeSide.Top, primaryRect);
                 if (guides.SnappedRight)
                     DrawLineEntries(dc, guides.RightLines, EdgeSide.Right, primaryRect);
                 if (guides.SnappedBottom)
-                    DrawLineEntries(dc, guides.BottomLines, EdgeSide.Down, primaryRect);
+                    DrawLineEntries(dc, guides.BottomLines, EdgeSide.Bottom, primaryRect);
             }
         }
 

@@ -179,7 +179,7 @@ namespace C1.Win.FlexReport
 			Action<DeviceContext, Matrix3x2, int, float, Action<DeviceContext, int>> drawVR = (dc_, tr_, ib_, oy_, d_) =>
 			{
 				var layout = bands[ib_];
-				float tighter = layout.Offset;
+				float tighter = layout.CaptionHeight;
 				float groupHeight = layout.Height * currentZoom;
 				var bandRect = new RectF(leftRulerRect.X, oy_ + tighter, leftRulerRect.Width, groupHeight);
 
@@ -327,16 +327,16 @@ namespace C1.Win.FlexReport
 		private void DrawBandHighlight(DeviceContext context, int band, float vertOffset)
 		{
 			// Highlights only when the primary selection lies in this band.
-			if (!selectionManager.PrimarySelection.TryGetIndices(this, out int section, out int bnd) || section != band) return;
+			if (!selectionManager.PrimarySelection.GetBandAndModelIndices(this, out int section, out int bnd) || section != band) return;
 
 			RectF rc;
-			if (selectionManager.PrimarySelection.IsItem)
+			if (selectionManager.PrimarySelection.IsField)
 			{
 				rc = this.GetItemRect(section, bnd);
 			}
 			else
 			{
-				rc = new RectF(0, vertOffset + bands[band].Offset, 0, bands[band].Height * currentZoom);
+				rc = new RectF(0, vertOffset + bands[band].CaptionHeight, 0, bands[band].Height * currentZoom);
 			}
 			rc.Left = Geometry.LeftRect.Left;
 			rc.Width = Geometry.LeftRect.Width;
@@ -355,7 +355,7 @@ namespace C1.Win.FlexReport
 
 		private void DrawPageHighlight(DeviceContext context)
 		{
-			if (!selectionManager.PrimarySelection.IsItem)
+			if (!selectionManager.PrimarySelection.IsField)
 			{
 				return;
 			}
@@ -403,20 +403,20 @@ namespace C1.Win.FlexReport
 			d.M31 = Geometry.IndicatorRect.Left;
 			d.M32 = y;
 			context.SetTransform(ref d);
-			var rc = new RectF(0, layout.Offset, 8, layout.Height * currentZoom);
-			int level = layout.Info.SubSection.Index;
+			var rc = new RectF(0, layout.CaptionHeight, 8, layout.Height * currentZoom);
+			int level = layout.Layout.Section.Index;
 			// Integer division: section types are paired, so (type + 1) / 2 gives the blend step
 			// in tenths. For example, type 3 gives 2 / 10 = 0.2.
-			double eps = (((int)layout.Info.SubSection.ParentSection.Type) + 1) / 2 / 10.0;
+			double eps = (((int)layout.Layout.Section.ParentSection.Type) + 1) / 2 / 10.0;
 			var color = ColorMath.Blend(SelectionTheme.Hover, eps);
 			// Deeper subsections are shown brighter, by one quarter per level.
 			var color2 = ColorMath.Multiply(color, 1 + level / 4.0f);
 			brush.SetColor(color2);
 			context.FillRectangle(rc, brush);
 			RectF p1;
-			if (layout.Painter.Kind == default)
+			if (layout.Caption.Visibility == default)
 			{
-				p1 = new RectF(0, 0, 8, layout.Offset);
+				p1 = new RectF(0, 0, 8, layout.CaptionHeight);
 			}
 			else
 			{
@@ -428,18 +428,18 @@ namespace C1.Win.FlexReport
 			if (i + 1 == bands.Count)
 			{
 				p1.Height = 1;
-				p1.Offset(0, rc.Height + layout.Offset);
+				p1.Offset(0, rc.Height + layout.CaptionHeight);
 				context.FillRectangle(p1, brush);
 			}
 		}
 
 		private void InvokeBandPainter(DeviceContext context, Matrix3x2 verticalTranstion, int i, float oy, Action<DeviceContext, int> drawer)
 		{
-			if (bands[i].IsHidden) return;
+			if (bands[i].IsCollapsed) return;
 
 			var lcDest = verticalTranstion;
 			lcDest.M31 = ContentRect.Left + scrollOffset.X;
-			lcDest.M32 = oy + bands[i].Offset;
+			lcDest.M32 = oy + bands[i].CaptionHeight;
 			// Zoom goes into the transform here, so the drawer works in unzoomed DIPs.
 			lcDest.M11 = currentZoom;
 			lcDest.M22 = currentZoom;
@@ -454,20 +454,20 @@ namespace C1.Win.FlexReport
 			d.M31 = ContentRect.Left;
 			d.M32 = y;
 			context.SetTransform(ref d);
-			layout.Painter.Paint(context, this, layout, selectionManager.IsHighlighted(layout.Target));
-			if (!layout.Info.SubSection.Visible || !layout.Info.Group.Section.Visible)
+			layout.Caption.Paint(context, this, layout, selectionManager.IsHighlighted(layout.Target));
+			if (!layout.Layout.Section.Visible || !layout.Layout.Context.ReportSection.Visible)
 			{
 				brush.SetColor(SelectionTheme.ShadowColor);
-				context.FillRectangle(new RectF(0, layout.Offset, ContentRect.Width, layout.Height * currentZoom), brush);
+				context.FillRectangle(new RectF(0, layout.CaptionHeight, ContentRect.Width, layout.Height * currentZoom), brush);
 			}
 
 			var d1 = verticalTranstion;
 			d1.M31 = ContentRect.Left + scrollOffset.X;
-			d1.M32 = y + layout.Offset;
+			d1.M32 = y + layout.CaptionHeight;
 			context.SetTransform(ref d1);
 			// This is the vertical line at the group width, running the full band height; endx is
 			// a height despite its name.
-			float startx = layout.Info.Group.Width * currentZoom;
+			float startx = layout.Layout.Context.Width * currentZoom;
 			float endx = layout.Height * currentZoom;
 			brush.SetColor(SelectionTheme.ControlShade);
 			context.DrawLine(new Point2F(startx, 0), new Point2F(startx, endx), brush, 1, null);
@@ -483,7 +483,7 @@ namespace C1.Win.FlexReport
 					this.DrawRowHighlight(context, d, i);
 				}
 
-				if (currentHit.ItemIndex < 0)
+				if (currentHit.SubItemIndex < 0)
 				{
 					if (IsDirectEditing)
 					{
@@ -496,19 +496,19 @@ namespace C1.Win.FlexReport
 				{
 					var d2 = verticalTranstion;
 					d2.M31 = ContentRect.Left + scrollOffset.X;
-					d2.M32 = y + layout.Offset;
+					d2.M32 = y + layout.CaptionHeight;
 					d2.M11 = currentZoom;
 					d2.M22 = currentZoom;
 					context.SetTransform(ref d2);
 					brush.SetColor(SelectionTheme.MutedBackground);
-					context.FillRectangle(layout.Items[currentHit.ItemIndex].Rect, brush);
+					context.FillRectangle(layout.Items[currentHit.SubItemIndex].Bounds, brush);
 					brush.SetColor(SelectionTheme.MutedShadow);
 					// The stroke width is divided by zoom so that it stays one pixel on screen
 					// under the scaled transform.
-					context.DrawRectangle(layout.Items[currentHit.ItemIndex].Rect, brush, 1 / currentZoom, null);
+					context.DrawRectangle(layout.Items[currentHit.SubItemIndex].Bounds, brush, 1 / currentZoom, null);
 				}
 			}
-			else if (currentHit.BandIndex >= 0 && ShowRulers && captionVisibility == CaptionsVisibility.None && bands[currentHit.BandIndex].Info.Group == layout.Info.Group)
+			else if (currentHit.BandIndex >= 0 && ShowRulers && captionVisibility == CaptionsVisibility.None && bands[currentHit.BandIndex].Layout.Context == layout.Layout.Context)
 			{
 				this.DrawRowHighlight(context, d, i);
 			}
@@ -518,7 +518,7 @@ namespace C1.Win.FlexReport
 		{
 			context.SetTransform(ref d);
 			brush.SetColor(SelectionTheme.FocusAccent);
-			var rcHighlight = new RectF(ContentRect.Width, bands[i].Offset);
+			var rcHighlight = new RectF(ContentRect.Width, bands[i].CaptionHeight);
 			context.FillRectangle(rcHighlight, brush);
 		}
 
@@ -542,26 +542,26 @@ namespace C1.Win.FlexReport
 			x = y = 0;
 
 			var o = this.HitTest2(clientX, clientY, false, 4);
-			switch (o.Kind)
+			switch (o.Type)
 			{
-				case HitTestKind.BandContent:
-				case HitTestKind.BandItem:
-					subSection = bands[o.BandIndex].Info.SubSection;
+				case HitTestKind.Spacer:
+				case HitTestKind.Field2:
+					subSection = bands[o.BandIndex].Layout.Section;
 					// The section is taken from the parent band, so a hit in a sub-band reports
 					// its owning section.
-					section = bands[o.BandIndex].GetParentBand(this).Info.Group.Section;
-					if (o.ItemIndex >= 0)
+					section = bands[o.BandIndex].GetSection(this).Layout.Context.ReportSection;
+					if (o.SubItemIndex >= 0)
 					{
-						field = bands[o.BandIndex].Items[o.ItemIndex].Source.Field;
+						field = bands[o.BandIndex].Items[o.SubItemIndex].Item.Field;
 					}
 					// The content point is in zoomed DIPs; it is divided by ZoomFactor before
 					// conversion to twips.
-					x = DesignerUtil.DipsToTwips(o.ContentPoint.Value.X / ZoomFactor);
-					y = DesignerUtil.DipsToTwips(o.ContentPoint.Value.Y / ZoomFactor);
+					x = DesignerUtil.DipsToTwips(o.ClientPoint.Value.X / ZoomFactor);
+					y = DesignerUtil.DipsToTwips(o.ClientPoint.Value.Y / ZoomFactor);
 					return true;
 				case HitTestKind.BandCaption:
-					subSection = bands[o.BandIndex].Info.SubSection;
-					section = bands[o.BandIndex].GetParentBand(this).Info.Group.Section;
+					subSection = bands[o.BandIndex].Layout.Section;
+					section = bands[o.BandIndex].GetSection(this).Layout.Context.ReportSection;
 					// Caption hits report only x; y stays 0.
 					x = DesignerUtil.DipsToTwips(o.CaptionPoint.Value.X / ZoomFactor);
 					return true;

@@ -23,7 +23,7 @@ namespace C1.Win.FlexReport
             var pri = selectionManager.PrimarySelection;
             if (!pri.IsEmpty)
             {
-                if (pri.IsItem)
+                if (pri.IsField)
                 {
                     return GetTargetItemRect(pri).ToRect().ToRectangle();
                 }
@@ -342,7 +342,7 @@ namespace C1.Win.FlexReport
 
             // The indexer throws if the field has no descriptor, unlike
             // GetReportObjectDescription, which uses TryGetValue.
-            return ((DesignSourceItem)descriptors[field]).GetScriptExpressionInfo();
+            return ((DesignSourceItem)descriptors[field]).GetScriptEditorInfo();
         }
 
         /// <summary>
@@ -359,7 +359,7 @@ namespace C1.Win.FlexReport
             if (field == null)
                 return false;
 
-            return ((DesignSourceItem)descriptors[field]).IsDataBound;
+            return ((DesignSourceItem)descriptors[field]).IsDatabound;
         }
 
         public void DoCreateFieldWithMouse(object createFieldInfo)
@@ -394,7 +394,7 @@ namespace C1.Win.FlexReport
         /// </summary>
         public void ExpandAllBands()
         {
-            bands.ForEach(b_ => b_.Collapsed = false);
+            bands.ForEach(b_ => b_.IsCollapsed = false);
 
             InvalidateRT(true);
         }
@@ -404,7 +404,7 @@ namespace C1.Win.FlexReport
         /// </summary>
         public void CollapseAllBands()
         {
-            bands.ForEach(b_ => b_.Collapsed = true);
+            bands.ForEach(b_ => b_.IsCollapsed = true);
 
             InvalidateRT(true);
         }
@@ -456,7 +456,7 @@ namespace C1.Win.FlexReport
             DesignTarget pri = selectionManager.PrimarySelection;
 
             int iband, ibrick;
-            if (!pri.TryGetIndices(this, out iband, out ibrick))
+            if (!pri.GetBandAndModelIndices(this, out iband, out ibrick))
                 return null;
 
             // Every selected target must lie in one of the bands of the primary's section. One
@@ -476,7 +476,7 @@ namespace C1.Win.FlexReport
                 foreach (DesignTarget sel in selectionManager.SelectedBands)
                 {
                     int ib, ib2;
-                    if (!sel.TryGetIndices(this, out ib, out ib2))
+                    if (!sel.GetBandAndModelIndices(this, out ib, out ib2))
                         return null;
 
                     if (!(brickIds.Contains(bands[ib].Target)))
@@ -484,7 +484,7 @@ namespace C1.Win.FlexReport
                 }
             }
 
-            return bands[iband].Layout.Context.Section;
+            return bands[iband].Layout.Context.ReportSection;
         }
 
         /// <overloads>
@@ -641,7 +641,7 @@ namespace C1.Win.FlexReport
             {
                 // change selection to a wider one
 
-                if (selectionManager.PrimarySelection.IsItem)
+                if (selectionManager.PrimarySelection.IsField)
                 {
                     // Escape widens in steps. Several items narrow to the primary alone, and one
                     // item widens to its subsection. Several subsections narrow to the primary,
@@ -700,7 +700,7 @@ namespace C1.Win.FlexReport
         /// </summary>
         public void CancelMouseOperation()
         {
-            EndMouseAction(true);
+            EndTrackSelection(true);
         }
 
         /// <overloads>
@@ -761,7 +761,7 @@ namespace C1.Win.FlexReport
         {
             var tupl = bands.Find((band_) =>
             {
-                return band_.Layout.Context.Section == section;
+                return band_.Layout.Context.ReportSection == section;
             });
 
             if (tupl != null)
@@ -836,7 +836,7 @@ namespace C1.Win.FlexReport
             {
                 // report-level ... everything goes
 
-                ReportBand band = primary.GetContainingBand(this);
+                ReportBand band = primary.GetBand(this);
                 if (band != null)
                 {
                     brickIds.AddRange(band.Items.Select((brick_) => brick_.Content));
@@ -884,7 +884,7 @@ namespace C1.Win.FlexReport
             }
 
             // restore primary selection
-            if (primary.IsItem && primary != selectionManager.PrimarySelection)
+            if (primary.IsField && primary != selectionManager.PrimarySelection)
             {
                 selectionManager.SelectBand(primary, false, true);
             }
@@ -910,12 +910,12 @@ namespace C1.Win.FlexReport
         public FieldBase GetFieldAtPoint(int x, int y)
         {
             var info = HitTest2(x, y, false, 4);
-            if (info.ItemIndex < 0)
+            if (info.SubItemIndex < 0)
             {
                 return null;
             }
 
-            return bands[info.BandIndex].Items[info.ItemIndex].Item.Field;
+            return bands[info.BandIndex].Items[info.SubItemIndex].Item.Field;
         }
 
         /// <summary>
@@ -977,7 +977,7 @@ namespace C1.Win.FlexReport
 
         public void UndoSaveState()
         {
-            reportHost.SaveState();
+            reportHost.Capture();
         }
 
         public void UndoUndo()
@@ -1059,7 +1059,7 @@ namespace C1.Win.FlexReport
                     throw new InvalidOperationException(Strings.Exception_Undo_CreateSavedState);
                 suspendDepth = 1;
             }
-            return reportHost.CreateSavedState();
+            return reportHost.SaveState();
         }
 
         public void Undo_PushSavedState(object state, bool suspendChanges = true)
@@ -1070,7 +1070,7 @@ namespace C1.Win.FlexReport
                     throw new InvalidOperationException(Strings.Exception_Undo_PushSavedState);
                 suspendDepth = 0;
             }
-            reportHost.PushSavedState(state);
+            reportHost.RestoreState(state);
 
             if (suspendChanges)
             {
@@ -1087,7 +1087,7 @@ namespace C1.Win.FlexReport
                     throw new InvalidOperationException(Strings.Exception_Undo_DiscardSavedState);
                 suspendDepth = 0;
             }
-            reportHost.DiscardSavedState(state);
+            reportHost.ReleaseState(state);
         }
         #endregion
 
@@ -1187,7 +1187,7 @@ namespace C1.Win.FlexReport
             {
                 foreach (var band in selectedBands)
                 {
-                    band.Collapsed = collapse;
+                    band.IsCollapsed = collapse;
                 }
 
                 InvalidateRT(true);
@@ -1204,7 +1204,7 @@ namespace C1.Win.FlexReport
                     {
                         foreach (var band in room.GetSectionBands(this))
                         {
-                            band.Collapsed = collapse;
+                            band.IsCollapsed = collapse;
                         }
                     }
 
@@ -1258,11 +1258,11 @@ namespace C1.Win.FlexReport
             foreach (var bid in selectionManager.SelectedBands)
             {
                 int b, i;
-                if (bid.TryGetIndices(this, out b, out i))
+                if (bid.GetBandAndModelIndices(this, out b, out i))
                 {
                     var band = bands[b];
 
-                    if (bid.IsItem)
+                    if (bid.IsField)
                     {
                         var brick = band.Items[i];
                         // Each size is clamped to 0, so a large negative delta collapses an item
@@ -1316,8 +1316,8 @@ namespace C1.Win.FlexReport
             suspendDepth++;
             // Only items are moved. Selected bands are skipped, and targets whose indices can't be
             // resolved give null and are ignored.
-            foreach (var defTuple in selectionManager.SelectedBands.Where(id_ => id_.IsItem)
-                .Select(bid_ => bid_.GetIndices(this)))
+            foreach (var defTuple in selectionManager.SelectedBands.Where(id_ => id_.IsField)
+                .Select(bid_ => bid_.GetBandAndModelIndices(this)))
             {
                 if (defTuple != null)
                 {
@@ -1326,7 +1326,7 @@ namespace C1.Win.FlexReport
                     var rc = brick.Item.Bounds;
                     if (!tiled)
                     {
-                        brick.Item.MoveTo(rc.X + dx, rc.Y + dy);
+                        brick.Item.SetLocation(rc.X + dx, rc.Y + dy);
                     }
                     else
                     {
@@ -1359,7 +1359,7 @@ namespace C1.Win.FlexReport
 
                             // A brick is never moved into a collapsed band. Then it stays in its
                             // own band and is only shifted by dx and dy.
-                            if (bandId != defTuple.Item1 && !bands[bandId].Collapsed)
+                            if (bandId != defTuple.Item1 && !bands[bandId].IsCollapsed)
                             {
                                 // Rebases y to the target band's own top. bandybottom minus that
                                 // band's height is the offset of its top from the source band's
@@ -1370,7 +1370,7 @@ namespace C1.Win.FlexReport
 
                             // bricky is subtracted again so the centre-based y becomes the brick's
                             // new top.
-                            brick.Item.MoveTo(rc.X + dx, y - bricky);
+                            brick.Item.SetLocation(rc.X + dx, y - bricky);
                         }
                         else if (dy < 0)
                         {
@@ -1394,7 +1394,7 @@ namespace C1.Win.FlexReport
                                 bandytop -= bands[bandId].Height;
                             }
 
-                            if (bandId != defTuple.Item1 && !bands[bandId].Collapsed)
+                            if (bandId != defTuple.Item1 && !bands[bandId].IsCollapsed)
                             {
                                 // bandytop is negative here, so subtracting it turns y into a
                                 // coordinate local to the target band's top.
@@ -1402,13 +1402,13 @@ namespace C1.Win.FlexReport
                                 MoveItem(defTuple.Item1, defTuple.Item2, bandId);
                             }
 
-                            brick.Item.MoveTo(rc.X + dx, y - bricky);
+                            brick.Item.SetLocation(rc.X + dx, y - bricky);
                         }
                         else
                         {
                             // With dy equal to zero the brick can't cross bands, so this is a
                             // plain horizontal shift.
-                            brick.Item.MoveTo(rc.X + dx, rc.Y + dy);
+                            brick.Item.SetLocation(rc.X + dx, rc.Y + dy);
                         }
                     }
                 }
@@ -1428,7 +1428,7 @@ namespace C1.Win.FlexReport
             foreach (var bid in selectionManager.SelectedBands)
             {
                 int b, i;
-                if (bid.TryGetIndices(this, out b, out i))
+                if (bid.GetBandAndModelIndices(this, out b, out i))
                 {
                     // The indices are resolved during removal. They are assumed to stay valid
                     // while earlier targets are being removed.
@@ -1438,7 +1438,7 @@ namespace C1.Win.FlexReport
                         defaultBand = bands[snap].GetFallbackIndex(this);
                     }
 
-                    if (bid.IsItem)
+                    if (bid.IsField)
                     {
                         RemoveItem(b, i);
                     }

@@ -564,8 +564,8 @@ namespace C1.Win.FlexReport
 					return FlexDesigner.Strings.Tooltips.BandCollapseButton;
 				case HitTestKind.BandCaption:
 					var bl = bands[hs.BandIndex];
-					var bp = bands[hs.BandIndex].Part;
-					var sec = bp.Context.Section;
+					var bp = bands[hs.BandIndex].Layout;
+					var sec = bp.Context.ReportSection;
 					var secType = sec.Type;
 					var gi = GetGroupIdx(sec);
 					var gr = gi == -1 ? null : Report.Groups[gi];
@@ -599,7 +599,7 @@ namespace C1.Win.FlexReport
 				case HitTestKind.Spacer:
 					return null;
 				case HitTestKind.Field2:
-					var fo = bands[hs.BandIndex].Objects[hs.SubItemIndex];
+					var fo = bands[hs.BandIndex].Items[hs.SubItemIndex];
 					// Placeholder items have no field to describe, so they show no tooltip.
 					if (fo.Item.IsPlaceholder)
 					{
@@ -634,7 +634,7 @@ namespace C1.Win.FlexReport
 			
 			// The hot-tracking state is cleared so no hover highlight remains after the pointer
 			// leaves.
-			currentHit.Clear();
+			currentHit.Reset();
 			lastHitTest = null;
 			
 			InvalidateRT(true);
@@ -805,10 +805,10 @@ namespace C1.Win.FlexReport
 								int foundObjectIdx;
 								foreach (var f in selectedFields)
 								{
-									if (f.TryGetObject(this, out foundSectionIdx, out foundObjectIdx))
+									if (f.GetBandAndModelIndices(this, out foundSectionIdx, out foundObjectIdx))
 									{
 										var findSec = bands[foundSectionIdx];
-										var findItem = findSec.Objects[foundObjectIdx].Item;
+										var findItem = findSec.Items[foundObjectIdx].Item;
 										// Ctrl with a move makes copies of the selected fields.
 										// The new copies become the selection, and the drag that
 										// follows moves the copies instead of the originals.
@@ -817,7 +817,7 @@ namespace C1.Win.FlexReport
 									}
 								}
 
-								selectionManager.PrimarySelection.TryGetObject(this, out foundSectionIdx, out foundObjectIdx);
+								selectionManager.PrimarySelection.GetBandAndModelIndices(this, out foundSectionIdx, out foundObjectIdx);
 								// The hit result is pointed at the primary copy so the drag tool
 								// starts from it.
 								currentHit.HotObject(foundObjectIdx, selectionManager.PrimarySelection);
@@ -844,7 +844,7 @@ namespace C1.Win.FlexReport
 							selectionManager.SelectBand(dt.Content, true, true);
 							int newSectionIdx;
 							int newObjectIdx;
-							selectionManager.PrimarySelection.TryGetObject(this, out newSectionIdx, out newObjectIdx);
+							selectionManager.PrimarySelection.GetBandAndModelIndices(this, out newSectionIdx, out newObjectIdx);
 							currentHit.HotObject(newObjectIdx, selectionManager.PrimarySelection);
 							activeAction = new ResizeTool(this, currentHit, MouseMoveAction.ResizeBottomRight, true);
 							Cursor = Cursors.Cross;
@@ -896,8 +896,8 @@ namespace C1.Win.FlexReport
 						// tracking and takes the same path as the F2 key, instead of reselecting.
 						if (!cs && selectionManager.SelectedCount == 1 && selectionManager.PrimarySelection == currentHit.Target)
 						{
-							var fl = bands[currentHit.BandIndex].Objects[currentHit.SubItemIndex].Item;
-							if ((fl != null) && (fl.Designer != null) && fl.Designer.IsCalculatedSize)
+							var fl = bands[currentHit.BandIndex].Items[currentHit.SubItemIndex].Item;
+							if ((fl != null) && (fl.Designer != null) && fl.Designer.CanEditText)
 							{
 								selectSectionEx = true;
 
@@ -913,8 +913,8 @@ namespace C1.Win.FlexReport
 					case HitTestKind.SectionCollapseButton2:
 						// If every related part is expanded, all of them collapse; otherwise all
 						// of them expand, so mixed states become consistent.
-						var collapseSection = bands[currentHit.BandIndex].GetAllRelatedParts(this).All(band => !band.IsCollapsed);
-						bands[currentHit.BandIndex].GetAllRelatedParts(this).ToList().ForEach(band => band.IsCollapsed = collapseSection);
+						var collapseSection = bands[currentHit.BandIndex].GetSectionBands(this).All(band => !band.IsCollapsed);
+						bands[currentHit.BandIndex].GetSectionBands(this).ToList().ForEach(band => band.IsCollapsed = collapseSection);
 						UpdateScrollBars();
 						break;
 					case HitTestKind.BandCollapseButton2:

@@ -193,12 +193,12 @@ namespace C1.Win.FlexReport
                 return;
             }
             ReportBand band = ownerDesigner.Bands[iBand];
-            if (band.IsSummaryLevel)
+            if (band.IsCollapsed)
             {
                 return;
             }
             float x1 = ownerDesigner.GetBandStartVertRulerMeasurement(iBand);
-            float y1 = band.actualHeight;
+            float y1 = band.Height;
             float scaleF = dipScale / divisionMultiplier;
 
             // A band shorter than one tick gets no grid lines at all.
@@ -214,7 +214,7 @@ namespace C1.Win.FlexReport
             // FrameLight.
             resProvider.SolidBrush.SetColor(SelectionTheme.FrameLight);
 
-            float drawWidth = band.pageRect.Width2;
+            float drawWidth = band.Layout.Context.Width;
             float left = ownerDesigner.TopLeftOffset.X;
             drawWidth = Math.Min(drawWidth, (ownerDesigner.ContentWidth - left) / resProvider.ZoomFactor);
             // This is the first tick right of the left offset. With left 0 it is 1, which skips

@@ -1,6 +1,5 @@
 using System.ComponentModel.Design;
 using System.Windows.Forms;
-using C1.Win.FlexReport.FlexDesigner.Properties;
 
 namespace C1.Win.FlexReport.FlexDesigner
 {

@@ -13,7 +13,7 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
         {
             InitializeComponent();
             StringsManager.LocalizeControl(typeof(Strings), this, typeof(ChartFieldDataGeneralPage));
-            dataSourceEditor.SelectedIndexChanged += dataSourceEditor_SelectedIndexChanged;
+            dataSourceEditor.DataSourceChanged += dataSourceEditor_SelectedIndexChanged;
             // The filter is applied on Validating, when focus leaves the editor, not on each
             // keystroke.
             expFilter.Validating += OnEditorChanged;
@@ -36,7 +36,7 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
         {
             base.InternalUpdateUI(refreshData);
             expFilter.Expression = TargetChart.FilterExpression;
-            bool data = !string.IsNullOrEmpty(dataSourceEditor.SelectedDataSource);
+            bool data = !string.IsNullOrEmpty(dataSourceEditor.DataSource);
             // The filter is only editable once a data source is chosen; index 0 is treated as no
             // data source, even if the name is not empty.
             expFilter.Enabled = data && dataSourceEditor.SelectedIndex > 0;
@@ -47,7 +47,7 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
             base.InternalApplyChanges(sender);
             if (sender == dataSourceEditor)
             {
-                TargetChart.DataSource = dataSourceEditor.SelectedDataSource;
+                TargetChart.DataSource = dataSourceEditor.DataSource;
                 // reset data
                 var dataHandler = Services.GetService(typeof(DesignerService)) as DesignerService;
                 if (dataHandler != null)

@@ -69,41 +69,41 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
       }
       if (_showLineStyle)
       {
-        btnLine.c = _defColor;
-        btnLine.h = _series.LineStyle.Pattern;
-        btnLine.e = _series.LineStyle.Color;
-        btnLine.f = FillBrushFactory.c(_series.LineStyle.Thickness);
+        btnLine.Color = _defColor;
+        btnLine.DashStyle = _series.LineStyle.Pattern;
+        btnLine.LineColor = _series.LineStyle.Color;
+        btnLine.LineWidth = FillBrushFactory.ToUnitInfo(_series.LineStyle.Thickness);
       }
       if (_showSymbolStyle)
       {
-        btnSymbol.a = _defColor;
-        btnSymbol.c = _series.SymbolStyle.Color;
-        btnSymbol.e = FillBrushFactory.c(_series.SymbolStyle.Size);
-        btnSymbol.g = _series.SymbolStyle.Shape;
-        btnSymbol.d = _series.SymbolStyle.OutlineColor;
-        btnSymbol.f = FillBrushFactory.c(_series.SymbolStyle.OutlineWidth);
+        btnSymbol.Color = _defColor;
+        btnSymbol.SymbolColor = _series.SymbolStyle.Color;
+        btnSymbol.SymbolSize = FillBrushFactory.ToUnitInfo(_series.SymbolStyle.Size);
+        btnSymbol.SymbolShape = _series.SymbolStyle.Shape;
+        btnSymbol.LineColor = _series.SymbolStyle.OutlineColor;
+        btnSymbol.LineWidth = FillBrushFactory.ToUnitInfo(_series.SymbolStyle.OutlineWidth);
       }
 
       if (_showFillStyle)
       {
-        btnFill.ah_ = _defColor;
-        btnFill.g = _series.FillStyle;
-        btnFill.b = _series.FillStyle.Color1;
-        btnFill.c = _series.FillStyle.Color2;
+        btnFill.Color = _defColor;
+        btnFill.FillStyle = _series.FillStyle;
+        btnFill.SolidColor = _series.FillStyle.Color1;
+        btnFill.GradientColor = _series.FillStyle.Color2;
         switch (_series.FillStyle.FillType)
         {
           case ChartFillType.Gradient:
-            btnFill.d = _series.FillStyle.GradientStyle;
+            btnFill.GradientStyle = _series.FillStyle.GradientStyle;
             break;
 
           case ChartFillType.Hatch:
-            btnFill.e = _series.FillStyle.HatchStyle;
+            btnFill.HatchStyle = _series.FillStyle.HatchStyle;
             break;
 
           // The cast -1 marks "no hatch"; InternalApplyChanges compares against this same value.
           default: // ChartFillType.None
-            btnFill.d = ChartGradientStyle.None;
-            btnFill.e = (ChartHatchStyle)(-1);
+            btnFill.GradientStyle = ChartGradientStyle.None;
+            btnFill.HatchStyle = (ChartHatchStyle)(-1);
             break;
         }
 
@@ -143,9 +143,9 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
       {
         if (_showLineStyle)
         {
-          _series.LineStyle.Color = btnLine.d;
-          _series.LineStyle.Pattern = btnLine.h;
-          _series.LineStyle.Thickness = FillBrushFactory.d(btnLine.f);
+          _series.LineStyle.Color = btnLine.CurrentLineColor;
+          _series.LineStyle.Pattern = btnLine.DashStyle;
+          _series.LineStyle.Thickness = FillBrushFactory.ToFloat(btnLine.LineWidth);
         }
         return;
       }
@@ -154,11 +154,11 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
       {
         if (_showSymbolStyle)
         {
-          _series.SymbolStyle.Color = btnSymbol.c;
-          _series.SymbolStyle.Size = FillBrushFactory.d(btnSymbol.e);
-          _series.SymbolStyle.Shape = btnSymbol.g;
-          _series.SymbolStyle.OutlineColor = btnSymbol.d;
-          _series.SymbolStyle.OutlineWidth = FillBrushFactory.d(btnSymbol.f);
+          _series.SymbolStyle.Color = btnSymbol.SymbolColor;
+          _series.SymbolStyle.Size = FillBrushFactory.ToFloat(btnSymbol.SymbolSize);
+          _series.SymbolStyle.Shape = btnSymbol.SymbolShape;
+          _series.SymbolStyle.OutlineColor = btnSymbol.LineColor;
+          _series.SymbolStyle.OutlineWidth = FillBrushFactory.ToFloat(btnSymbol.LineWidth);
         }
         return;
       }
@@ -167,18 +167,18 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
       {
         if (_showFillStyle)
         {
-          _series.FillStyle.Color1 = btnFill.b;
-          _series.FillStyle.Color2 = btnFill.c;
+          _series.FillStyle.Color1 = btnFill.SolidColor;
+          _series.FillStyle.Color2 = btnFill.GradientColor;
           // A gradient takes precedence over a hatch when both are set.
-          if (btnFill.d != ChartGradientStyle.None)
+          if (btnFill.GradientStyle != ChartGradientStyle.None)
           {
             _series.FillStyle.FillType = ChartFillType.Gradient;
-            _series.FillStyle.GradientStyle = btnFill.d;
+            _series.FillStyle.GradientStyle = btnFill.GradientStyle;
           }
-          else if (btnFill.e != (ChartHatchStyle)(-1))
+          else if (btnFill.HatchStyle != (ChartHatchStyle)(-1))
           {
             _series.FillStyle.FillType = ChartFillType.Hatch;
-            _series.FillStyle.HatchStyle = btnFill.e;
+            _series.FillStyle.HatchStyle = btnFill.HatchStyle;
           }
           else
           {

@@ -49,7 +49,7 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
       // 
       this.btnFill.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left)
                   | System.Windows.Forms.AnchorStyles.Right)));
-      this.btnFill.g = null;
+      this.btnFill.FillStyle = null;
       this.btnFill.Location = new System.Drawing.Point(10, 84);
       this.btnFill.Name = "btnFill";
       this.btnFill.Size = new System.Drawing.Size(380, 40);

@@ -50,7 +50,7 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
 
     public int SelectedIndex
     {
-      get { return listTreeView1.e; }
+      get { return listTreeView1.DefaultNode; }
     }
 
     public void UpdateListView()
@@ -70,7 +70,7 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
       foreach (object item in _list)
         listTreeView1.Nodes.Add(item.ToString());
 
-      listTreeView1.e = selectedIndex;
+      listTreeView1.DefaultNode = selectedIndex;
 
       listTreeView1.EndUpdate();
       IsUpdating = false;
@@ -96,7 +96,7 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
 
       toolAdd.Enabled = true;
       
-      int index = listTreeView1.e;
+      int index = listTreeView1.DefaultNode;
       // With nothing selected (-1), only Add stays enabled.
       if (index == -1)
         return;
@@ -105,7 +105,7 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
       // Up needs an item above the selection; Down needs one below it.
       if (index > 0)
         toolMoveUp.Enabled = true;
-      if (index < listTreeView1.f - 1)
+      if (index < listTreeView1.Count - 1)
         toolMoveDown.Enabled = true;
     }
 

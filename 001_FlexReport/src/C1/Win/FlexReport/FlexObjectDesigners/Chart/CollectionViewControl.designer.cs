@@ -101,11 +101,11 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
       this.listTreeView1.Dock = System.Windows.Forms.DockStyle.Fill;
       this.listTreeView1.FullRowSelect = true;
       this.listTreeView1.HideSelection = false;
-      this.listTreeView1.d = System.Drawing.Color.FromArgb(((int)(((byte)(102)))), ((int)(((byte)(179)))), ((int)(((byte)(255)))));
+      this.listTreeView1.SelectedNodeBorderColor = System.Drawing.Color.FromArgb(((int)(((byte)(102)))), ((int)(((byte)(179)))), ((int)(((byte)(255)))));
       this.listTreeView1.Location = new System.Drawing.Point(0, 25);
       this.listTreeView1.Name = "listTreeView1";
-      this.listTreeView1.c = System.Drawing.SystemColors.Highlight;
-      this.listTreeView1.e = -1;
+      this.listTreeView1.SelectedNodeColor = System.Drawing.SystemColors.Highlight;
+      this.listTreeView1.DefaultNode = -1;
       this.listTreeView1.ShowLines = false;
       this.listTreeView1.ShowRootLines = false;
       this.listTreeView1.Size = new System.Drawing.Size(304, 76);

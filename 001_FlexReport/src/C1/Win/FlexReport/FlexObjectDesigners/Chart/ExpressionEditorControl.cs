@@ -4,7 +4,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using C1.Win.FlexReport.FlexDesigner;
 
-namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
+namespace C1.Win.FlexReport.FlexObjectDesigners
 {
     /// <summary>
     /// Represents an expression editor for the chart values.

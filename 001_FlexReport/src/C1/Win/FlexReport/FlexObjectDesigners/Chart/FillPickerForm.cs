@@ -341,11 +341,11 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
             FillEditorControl colorPicker = _owner as FillEditorControl;
             if (colorPicker == null)
                 return;
-            colorPicker.Color1 = Color1;
-            colorPicker.Color2 = Color2;
+            colorPicker.SolidColor = Color1;
+            colorPicker.GradientColor = Color2;
             colorPicker.Opaque = Opaque;
             colorPicker.GradientStyle = GradientStyle;
-            colorPicker.HathcStyle = HathcStyle;
+            colorPicker.HatchStyle = HathcStyle;
             colorPicker.Invalidate();
         }
 
