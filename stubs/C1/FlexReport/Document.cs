@@ -156,11 +156,11 @@ namespace C1.Win.C1Document
     {
         public Color Color1 { get; set; }
         public Color Color2 { get; set; }
-        public float Angle { get; set; }
-        public override object Clone() => new C1GradientBrush { Color1 = Color1, Color2 = Color2, Angle = Angle };
-        public override bool Compare(C1Brush other) => other is C1GradientBrush g && g.Color1 == Color1 && g.Color2 == Color2 && g.Angle == Angle;
+        public override object Clone() => new C1GradientBrush { Color1 = Color1, Color2 = Color2 };
+        public override bool Compare(C1Brush other) => other is C1GradientBrush g && g.Color1 == Color1 && g.Color2 == Color2;
+        /// <summary>Left to right from Color1 to Color2.</summary>
         public override Brush CreateBrush(RectangleF bounds)
-            => bounds.Width <= 0 || bounds.Height <= 0 ? (Brush)new SolidBrush(Color1) : new LinearGradientBrush(bounds, Color1, Color2, Angle);
+            => bounds.Width <= 0 || bounds.Height <= 0 ? (Brush)new SolidBrush(Color1) : new LinearGradientBrush(bounds, Color1, Color2, 0f);
     }
 
     /// <summary>One side of a border: width in twips, colour and dash style.</summary>

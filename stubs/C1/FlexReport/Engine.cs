@@ -32,7 +32,7 @@ namespace C1.Win.FlexReport
     public enum ShapeType { None = 0, Rectangle = 1, RoundedRectangle = 2, Ellipse = 3, Line = 4 }
     public enum CheckMarkStyle { None = 0, Check = 1, Cross = 2, Image = 3 }
     public enum ColumnLayoutEnum { Down = 0, Across = 1, Labels = 2 }
-    public enum PictureHolderType { Unknown = 0, String = 1, Expression = 2, File = 3, Url = 4, Image = 5 }
+    public enum PictureHolderType { Unknown = 0, String = 1, Expression = 2, File = 3, Url = 4 }
     public enum BarCodeEnum
     {
         None, Ansi39, Ansi39x, Code_2_of_5, Code25intlv, Matrix_2_of_5, Code39, Code39x, Code_128_A, Code_128_B, Code_128_C,
@@ -124,7 +124,6 @@ namespace C1.Win.FlexReport
     public class BarcodeOptions
     {
         public bool ShowText { get; set; } = true;
-        public double BarHeight { get; set; }
         public void AssignFrom(BarcodeOptions o) { if (o != null) Definition.Assign(this, o); }
     }
 
@@ -177,16 +176,10 @@ namespace C1.Win.FlexReport
         public SizeF PageSize { get; set; } = new SizeF(12240, 15840);
         public double MarginLeft { get; set; } = 1440;
         public double MarginRight { get; set; } = 1440;
-        public double MarginTop { get; set; } = 1440;
-        public double MarginBottom { get; set; } = 1440;
         public ColumnLayoutEnum ColumnLayout { get; set; }
     }
 
-    public class DataSource : ReportObject
-    {
-        public string ConnectionString { get; set; }
-        public string RecordSource { get; set; }
-    }
+    public class DataSource : ReportObject { }
 
     public class DataSourceCollection : ReportObjectNamedList<DataSource> { }
 
@@ -597,7 +590,6 @@ namespace C1.Win.FlexReport
     public class ShapeBase
     {
         public ShapeType Type { get; set; } = ShapeType.Rectangle;
-        public double Radius { get; set; }
         public void AssignFrom(ShapeBase s) { if (s != null) Definition.Assign(this, s); }
 
         public void Draw(C1Document.Util.C1DXGraphics g, Rect bounds, Color color, double width, C1Document.DashStyle style, object background)

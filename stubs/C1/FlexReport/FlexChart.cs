@@ -47,6 +47,13 @@ namespace C1.Win.C1Document.FlexChart
             var values = Series.Select(s => s.Columns.Count > 0 ? s.Columns[0].Values ?? new double[0] : new double[0]).ToList();
             int points = values.Count == 0 ? 0 : values.Max(v => v.Length);
             double max = Math.Max(1e-9, values.SelectMany(v => v).DefaultIfEmpty(1).Max());
+            if (!string.IsNullOrEmpty(Header))
+                using (var f = new Font("Arial", 9f))
+                {
+                    gr.DrawString(Header, f, Brushes.Black, rc.Left, rc.Top);
+                    float h = f.GetHeight(gr);
+                    rc = new RectangleF(rc.Left, rc.Top + h, rc.Width, Math.Max(1, rc.Height - h));
+                }
             gr.DrawLine(Pens.Black, rc.Left, rc.Bottom, rc.Right, rc.Bottom);
             gr.DrawLine(Pens.Black, rc.Left, rc.Top, rc.Left, rc.Bottom);
             if (points == 0) return;
