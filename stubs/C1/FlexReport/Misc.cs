@@ -349,4 +349,19 @@ namespace C1.Win.C1Themes
         public Color BackColor { get; set; } = SystemColors.Control;
         public Color ForeColor { get; set; } = SystemColors.ControlText;
     }
+
+    public partial class C1ThemeController
+    {
+        /// <summary>Applies the theme's colours to the control and all its children.</summary>
+        public static void ApplyThemeToControlTree(Control control, C1Theme theme, Func<Control, bool> filter = null, bool themeItself = true)
+        {
+            if (control == null || theme == null) return;
+            if (themeItself && (filter == null || filter(control)))
+            {
+                control.BackColor = theme.BackColor;
+                control.ForeColor = theme.ForeColor;
+            }
+            foreach (Control c in control.Controls) ApplyThemeToControlTree(c, theme, filter, true);
+        }
+    }
 }
