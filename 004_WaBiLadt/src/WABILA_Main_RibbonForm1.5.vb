@@ -474,6 +474,7 @@ Partial Public Class WABILA_Main_RibbonForm1
         fdg.Filter = "Textdatei |*.txt| csv-Datei |*.csv| alle Dateien |*.*"
         If fdg.ShowDialog = Windows.Forms.DialogResult.OK Then
             clsImportFromtxtFile.Import(fdg.FileName)
+            Calculate()
         End If
     End Sub
 
