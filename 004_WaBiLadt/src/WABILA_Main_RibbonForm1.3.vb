@@ -473,13 +473,7 @@ Partial Public Class WABILA_Main_RibbonForm1
     End Sub
 
     Private Sub BeendenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RibbonButton_close.Click
-        If IsDemoModus = True Then
-            ' Demo mode closes without the save check.
-            Me.Close()
-        ElseIf CheckOpenedProject() = False Then
-            Exit Sub
-        End If
-
+        ' FormClosing asks the save question once (as for the window's X) and saves the options.
         Me.Close()
     End Sub
 
@@ -687,7 +681,7 @@ Partial Public Class WABILA_Main_RibbonForm1
 
     ''' <summary>
     ''' Returns False only when the user cancels; No discards the current project, and Yes saves it
-    ''' with project.Save.
+    ''' as Save (ribbon) does: through Save as if it has no file yet.
     ''' </summary>
     Private Function CheckOpenedProject() As Boolean
 
@@ -701,7 +695,7 @@ Partial Public Class WABILA_Main_RibbonForm1
                 If DialogR = MsgBoxResult.Cancel Then
                     Return False
                 ElseIf DialogR = MsgBoxResult.Yes Then
-                    project.Save(project.VariantenListe)
+                    SpeichernToolStripMenuItem_Click()
                     Return True
                 Else
                     project = Nothing
