@@ -3,11 +3,16 @@ Imports WaBiLa_dt
 
 ''' <summary>Answers for the dialogs of the file and variant jobs, and files for them.</summary>
 Public Module FileJobSupport
-    Private ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "wabila-files-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Folder As String = NewFolder()
 
-    ''' <summary>A path in this run's own temporary folder.</summary>
+    ''' <summary>This run's own temporary folder, removed when the tests end.</summary>
+    Private Function NewFolder() As String
+        Dim path = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "wabila-files-" & Guid.NewGuid().ToString("N"))).FullName
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() IO.Directory.Delete(path, True)
+        Return path
+    End Function
+
     Public Function TempPath(name As String) As String
-        IO.Directory.CreateDirectory(Folder)
         Return IO.Path.Combine(Folder, name)
     End Function
 
