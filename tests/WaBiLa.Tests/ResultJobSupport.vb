@@ -36,7 +36,7 @@ End Module
 ''' <summary>
 ''' Answers dialogs that open further dialogs (About → registration → message): each time another
 ''' modal form comes to the top, the next answer is applied to it after the timer tick has returned,
-''' so a dialog the answer opens is answered in turn. Records each top form's texts.
+''' so a dialog the answer opens is answered in turn. Records each top form's texts (and an answer's error).
 ''' </summary>
 Public Class NestedDialogAnswerer
     Implements IDisposable
@@ -58,7 +58,14 @@ Public Class NestedDialogAnswerer
         _top = top
         Seen.Add(top.Text & ": " & String.Join(" ", DialogAnswerer.AllControls(top).Select(Function(x) x.Text)))
         Dim answer As Action(Of Form) = If(_answers.Count > 0, _answers.Dequeue(), Sub(x) x.Close())
-        top.BeginInvoke(answer, top)
+        top.BeginInvoke(New Action(Sub()
+                                       Try
+                                           answer(top)
+                                       Catch ex As Exception
+                                           Seen.Add("Fehler: " & ex.ToString())
+                                           top.Close()
+                                       End Try
+                                   End Sub))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,0 +1,65 @@
+Imports System.Drawing.Printing
+Imports WaBiLa_cr
+Imports WaBiLa_dt
+
+Public Class ReportJobTests
+    Private Shared Function Nodes(n As TreeNodeCollection) As IEnumerable(Of String)
+        Return n.Cast(Of TreeNode)().SelectMany(Function(x) {x.Text}.Concat(Nodes(x.Nodes)))
+    End Function
+
+    <Fact>
+    Public Sub ThePreviewShowsThePagesWithSectionsAndZoomAndPrintsThemToThePrinter()
+        Dim f = TwoVariants()
+        Dim logo As New Bitmap(300, 100)
+        Using g = Graphics.FromImage(logo)
+            g.Clear(Color.Red)
+        End Using
+        clsWABILAOptions.settings.company_logo = logo
+        Dim pdfs = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before = If(IO.Directory.Exists(pdfs), IO.Directory.GetFiles(pdfs), {})
+
+        Dim pages As PreviewPageInfo() = Nothing
+        Dim map As Dictionary(Of String, Integer) = Nothing
+        Dim sections As List(Of String) = Nothing
+        Dim zoom = ""
+        Using answers As New NestedDialogAnswerer(
+            Sub(preview)
+                Dim report As WABILAReport = PrivateField(preview, "_report")
+                pages = report.PreviewImages
+                map = report.PageMap
+                sections = Nodes(DialogAnswerer.AllControls(preview).OfType(Of TreeView)().Single().Nodes).ToList()
+                CallPrivate(preview, "BtnNextPage_Click", preview, EventArgs.Empty)
+                CallPrivate(preview, "BtnZoomIn_Click", preview, EventArgs.Empty)
+                zoom = CType(PrivateField(preview, "_cboZoom"), ToolStripComboBox).Text
+                CallPrivate(preview, "BtnPrint_Click", preview, EventArgs.Empty)
+                preview.Close()
+            End Sub,
+            Sub(print) DialogAnswerer.Press(print, DialogResult.OK),
+            Sub(preview)
+            End Sub)
+            CallPrivate(f, "RibbonButton_EIN_Report_Click", f, EventArgs.Empty)
+            Assert.StartsWith("Wasserbilanz-Expert Report", answers.Seen(0))
+            Assert.Contains("PDF", answers.Seen(1)) ' the print dialog offers the default printer
+        End Using
+
+        ' four fixed pages, then the element list and the parameters of each variant
+        Assert.Equal(8, pages.Length)
+        Assert.Equal({5, 6, 7, 8}, {"Elementliste_V0", "Elementliste_V1", "Parameter_V0", "Parameter_V1"}.Select(Function(k) map(k)))
+        Assert.Contains("3. Wasserbilanzdreieck", sections)
+        Assert.Contains("Variante 2  (S. 6)", sections)
+        Assert.Contains("Variante 2  (S. 8)", sections)
+        Assert.Equal(Color.Red.ToArgb(), CType(pages(0).Image, Bitmap).GetPixel(100, 70).ToArgb()) ' the options' logo
+        Assert.EndsWith("%", zoom)
+
+        ' the printer stand-in (cups-pdf) writes the eight pages to a new PDF
+        Dim printed As String = Nothing
+        For i = 1 To 100
+            printed = IO.Directory.GetFiles(pdfs).Except(before).FirstOrDefault()
+            If printed IsNot Nothing AndAlso New IO.FileInfo(printed).Length > 0 Then Exit For
+            Threading.Thread.Sleep(300)
+        Next
+        Threading.Thread.Sleep(1000)
+        Dim pdf = IO.File.ReadAllText(printed, Text.Encoding.GetEncoding(28591))
+        Assert.Equal(8, Text.RegularExpressions.Regex.Matches(pdf, "/Type\s*/Page[^s]").Count)
+    End Sub
+End Class
