@@ -56,7 +56,8 @@ Public Class NestedDialogAnswerer
         Dim top = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
         If top Is Nothing OrElse top Is _top Then Exit Sub
         _top = top
-        Seen.Add(top.Text & ": " & String.Join(" ", DialogAnswerer.AllControls(top).Select(Function(x) x.Text)))
+        Dim message = top.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(top) ' Mono's message box
+        Seen.Add(top.Text & ": " & If(message IsNot Nothing, message & " ", "") & String.Join(" ", DialogAnswerer.AllControls(top).Select(Function(x) x.Text)))
         Dim answer As Action(Of Form) = If(_answers.Count > 0, _answers.Dequeue(), Sub(x) x.Close())
         top.BeginInvoke(New Action(Sub()
                                        Try
