@@ -241,7 +241,7 @@ namespace C1.Win.Ribbon
 
         internal override void Sync(Control v)
         {
-            if (v is RadioButton) { v.Text = Text; v.Visible = Visible; v.Size = new Size(TextRenderer.MeasureText(Text, v.Font).Width + 20, 24); }
+            if (v is RadioButton) { v.Text = Text; v.Visible = Visible; v.Size = new Size(TextRenderer.MeasureText(Text, v.Font).Width + 26, 24); }
         }
 
         internal override void Refill(Control v)
