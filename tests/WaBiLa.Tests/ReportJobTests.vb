@@ -52,14 +52,13 @@ Public Class ReportJobTests
         Assert.EndsWith("%", zoom)
 
         ' the printer stand-in (cups-pdf) writes the eight pages to a new PDF
-        Dim printed As String = Nothing
+        Dim pdf = ""
         For i = 1 To 100
-            printed = IO.Directory.GetFiles(pdfs).Except(before).FirstOrDefault()
-            If printed IsNot Nothing AndAlso New IO.FileInfo(printed).Length > 0 Then Exit For
+            Dim printed = If(IO.Directory.Exists(pdfs), IO.Directory.GetFiles(pdfs).Except(before).FirstOrDefault(), Nothing)
+            If printed IsNot Nothing Then pdf = IO.File.ReadAllText(printed, Text.Encoding.GetEncoding(28591))
+            If pdf.TrimEnd().EndsWith("%%EOF") Then Exit For
             Threading.Thread.Sleep(300)
         Next
-        Threading.Thread.Sleep(1000)
-        Dim pdf = IO.File.ReadAllText(printed, Text.Encoding.GetEncoding(28591))
         Assert.Equal(8, Text.RegularExpressions.Regex.Matches(pdf, "/Type\s*/Page[^s]").Count)
     End Sub
 End Class
