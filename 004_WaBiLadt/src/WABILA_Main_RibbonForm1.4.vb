@@ -282,8 +282,8 @@ Partial Public Class WABILA_Main_RibbonForm1
                 Next
 
                 ' Indexed by grid row, so entry 0 (the header row) stays unused. The loop below
-                ' leaves out the header row and the last grid row.
-                ReDim CSEntInItem(.Rows.Count - 2)
+                ' covers the element rows, with or without the new-row (demo limit).
+                ReDim CSEntInItem(project.Variante(CurrentVarianteID).SystemelementeListe.Count)
 
                 AllowEditing({"ObjektTyp",
                               "NameElement",
@@ -295,7 +295,7 @@ Partial Public Class WABILA_Main_RibbonForm1
 
 
                 '============ Einzele Items FlächenArt / Maßnahmen verfärben und formatieren
-                For Row = 1 To .Rows.Count - 2
+                For Row = 1 To project.Variante(CurrentVarianteID).SystemelementeListe.Count
                     ' Row styling is applied only to rows that map to an element.
                     If Row - 1 < project.Variante(CurrentVarianteID).SystemelementeListe.Count Then
                         Dim SElement As WaBiLa_cr.clsSystemelement = project.Variante(CurrentVarianteID).SystemelementeListe(Row - 1)
