@@ -302,7 +302,7 @@ Partial Public Class WABILA_Main_RibbonForm1
         Calculate()
     End Sub
 
-    Private Sub Change_Current_kf_wert(sender As Object, e As EventArgs)
+    Private Sub Change_Current_kf_wert(sender As Object, e As EventArgs) Handles RibbonNumericBox_kf.ValueChanged
         If IsNothing(project) Then Exit Sub
         ' If the value is unchanged, nothing happens, so repeated change events do not prompt
         ' again.
