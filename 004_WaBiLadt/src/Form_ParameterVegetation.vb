@@ -219,6 +219,7 @@ Public Class Form_ParameterVegetation
             AddHandler InputRadioButton_LageSolitaer.SelectedIndexChanged, AddressOf StandortParameter_Changed
             AddHandler InputRadioButton_LageSchattig.SelectedIndexChanged, AddressOf StandortParameter_Changed
             AddHandler InputRadioButton_LageSonnig.SelectedIndexChanged, AddressOf StandortParameter_Changed
+            AddHandler InputRadioButton_halbschattig.SelectedIndexChanged, AddressOf StandortParameter_Changed
 
             ' This first calculation decides whether the form can be closed without any user
             ' change.
@@ -443,9 +444,10 @@ Public Class Form_ParameterVegetation
                 InputNumericBox_Nadel.ErrorText = "Die Summe der Flächenanteile muss 100% betragen."
                 InputNumericBox_vegetaionsloseFlaeche.ErrorText = "Die Summe der Flächenanteile muss 100% betragen."
 
-                ' The result boxes are cleared so no split from an earlier valid total is shown.
-                ' No recalculation runs here, so a wrong total alone does not set
-                ' FehlerInBerechnung.
+                ' The recalculation reports the wrong total in FehlerInBerechnung, which keeps the
+                ' form open. The result boxes are cleared so no split from an earlier valid total
+                ' is shown.
+                UpdateGWNeuBerechnung()
                 InputNumericBox_a.ValueIsNull = True
                 InputNumericBox_g.ValueIsNull = True
                 InputNumericBox_v.ValueIsNull = True
@@ -514,6 +516,7 @@ Public Class Form_ParameterVegetation
             RemoveHandler InputRadioButton_LageSolitaer.SelectedIndexChanged, AddressOf StandortParameter_Changed
             RemoveHandler InputRadioButton_LageSchattig.SelectedIndexChanged, AddressOf StandortParameter_Changed
             RemoveHandler InputRadioButton_LageSonnig.SelectedIndexChanged, AddressOf StandortParameter_Changed
+            RemoveHandler InputRadioButton_halbschattig.SelectedIndexChanged, AddressOf StandortParameter_Changed
 
             ' Bindings löschen
             ClearBindingsRecursive(Me)
