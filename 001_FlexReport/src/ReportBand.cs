@@ -177,12 +177,16 @@ internal class HitTestResult
 		Target = target;
 	}
 
-	/// <summary>Two results are equal when they hit the same kind, band, item and target.</summary>
+	/// <summary>
+	/// Two results are equal when they hit the same kind, band, item and target at the same point,
+	/// so the release after a drag is no click.
+	/// </summary>
 	public static bool operator ==(HitTestResult a, HitTestResult b)
 	{
 		if (ReferenceEquals(a, b)) return true;
 		if (a is null || b is null) return false;
-		return a.Type == b.Type && a.BandIndex == b.BandIndex && a.SubItemIndex == b.SubItemIndex && a.Target == b.Target;
+		return a.Type == b.Type && a.BandIndex == b.BandIndex && a.SubItemIndex == b.SubItemIndex && a.Target == b.Target
+			&& Nullable.Equals(a.CaptionPoint, b.CaptionPoint) && Nullable.Equals(a.ClientPoint, b.ClientPoint);
 	}
 
 	public static bool operator !=(HitTestResult a, HitTestResult b) => !(a == b);
