@@ -340,6 +340,9 @@ namespace C1.Win.FlexReport
 
         public static GraphicsHolder CreateMeasurementGraphics() => new GraphicsHolder();
 
+        /// <summary>Raised when Clear has reset the definition.</summary>
+        public event EventHandler ReportRefresh;
+
         /// <summary>Removes all sections, fields, groups and data sources, leaving the fixed empty sections.</summary>
         public void Clear()
         {
@@ -348,6 +351,7 @@ namespace C1.Win.FlexReport
             DataSources.Clear();
             Layout = new Layout();
             Init();
+            ReportRefresh?.Invoke(this, EventArgs.Empty);
         }
 
         /// <summary>Makes this report a deep copy of the definition of source.</summary>

@@ -36,7 +36,9 @@ namespace C1.Win.FlexReport
 				if (value == report) return;
 				EndInplaceEditing(true);
 				EndTrackSelection(true);
+				if (report != null) report.ReportRefresh -= OnReportRefresh;
 				report = value;
+				if (report != null) report.ReportRefresh += OnReportRefresh;
 				reportHost.Clear();
 				selectionManager.ClearSelection();
 				ClampScrollOffset(0, 0);

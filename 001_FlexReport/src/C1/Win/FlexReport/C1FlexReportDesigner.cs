@@ -1077,6 +1077,16 @@ namespace C1.Win.FlexReport
 			}
 		}
 
+		/// <summary>
+		/// A character typed on the designer starts editing the selected field with that character.
+		/// </summary>
+		protected override void OnKeyPress(KeyPressEventArgs e)
+		{
+			base.OnKeyPress(e);
+			if (!e.Handled && !char.IsControl(e.KeyChar))
+				HandleKeyPress(e.KeyChar);
+		}
+
 		#endregion
 
 		#region Rendering
