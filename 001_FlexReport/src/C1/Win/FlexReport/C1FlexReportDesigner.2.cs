@@ -926,7 +926,7 @@ namespace C1.Win.FlexReport
             return null;
         }
 
-        internal Grid GridControl
+        public Grid GridControl
         {
             get
             {
