@@ -11,24 +11,24 @@ using D2 = C1.Util.DX.Direct2D;
 
 namespace C1.Util.DX
 {
-    /// <summary>A float rectangle in DIPs.</summary>
+    /// <summary>A float rectangle in DIPs, kept as its four edges (so the infinite one has edges too).</summary>
     public struct RectF
     {
-        public float X, Y, Width, Height;
-        public RectF(float x, float y, float width, float height) { X = x; Y = y; Width = width; Height = height; }
+        public float Left, Top, Right, Bottom;
+        public RectF(float x, float y, float width, float height) { Left = x; Top = y; Right = x + width; Bottom = y + height; }
         public RectF(float width, float height) : this(0, 0, width, height) { }
         public static readonly RectF Empty = new RectF();
         public static readonly RectF Infinite = FromLTRB(float.NegativeInfinity, float.NegativeInfinity, float.PositiveInfinity, float.PositiveInfinity);
-        public static RectF FromLTRB(float l, float t, float r, float b) => new RectF(l, t, r - l, b - t);
-        public float Left { get => X; set { Width += X - value; X = value; } }
-        public float Top { get => Y; set { Height += Y - value; Y = value; } }
-        public float Right { get => X + Width; set => Width = value - X; }
-        public float Bottom { get => Y + Height; set => Height = value - Y; }
+        public static RectF FromLTRB(float l, float t, float r, float b) => new RectF { Left = l, Top = t, Right = r, Bottom = b };
+        public float X { get => Left; set { Right += value - Left; Left = value; } }
+        public float Y { get => Top; set { Bottom += value - Top; Top = value; } }
+        public float Width { get => Right - Left; set => Right = Left + value; }
+        public float Height { get => Bottom - Top; set => Bottom = Top + value; }
         public Point2F Location => new Point2F(X, Y);
         public Point2F Center => new Point2F(X + Width / 2, Y + Height / 2);
         public bool IsEmpty => Width <= 0 || Height <= 0;
-        public void Inflate(float dx, float dy) { X -= dx; Y -= dy; Width += 2 * dx; Height += 2 * dy; }
-        public void Offset(float dx, float dy) { X += dx; Y += dy; }
+        public void Inflate(float dx, float dy) { Left -= dx; Top -= dy; Right += dx; Bottom += dy; }
+        public void Offset(float dx, float dy) { Left += dx; Top += dy; Right += dx; Bottom += dy; }
         public bool Contains(float x, float y) => x >= X && x < Right && y >= Y && y < Bottom;
         public bool IntersectsWith(RectF r) => r.X < Right && X < r.Right && r.Y < Bottom && Y < r.Bottom;
         /// <summary>Intersects this rectangle with r; no overlap leaves an empty size.</summary>
