@@ -208,12 +208,15 @@ namespace FlexReportDesignerExample
             e.Handled = true;
         }
 
-        /// <summary>A right click selects the field under the mouse and shows what it (or the selected band) offers.</summary>
+        /// <summary>A right click selects the field or band under the mouse and shows what it offers.</summary>
         void OnDesignerMouseUp(object sender, MouseEventArgs e)
         {
             if (e.Button != MouseButtons.Right) return;
+            Designer.HostServices.GetTooltipService().ClearToolTip(Designer);
             var f = Designer.GetFieldAtPoint(e.X, e.Y);
+            var sub = Designer.GetSubSectionAtPoint(e.X, e.Y);
             if (f != null) Designer.SelectField(f, true, true, false);
+            else if (sub != null) Designer.SelectSubSection(sub, true, true);
             var actions = Designer.GetContextActions();
             if (actions == null) return;
             contextMenu.Items.Clear();
