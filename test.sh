@@ -5,4 +5,4 @@ cd "$(dirname "$0")"
 dotnet build WaBiLa.sln -nologo -v q
 export LANG=de_DE.UTF-8 LC_ALL=de_DE.UTF-8 MONO_IOMAP=all
 RUNNER="$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe)"
-xvfb-run -a mono "$RUNNER" tests/WaBiLa.Tests/bin/Debug/net48/WaBiLa.Tests.dll -noshadow -parallel none
+xvfb-run -a mono "$RUNNER" tests/WaBiLa.Tests/bin/Debug/net48/WaBiLa.Tests.dll tests/FlexReport.Tests/bin/Debug/net48/FlexReport.Tests.dll -noshadow -parallel none
