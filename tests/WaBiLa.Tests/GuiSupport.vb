@@ -61,7 +61,10 @@ Public Class DialogAnswerer
     End Sub
 
     Public Shared Sub Press(f As Form, result As DialogResult)
-        Dim b = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(x) x.DialogResult = result)
+        ' Mono's message box gives its "No" button DialogResult Cancel: the button's text decides first.
+        Dim buttons = AllControls(f).OfType(Of Button)()
+        Dim b = If(buttons.FirstOrDefault(Function(x) x.Text.Replace("&", "") = result.ToString()),
+                   buttons.FirstOrDefault(Function(x) x.DialogResult = result))
         If b IsNot Nothing Then b.PerformClick() Else f.DialogResult = result
     End Sub
 
