@@ -45,6 +45,7 @@ Public Class DialogAnswerer
     Implements IDisposable
     Private ReadOnly _answers As New Queue(Of Action(Of Form))
     Private WithEvents _timer As New Timer With {.Interval = 50}
+    Private _top As Form
     Public ReadOnly Seen As New List(Of String)
 
     ''' <summary>Each answer is a DialogResult (the message box button to press) or an Action(Of Form).</summary>
@@ -54,7 +55,8 @@ Public Class DialogAnswerer
                 Dim r As DialogResult = a
                 _answers.Enqueue(Sub(f) Press(f, r))
             Else
-                _answers.Enqueue(CType(a, Action(Of Form)))
+                Dim answer As [Delegate] = a
+                _answers.Enqueue(Sub(f) answer.DynamicInvoke(f))
             End If
         Next
         _timer.Start()
@@ -72,16 +74,26 @@ Public Class DialogAnswerer
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
 
+    ''' <summary>
+    ''' Answers the top modal form once, after the tick has returned, so a dialog that the answer
+    ''' opens (e.g. a message over a dialog) is answered in turn; with no answers left it is closed.
+    ''' </summary>
     Private Sub Tick() Handles _timer.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If f.Modal AndAlso f.Visible Then
-                _timer.Stop()
-                Seen.Add(f.Text & ": " & String.Join(" ", AllControls(f).Select(Function(x) x.Text)))
-                If _answers.Count > 0 Then _answers.Dequeue()(f) Else f.Close()
-                _timer.Start()
-                Exit For
-            End If
-        Next
+        Dim top = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
+        If top Is _top Then Exit Sub
+        _top = top
+        If top Is Nothing Then Exit Sub
+        Dim message = top.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(top) ' Mono's message box
+        Seen.Add(top.Text & ": " & If(message IsNot Nothing, message & " ", "") & String.Join(" ", AllControls(top).Select(Function(x) x.Text)))
+        Dim answer As Action(Of Form) = If(_answers.Count > 0, _answers.Dequeue(), Sub(x) x.Close())
+        top.BeginInvoke(New Action(Sub()
+                                       Try
+                                           answer(top)
+                                       Catch ex As Exception
+                                           Seen.Add("Fehler: " & ex.ToString())
+                                           top.Close()
+                                       End Try
+                                   End Sub))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -21,7 +21,7 @@ Public Class RegistrationJobTests
         Dim storedKey = clsWABILAOptions.settings.registration_key
         Dim id = "", afterRemoval = "x"
         Dim ok As Action(Of Form) = Sub(m) DialogAnswerer.Press(m, DialogResult.OK)
-        Using answers As New NestedDialogAnswerer(
+        Using answers As New DialogAnswerer(
             Click("Registrierung"),
             Sub(d)
                 id = Box(d, False).Text

@@ -22,7 +22,7 @@ Public Class ReportJobTests
         Dim map As Dictionary(Of String, Integer) = Nothing
         Dim sections As List(Of String) = Nothing
         Dim zoom = ""
-        Using answers As New NestedDialogAnswerer(
+        Using answers As New DialogAnswerer(
             Sub(preview)
                 Dim report As WABILAReport = PrivateField(preview, "_report")
                 pages = report.PreviewImages

@@ -44,7 +44,7 @@ Public Class VariantJobTests
         Dim f = StartMainForm()
         Using a As New DialogAnswerer(DialogResult.OK)
             CallPrivate(f, "VarianteDelete")
-            Assert.Equal("WABILA: OK", a.Seen.Single()) ' only the message that the last one stays
+            Assert.StartsWith("WABILA: Das Projekt enthält nur noch eine", a.Seen.Single()) ' only the message that the last one stays
         End Using
         Assert.Single(WABILA_Main_RibbonForm1.project.VariantenListe)
 
