@@ -221,7 +221,8 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
 				this.SwitchSimpleChartType(type);
 				this.RefreshUI(false);
 			}
-			else
+			// Closing the form validates hidden pages too (Mono): the group's editors write only to a simple chart.
+			else if (IsSimple2DChart())
 			{
 				Chart2DGroup group = this.TargetChart.ChartGroups2D.Group0;
 				ChartDataSeries dataSeries = group.ChartData.SeriesValues[0];
