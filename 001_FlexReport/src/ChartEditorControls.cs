@@ -206,12 +206,16 @@ internal class StylePickerForm : DropDownDialog
 /// <summary>A button that shows a line style (pattern, colour, width) and edits it in a drop-down.</summary>
 internal class LineStyleButton : ComboButton
 {
+	private Color _color = Color.Black, _lineColor;
+	private C1.Win.C1Chart.LinePatternEnum _dashStyle = C1.Win.C1Chart.LinePatternEnum.Solid;
+	private int _lineWidth = 1;
+
 	/// <summary>The colour used while the line has none of its own.</summary>
-	public Color Color { get; set; } = Color.Black;
-	public C1.Win.C1Chart.LinePatternEnum DashStyle { get; set; } = C1.Win.C1Chart.LinePatternEnum.Solid;
-	public Color LineColor { get; set; }
+	public Color Color { get { return _color; } set { _color = value; Invalidate(); } }
+	public C1.Win.C1Chart.LinePatternEnum DashStyle { get { return _dashStyle; } set { _dashStyle = value; Invalidate(); } }
+	public Color LineColor { get { return _lineColor; } set { _lineColor = value; Invalidate(); } }
 	/// <summary>Width in pixels.</summary>
-	public int LineWidth { get; set; } = 1;
+	public int LineWidth { get { return _lineWidth; } set { _lineWidth = value; Invalidate(); } }
 
 	/// <summary>The colour drawn: the line's own, or the default colour.</summary>
 	public Color CurrentLineColor
@@ -242,7 +246,6 @@ internal class LineStyleButton : ComboButton
 		if (picker.Choice != null)
 			DashStyle = (C1.Win.C1Chart.LinePatternEnum)picker.Choice;
 		LineWidth = picker.Value;
-		Invalidate();
 		base.OnClick(e);
 		IsPressed = false;
 	}
@@ -251,16 +254,25 @@ internal class LineStyleButton : ComboButton
 /// <summary>A button that shows a symbol style (shape, colour, size, outline) and edits it in a drop-down.</summary>
 internal class SymbolStyleButton : ComboButton
 {
+	private Color _color = Color.Black, _symbolColor, _lineColor;
+	private int _symbolSize = 5, _lineWidth;
+	private ChartSymbolShape _shape;
+
 	/// <summary>The colour used while the symbol has none of its own.</summary>
-	public Color Color { get; set; } = Color.Black;
-	public Color SymbolColor { get; set; }
+	public Color Color { get { return _color; } set { _color = value; Invalidate(); } }
+	public Color SymbolColor { get { return _symbolColor; } set { _symbolColor = value; Invalidate(); } }
 	/// <summary>Size in pixels.</summary>
-	public int SymbolSize { get; set; } = 5;
-	public ChartSymbolShape SymbolShape { get; set; }
+	public int SymbolSize { get { return _symbolSize; } set { _symbolSize = value; Invalidate(); } }
+	/// <summary>The shape; the caption names it.</summary>
+	public ChartSymbolShape SymbolShape
+	{
+		get { return _shape; }
+		set { _shape = value; Text = value == ChartSymbolShape.None ? "No symbol" : value.ToString(); }
+	}
 	/// <summary>Outline colour.</summary>
-	public Color LineColor { get; set; }
+	public Color LineColor { get { return _lineColor; } set { _lineColor = value; Invalidate(); } }
 	/// <summary>Outline width in pixels.</summary>
-	public int LineWidth { get; set; }
+	public int LineWidth { get { return _lineWidth; } set { _lineWidth = value; Invalidate(); } }
 
 	protected override void OnPaint(PaintEventArgs e)
 	{
@@ -286,8 +298,6 @@ internal class SymbolStyleButton : ComboButton
 		if (picker.Choice != null)
 			SymbolShape = (ChartSymbolShape)picker.Choice;
 		SymbolSize = picker.Value;
-		Text = SymbolShape == ChartSymbolShape.None ? "No symbol" : SymbolShape.ToString();
-		Invalidate();
 		base.OnClick(e);
 		IsPressed = false;
 	}
@@ -385,6 +395,8 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
 
 		public ChartDataGroupEditorControl()
 		{
+			// The rows are anchored to this width (10 pixels spare on the right) before the page sizes the editor.
+			Size = new Size(420, 260);
 			int y = 10;
 			Action<string, Control> row = (caption, editor) =>
 			{
