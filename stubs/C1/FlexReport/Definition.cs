@@ -63,7 +63,8 @@ namespace C1.Win.FlexReport.Serialization
                 case null: return null;
                 case string str: return str;
                 case Enum e: return Convert.ToInt64(e).ToString(CultureInfo.InvariantCulture);
-                case Color c: return c.ToArgb().ToString(CultureInfo.InvariantCulture);
+                // A known colour by name, so a copy equals the original (Color.Black == copy).
+                case Color c: return c.IsEmpty ? "" : c.IsKnownColor ? c.Name : c.ToArgb().ToString(CultureInfo.InvariantCulture);
                 case Font f: return string.Format(CultureInfo.InvariantCulture, "{0};{1};{2}", f.Name, f.Size, (int)f.Style);
                 case double[] d: return string.Join(",", d.Select(x => x.ToString("R", CultureInfo.InvariantCulture)));
                 case string[] sa: return string.Join("\u001f", sa);
@@ -84,7 +85,7 @@ namespace C1.Win.FlexReport.Serialization
             t = Nullable.GetUnderlyingType(t) ?? t;
             if (t == typeof(string)) return text;
             if (t.IsEnum) return Enum.ToObject(t, long.Parse(text, CultureInfo.InvariantCulture));
-            if (t == typeof(Color)) return Color.FromArgb(int.Parse(text, CultureInfo.InvariantCulture));
+            if (t == typeof(Color)) return text.Length == 0 ? Color.Empty : int.TryParse(text, NumberStyles.Integer, CultureInfo.InvariantCulture, out var argb) ? Color.FromArgb(argb) : Color.FromName(text);
             if (t == typeof(Font))
             {
                 var p = text.Split(';');
