@@ -88,7 +88,8 @@ namespace C1.Win.FlexReport.Chart
     public class ChartFillStyle
     {
         public ChartFillType FillType { get; set; } = ChartFillType.Solid;
-        public Color Color1 { get; set; }
+        /// <summary>Transparent while the series has no colour of its own (the generated one is drawn).</summary>
+        public Color Color1 { get; set; } = Color.Transparent;
         public Color Color2 { get; set; }
         public int Alpha { get; set; } = 255;
         public ChartGradientStyle GradientStyle { get; set; }
@@ -539,7 +540,8 @@ namespace C1.Win.FlexReport.Chart
                 if (group.ChartType == Chart2DType.Bar || group.ChartType == Chart2DType.Area || group.ChartType == Chart2DType.Histogram)
                 {
                     float bw = slot * 0.8f / series.Count;
-                    using (var b = new SolidBrush(color))
+                    var fill = series[i].Key.FillStyle;
+                    using (var b = fill.FillType == ChartFillType.Hatch && fill.HatchStyle != ChartHatchStyle.None ? new HatchBrush((HatchStyle)fill.HatchStyle, fill.Color2, color) : (Brush)new SolidBrush(color))
                         for (int k = 0; k < v.Length; k++)
                         {
                             float bh = (float)(Math.Max(0, v[k]) / max * rc.Height);
@@ -549,7 +551,9 @@ namespace C1.Win.FlexReport.Chart
                 else if (v.Length > 0)
                 {
                     var pts = v.Select((y, k) => new PointF(rc.Left + k * slot + slot / 2, rc.Bottom - (float)(Math.Max(0, y) / max * rc.Height))).ToArray();
-                    using (var p = new Pen(color, 2))
+                    // The line's own colour and width (twips) where it has them.
+                    var line = series[i].Key.LineStyle;
+                    using (var p = new Pen(line.Color.A != 0 ? line.Color : color, Math.Max(1, line.Thickness / 15)))
                         if (pts.Length > 1) g.DrawLines(p, pts);
                     using (var b = new SolidBrush(color))
                         foreach (var pt in pts) g.FillRectangle(b, pt.X - 2, pt.Y - 2, 4, 4);
@@ -603,6 +607,17 @@ namespace C1.Win.FlexReport.Chart
             Style(c.Legend.Style, field.Legend.Style);
             c.UseAntiAliasedGraphics = field.UseAntiAliasedGraphics;
             c.UseAntiAliasedText = field.UseAntiAliasedText;
+            // The visual effects editor starts from the field's "Default" effects.
+            var e = field.VisualEffects["Default"];
+            if (e != null)
+            {
+                var d = c.VisualEffects.Default;
+                d.Angle = e.Angle; d.LightScale = e.Light.Scale; d.LightSize = e.Light.Size; d.LightFocus = e.Light.Focus; d.LightShift = e.Light.Shift;
+                d.LightIntensity = e.Light.Intensity; d.LightShape = (int)e.Light.Shape; d.LightGradient = (int)e.Light.Gradient; d.EdgeWidth = e.Edge.Width;
+                d.Enabled = e.Enabled; d.GroupElements = e.GroupElements; d.Scalable = e.Scalable; d.ScaleEffect = e.ScaleEffect;
+                d.Brightness = e.Colors.Brightness; d.Saturation = e.Colors.Saturation; d.HueShift = e.Colors.HueShift;
+                d.ShadowSoft = e.Shadow.Soft; d.ShadowOffset = e.Shadow.Offset; d.ShadowTransparency = e.Shadow.Transparency; d.EdgeRounding = e.Edge.Rounding;
+            }
             return c;
         }
 

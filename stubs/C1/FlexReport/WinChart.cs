@@ -132,9 +132,10 @@ namespace C1.Win.C1Chart
         public ChartGroup Group1 => _group1 ?? (_group1 = new ChartGroup(Group0.ChartData.SeriesList.Chart) { Visible = false });
     }
 
-    public class BarProps { public BarAppearanceEnum Appearance { get; set; } }
-    public class RadarProps { public bool Filled { get; set; } }
-    public class PieProps { public int InnerRadius { get; set; } }
+    // The nested settings open in the property dialogs.
+    [TypeConverter(typeof(ExpandableObjectConverter))] public class BarProps { public BarAppearanceEnum Appearance { get; set; } }
+    [TypeConverter(typeof(ExpandableObjectConverter))] public class RadarProps { public bool Filled { get; set; } }
+    [TypeConverter(typeof(ExpandableObjectConverter))] public class PieProps { public int InnerRadius { get; set; } }
 
     public partial class ChartGroup
     {
@@ -198,6 +199,7 @@ namespace C1.Win.C1Chart
         public HatchStyleEnum HatchStyle { get; set; } = HatchStyleEnum.None;
     }
 
+    [TypeConverter(typeof(ExpandableObjectConverter))]
     public class ChartGridStyle
     {
         public bool Visible { get; set; }
@@ -248,6 +250,7 @@ namespace C1.Win.C1Chart
         public int MarkerSize { get; set; } = 5;
     }
 
+    [TypeConverter(typeof(ExpandableObjectConverter))]
     public partial class Style
     {
         private Color _foreColor;
@@ -264,6 +267,7 @@ namespace C1.Win.C1Chart
         public bool ShouldSerializeFont() => font != null;
     }
 
+    [TypeConverter(typeof(ExpandableObjectConverter))]
     public class Rounding
     {
         public bool All { get; set; }
@@ -273,6 +277,7 @@ namespace C1.Win.C1Chart
         public int LeftBottom { get; set; }
     }
 
+    [TypeConverter(typeof(ExpandableObjectConverter))]
     public partial class Border
     {
         public Color Color { get; set; }
@@ -298,6 +303,7 @@ namespace C1.Win.C1Chart
         public OrientationEnum Orientation { get; set; }
     }
 
+    [TypeConverter(typeof(ExpandableObjectConverter))]
     public class View3D
     {
         public int Depth { get; set; }
@@ -372,8 +378,8 @@ namespace C1.Win.C1Chart3D
 {
     public enum Chart3DTypeEnum { Surface = 0, Bar = 1, Area = 2, Scatter = 3 }
 
-    public class Chart3DElevation { public bool IsMeshed { get; set; } public bool IsShaded { get; set; } public bool DropLines { get; set; } }
-    public class Chart3DContour { public bool IsContoured { get; set; } public bool IsZoned { get; set; } public int NumLevels { get; set; } = 10; }
+    [TypeConverter(typeof(ExpandableObjectConverter))] public class Chart3DElevation { public bool IsMeshed { get; set; } public bool IsShaded { get; set; } public bool DropLines { get; set; } }
+    [TypeConverter(typeof(ExpandableObjectConverter))] public class Chart3DContour { public bool IsContoured { get; set; } public bool IsZoned { get; set; } public int NumLevels { get; set; } = 10; }
 
     public class Chart3DGroup
     {
