@@ -31,6 +31,7 @@ namespace FlexReportDesignerExample
         {
             var r = new C1FlexReport { ReportName = "Products" };
             r.Groups.Add(new Group { Name = "CategoryGroup", GroupBy = "CategoryName" });
+            r.DataSources.Add(new DataSource { Name = "Products" });
             Add(r, SectionTypeEnum.Header, new TextField { Name = "Title", Text = "Product list", Font = new FontHolder("Arial", 18f) { Bold = true } }, 0, 0, 5000, 500);
             Add(r, SectionTypeEnum.Header, new ImageField { Name = "Logo", Picture = new PictureHolder { Image = Logo() } }, 7000, 0, 1400, 1000);
             Add(r, SectionTypeEnum.PageHeader, new TextField { Name = "NameLabel", Text = "Name" }, 0, 100, 2400, 300);
@@ -100,6 +101,7 @@ namespace FlexReportDesignerExample
             services.AddService(typeof(IScriptEditorService), new ScriptEditor());
             services.AddService(typeof(ISubreportDesignService), new SubreportService { Status = status });
             services.AddService(typeof(IPictureHolderEditorService), new PictureEditor());
+            services.AddService(typeof(ISettingsPersisterService), new SettingsPersister());
             Designer.HostServices = services;
             Designer.Report = SampleReport.Build();
 
@@ -229,28 +231,56 @@ namespace FlexReportDesignerExample
         }
     }
 
-    /// <summary>Shows the designer's tooltip under the mouse when its text changes.</summary>
+    /// <summary>Shows the designer's tooltip under the mouse when its text changes; other controls (the chart editor's) show theirs on hover.</summary>
     public class TooltipService : ITooltipService
     {
-        readonly ToolTip tip = new ToolTip();
+        readonly ToolTip tip = new ToolTip(), hover = new ToolTip();
         string text;
         public void SetToolTip(Control control, string text)
         {
+            // The designer's texts carry <b> and <br> marks: shown here as plain lines.
+            var plain = text == null ? null : Regex.Replace(text.Replace("<br>", "\n"), "<[^>]*>", "");
+            if (!(control is C1FlexReportDesigner)) { hover.SetToolTip(control, plain); return; }
             if (text == this.text) return;
             ClearToolTip(control);
             this.text = text;
-            // The designer's texts carry <b> and <br> marks: shown here as plain lines.
-            if (text != null) tip.Show(Regex.Replace(text.Replace("<br>", "\n"), "<[^>]*>", ""), control, control.PointToClient(Cursor.Position + new Size(0, 20)));
+            if (text != null) tip.Show(plain, control, control.PointToClient(Cursor.Position + new Size(0, 20)));
         }
-        public string GetToolTip(Control control) => text;
+        public string GetToolTip(Control control) => control is C1FlexReportDesigner ? text : hover.GetToolTip(control);
         public void ClearToolTip(Control control) { text = null; tip.Hide(control); }
     }
 
-    /// <summary>The data fields the chart editor offers: this sample report has no data source, so none.</summary>
+    /// <summary>What the chart editor's expression lists offer: the script editor; the sample's data source has no data, so no fields.</summary>
     public class ValueListService : IScriptValueListService
     {
-        public void FillListWithFields(System.Collections.IList list, C1FlexReport report, DataSource ds, ScriptEditorContextKind contextKind, bool imageFieldsToo) { }
+        public void FillListWithFields(System.Collections.IList list, C1FlexReport report, DataSource ds, ScriptEditorContextKind contextKind, bool imageFieldsToo) => list.Add(new ScriptEditorItem());
         public void FillListWithSortDirections(System.Collections.IList list) { list.Add("Ascending"); list.Add("Descending"); }
+    }
+
+    /// <summary>The list entry that opens the script editor.</summary>
+    public class ScriptEditorItem : IScriptValueListItem
+    {
+        public bool IsScriptEditor => true;
+        public bool IsLabel => false;
+        public bool IsValue => false;
+        public bool IsExpression => false;
+        public string Text => "";
+        public string DisplayText => "<Script editor...>";
+        public override string ToString() => DisplayText;
+    }
+
+    /// <summary>Keeps the designer's settings (the chart dialogs' window bounds) while the example runs.</summary>
+    public class SettingsPersister : ISettingsPersisterService
+    {
+        readonly Dictionary<string, object> values = new Dictionary<string, object>();
+        public void SaveObject(string name, object obj) => values[name] = obj.GetType().GetProperties().Where(p => p.CanWrite).ToDictionary(p => p, p => p.GetValue(obj, null));
+        public void LoadObject(string name, object obj)
+        {
+            if (values.TryGetValue(name, out var v))
+                foreach (var p in (Dictionary<System.Reflection.PropertyInfo, object>)v) p.Key.SetValue(obj, p.Value, null);
+        }
+        public void SaveValue(string name, string value) => values[name] = value;
+        public string LoadValue(string name) => values.TryGetValue(name, out var v) ? v as string : null;
     }
 
     /// <summary>Edits an expression in a plain text box and writes it to the property.</summary>
