@@ -13,7 +13,7 @@ Partial Public Class WABILA_Main_RibbonForm1
     Private Sub RibbonButton_EIN_Handbuch_Click(sender As Object, e As EventArgs) Handles RibbonButton_EIN_Handbuch.Click
         ' The manual is not embedded like the standards. It must already exist under docs beside
         ' the executable.
-        Process.Start((My.Application.Info.DirectoryPath) + "\docs\WasserbilanzExpert_Handbuch_2026.pdf")
+        OpenWithDesktop((My.Application.Info.DirectoryPath) + "\docs\WasserbilanzExpert_Handbuch_2026.pdf")
     End Sub
 
 #End Region
@@ -38,7 +38,7 @@ Partial Public Class WABILA_Main_RibbonForm1
         End If
 
         ' The path is a PDF, not a program, so it opens in the default viewer for that file type.
-        Process.Start((pdfFilesPath))
+        OpenWithDesktop((pdfFilesPath))
     End Sub
 
 #End Region
@@ -59,7 +59,7 @@ Partial Public Class WABILA_Main_RibbonForm1
             End Using
         End If
 
-        Process.Start((pdfFilesPath))
+        OpenWithDesktop((pdfFilesPath))
     End Sub
 
 #End Region

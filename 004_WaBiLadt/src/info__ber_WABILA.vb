@@ -33,7 +33,7 @@ Public NotInheritable Class info_über_WABILA
     End Sub
 
     Private Sub LinkLabel5_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel5.LinkClicked
-        Process.Start("https://github.com/legacy-icons")
+        OpenWithDesktop("https://github.com/legacy-icons")
     End Sub
 
     Private Sub C1Button_Register_Click(sender As Object, e As EventArgs) Handles C1Button_Register.Click
