@@ -273,6 +273,24 @@ Public Class WABILAReport
     ''' Varianten: für die definierten Seiten 1-4 und je 1 Seite je Variante.
     ''' </summary>
     Private Sub OnPrintPage(sender As Object, e As PrintPageEventArgs)
+        ' Mono: its printer graphics mixes units and drops text, and it ignores the page's Landscape.
+        ' The page is drawn on a bitmap (3 pixels per unit for the printer), turned if landscape.
+        If TypeOf sender Is PrintDocument AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
+            Dim s = If(CType(sender, PrintDocument).PrintController.IsPreview, 1, 3)
+            Dim p = If(e.PageSettings.Landscape, New Size(e.PageBounds.Height, e.PageBounds.Width), e.PageBounds.Size)
+            Using page As New Bitmap(p.Width * s, p.Height * s)
+                Using pg = Graphics.FromImage(page)
+                    pg.Clear(Color.White)
+                    pg.ScaleTransform(s, s)
+                    Dim pe As New PrintPageEventArgs(pg, e.MarginBounds, New Rectangle(Point.Empty, p), e.PageSettings)
+                    OnPrintPage(Me, pe)
+                    e.HasMorePages = pe.HasMorePages
+                End Using
+                If e.PageSettings.Landscape Then page.RotateFlip(RotateFlipType.Rotate270FlipNone)
+                e.Graphics.DrawImage(page, e.PageBounds)
+            End Using
+            Return
+        End If
         Dim g As Graphics = e.Graphics
         Dim bounds As System.Drawing.Rectangle = e.MarginBounds
         Dim yPos As Single = bounds.Top
