@@ -11,16 +11,9 @@ Public Module Definitionen
     Public Const DefaultP_Min As Double = 500
     Public Const DefaultP_Max As Double = 1700
 
-    ' V_2, Flaeche, Teilflaeche, Massnahme, WB: names the GUI uses. Among equal values ToString
-    ' picks by binary search, so this order keeps it on Fläche and Maßnahme (saved as Typ).
     Public Enum FlRWB
-        V_2 = 0
-        Flaeche = 0
-        Teilflaeche = 0
         Fläche = 0
-        Massnahme = 1
         Maßnahme = 1
-        WB = 1
     End Enum
 
     Public Enum FlRWB_ext
@@ -30,17 +23,11 @@ Public Module Definitionen
         RWB_Punkt = 3
     End Enum
 
-    ' Abfluss, Eingabe_Bilanz, GWNeubildung_MesserAbflussVerdunst, Bilanz_Fläche: GUI names; the
-    ' order keeps ToString (saved as Berechnungsverfahren) on the first names, as above.
     Public Enum BerechnungUnbebauterZustand
-        Abfluss = 0
         EineFläche_fixedFactors = 0
-        Eingabe_Bilanz = 0
         BebauterZustand_fixedFactors = 1
-        GWNeubildung_MesserAbflussVerdunst = 2
         EineFläche_GWNeu = 2
         ListeFlächen = 3
-        Bilanz_Fläche = 3
     End Enum
 
     ''' <summary>

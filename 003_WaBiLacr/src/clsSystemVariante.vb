@@ -141,9 +141,9 @@ Public Class clsSystemVariante
     Public Property MissingArea As Double = 0
     Public Property VolFehler As Double = 0
     ''' <summary>
-    ''' Abweichung vom unbebauten Zustand (Abweichungsdiagramm), von Calculation gesetzt:
+    ''' Deviation from the undeveloped state (deviation chart), set by Calculation:
     ''' WBsumme_mm = |ΔRD| + |ΔGWN| + |ΔETa| in mm/a, windex = |Δa| + |Δg| + |Δv|, aAbflusssumme = Δa
-    ''' (je bebaut minus unbebaut).
+    ''' (each developed minus undeveloped).
     ''' </summary>
     Public Property WBsumme_mm As Double = 0
     Public Property windex As Double = 0

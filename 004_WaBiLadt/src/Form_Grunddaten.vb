@@ -227,7 +227,7 @@ Public Class Form_Grunddaten
             ' first, so the factors are recalculated from the balance shown. Switching back to mm
             ' changes nothing before recalculating.
             If Not IsChecked Then
-                naturlicherZustand.BerechnungsMethodeBilanz = WaBiLa_cr.Definitionen.BerechnungUnbebauterZustand.Abfluss
+                naturlicherZustand.BerechnungsMethodeBilanz = WaBiLa_cr.Definitionen.BerechnungUnbebauterZustand.EineFläche_fixedFactors
                 naturlicherZustand.FixedAbfluss = naturlicherZustand.Abfluss_mm
                 naturlicherZustand.FixedGWN = naturlicherZustand.GWN_mm
                 naturlicherZustand.FixedVerdunstung = naturlicherZustand.Verdunstung_mm

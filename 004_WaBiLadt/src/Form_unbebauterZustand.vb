@@ -119,19 +119,19 @@ Public Class Form_unbebauterZustand
             'Kopf-Optionsbuttons oben
             If useExpertModus Then
                 Select Case .BerechnungsMethodeBilanz
-                    Case Definitionen.BerechnungUnbebauterZustand.Eingabe_Bilanz
+                    Case Definitionen.BerechnungUnbebauterZustand.EineFläche_fixedFactors
                         rbtnEingabe.Checked = True
                         rbtnGWNeu.Checked = False
                         rbtnFläche.Checked = False
                         grpBerechnung.Enabled = True
                         ' The sub-area tab is shown only for Bilanz_Fläche.
                         C1DockingTabPage_EingabeFlächen.TabVisible = False
-                    Case Definitionen.BerechnungUnbebauterZustand.GWNeubildung_MesserAbflussVerdunst
+                    Case Definitionen.BerechnungUnbebauterZustand.EineFläche_GWNeu
                         rbtnEingabe.Checked = False
                         rbtnGWNeu.Checked = True
                         grpBerechnung.Enabled = True
                         C1DockingTabPage_EingabeFlächen.TabVisible = False
-                    Case Definitionen.BerechnungUnbebauterZustand.Bilanz_Fläche
+                    Case Definitionen.BerechnungUnbebauterZustand.ListeFlächen
                         rbtnEingabe.Checked = False
                         rbtnGWNeu.Checked = False
                         rbtnFläche.Checked = True
@@ -143,7 +143,7 @@ Public Class Form_unbebauterZustand
 
                 ' Without expert mode the stored method itself is forced to direct input, not just
                 ' the display.
-                .BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.Eingabe_Bilanz
+                .BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.EineFläche_fixedFactors
                 rbtnEingabe.Checked = True
                 grpBerechnung.Visibility = Visibility.Collapsed
                 grpBerechnung.Collapsed = True
@@ -220,13 +220,13 @@ Public Class Form_unbebauterZustand
         If sender.Checked = False Then Exit Sub
 
         If rbtnEingabe.Checked Then
-            naturlicherZustand.BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.Eingabe_Bilanz
+            naturlicherZustand.BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.EineFläche_fixedFactors
             C1DockingTabPage_EingabeFlächen.TabVisible = False
         ElseIf rbtnGWNeu.Checked Then
-            naturlicherZustand.BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.GWNeubildung_MesserAbflussVerdunst
+            naturlicherZustand.BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.EineFläche_GWNeu
             C1DockingTabPage_EingabeFlächen.TabVisible = False
         ElseIf rbtnFläche.Checked Then
-            naturlicherZustand.BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.Bilanz_Fläche
+            naturlicherZustand.BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.ListeFlächen
             C1DockingTabPage_EingabeFlächen.TabVisible = True
             C1DockingTabPage_EingabeFlächen.Show()
         End If
@@ -301,9 +301,9 @@ Public Class Form_unbebauterZustand
         ' recalculates it.
         With naturlicherZustand.ListeUnbebauterZustand(InputDataNavigator1.Position)
             If rbtn2_GWNeu.Checked Then
-                .BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.GWNeubildung_MesserAbflussVerdunst
+                .BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.EineFläche_GWNeu
             ElseIf rbtn_2Eingabe.Checked Then
-                .BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.Eingabe_Bilanz
+                .BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.EineFläche_fixedFactors
             End If
 
             Call BerechneEinzelflächeAndStore()
@@ -319,7 +319,7 @@ Public Class Form_unbebauterZustand
     Private Sub InputDataNavigator_positionChanges()
         If InputDataNavigator1.Position < 0 Then Exit Sub ' No items in list
         With naturlicherZustand.ListeUnbebauterZustand(InputDataNavigator1.Position)
-            If .BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.Eingabe_Bilanz Then
+            If .BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.EineFläche_fixedFactors Then
                 rbtn_2Eingabe.Checked = True
                 rbtn2_GWNeu.Checked = False
             Else

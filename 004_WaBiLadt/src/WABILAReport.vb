@@ -223,7 +223,11 @@ Public Class WABILAReport
 
         ' Output goes to the file chosen above through the named PDF printer. If that printer is
         ' missing, IsValid is False and nothing is printed.
-        printDoc.PrinterSettings.PrinterName = "Microsoft Print to PDF"
+        Try
+            printDoc.PrinterSettings.PrinterName = "Microsoft Print to PDF"
+        Catch ex As NullReferenceException
+            ' Mono throws here for a printer that is not installed; the name stays set, IsValid False.
+        End Try
         printDoc.PrinterSettings.PrintToFile = True
         printDoc.PrinterSettings.PrintFileName = dlg.FileName
         If printDoc.PrinterSettings.IsValid Then

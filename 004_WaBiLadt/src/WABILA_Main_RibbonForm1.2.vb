@@ -27,7 +27,7 @@ Partial Public Class WABILA_Main_RibbonForm1
         With Me.fg_eingabe.Cols("ElementTypCaption")
             ' Set after RefreshUI. The input grid must already have a column named
             ' ElementTypCaption at this point.
-            .ComboList = WaBiLa_cr.Definitionen.GetTypenComboString(WaBiLa_cr.Definitionen.FlRWB.V_2)
+            .ComboList = WaBiLa_cr.Definitionen.GetTypenComboString(WaBiLa_cr.Definitionen.FlRWB.Fläche)
         End With
 
         ' Varianten Ribbon

@@ -305,13 +305,13 @@ Partial Public Class WABILA_Main_RibbonForm1
 
         CSFlaecheItems = g.Styles.Add("FlaecheItems")
         ' The combo list offers the surface types; the measure styles below get the measure types.
-        CSFlaecheItems.ComboList = Definitionen.GetTypenComboString(Definitionen.FlRWB.Flaeche)
+        CSFlaecheItems.ComboList = Definitionen.GetTypenComboString(Definitionen.FlRWB.Fläche)
 
         CSMassnahmeRow = g.Styles.Add("MassnahmeReihe")
         CSMassnahmeRow.BackColor = Color.LightGray
 
         CSMassnahmeItems = g.Styles.Add("MassnahmeItems")
-        CSMassnahmeItems.ComboList = Definitionen.GetTypenComboString(Definitionen.FlRWB.Massnahme)
+        CSMassnahmeItems.ComboList = Definitionen.GetTypenComboString(Definitionen.FlRWB.Maßnahme)
         g = Nothing
 
         ' Initialisiere die Summary Grid
@@ -672,7 +672,7 @@ Partial Public Class WABILA_Main_RibbonForm1
 
         ' Setzen der ComboList für fg_Eingabe speziell hier, da sonst das event CellbeforeEdit durch setzen/clear/load ausgelöst wird
         Dim ElementTypColumn = fg_eingabe.Cols("ElementTypCaption")
-        ElementTypColumn.ComboList = Definitionen.GetTypenComboString(Definitionen.FlRWB.Flaeche)
+        ElementTypColumn.ComboList = Definitionen.GetTypenComboString(Definitionen.FlRWB.Fläche)
 
         'Über Menuepunkt aufrufen
         lastproject_setnew(FileName)

@@ -336,7 +336,7 @@ Partial Public Class WABILA_Main_RibbonForm1
         Calculate()
         Dim ty As Column = fg_eingabe.Cols("ElementTypCaption")
         ' The type list is rebuilt after Calculate, for the current variant.
-        ty.ComboList = GetTypenComboString(FlRWB.Teilflaeche)
+        ty.ComboList = GetTypenComboString(FlRWB.Fläche)
 
     End Sub
 

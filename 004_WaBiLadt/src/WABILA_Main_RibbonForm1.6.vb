@@ -316,7 +316,7 @@ Partial Public Class WABILA_Main_RibbonForm1
                         Else
                             ' WB elements get a hollow marker and all others a filled one. For
                             ' example, row 3 of type WB shows "3 ○".
-                            If sE.ObjektTyp = Definitionen.FlRWB.WB Then
+                            If sE.ObjektTyp = Definitionen.FlRWB.Maßnahme Then
                                 .Item(i, 0) = i.ToString & " ○"
                             Else
                                 .Item(i, 0) = i.ToString & " ●"

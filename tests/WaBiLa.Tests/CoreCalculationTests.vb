@@ -3,7 +3,8 @@ Imports WaBiLa_cr
 ''' <summary>
 ''' Calculation jobs of the core, with numbers checked by hand (P 800, ETp 500, site 10,000 m²,
 ''' undeveloped a/g/v 0.1/0.3/0.6). GWNeu numbers follow the placeholder tables' header rules:
-''' ETa = 280 + 20·Klima + 10·Boden + 10·GW-Klasse, RD = (10·Relief + 2·Boden) % of (P − ETa).
+''' ETa = 280 + 20·Klima + 10·Boden + 10·GW-Klasse + N, RD = (10·Relief + 2·Boden + M) % of (P − ETa),
+''' with N, M per land use (0 for Acker and Grünland, +100/−10 forest, −100/+10 vegetationslos).
 ''' </summary>
 Public Class CoreCalculationTests
 
@@ -94,11 +95,12 @@ Public Class CoreCalculationTests
         ' Site codes as in the undeveloped state: Sand 1, relief 1, GW class 3.
         Assert.Equal({1.0, 1.0, 3.0}, {veg.Parameter(7).Wert, veg.Parameter(8).Wert, veg.Parameter(9).Wert})
         Assert.Equal("", p.BerechnungBebauterZustand())
-        ' Every land use: ETa 360, RD 12 % of 440 → a 0.066, g 0.484, v 0.45.
-        Assert.Equal(52.8, veg.Abfluss_m3, 9)
-        Assert.Equal(387.2, veg.GWN_m3, 9)
+        ' Shares 10 vegetationslos (ETa 260, RD 22 % of 540), 80 Grünland/Acker (360, 12 % of 440),
+        ' 10 Laubwald (460, 2 % of 340): RD 11.88 + 42.24 + 0.68, ETa 26 + 288 + 46.
+        Assert.Equal(54.8, veg.Abfluss_m3, 9)
+        Assert.Equal(385.2, veg.GWN_m3, 9)
         Assert.Equal(360, veg.Verdunstung_m3, 9)
-        ' fL 1.3 (sunny) raises ETa to 468 mm.
+        ' fL 1.3 (sunny) raises each ETa by 30 %: 33.8 + 374.4 + 59.8 = 468 mm.
         veg.Parameter(5).Wert = 1.3
         Assert.Equal("", p.BerechnungBebauterZustand())
         Assert.Equal(468, veg.Verdunstung_m3, 9)

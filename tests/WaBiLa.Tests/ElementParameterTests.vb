@@ -22,6 +22,11 @@ Public Class ElementParameterTests
         Assert.Equal("0,228", CStr(f.fg_Ausgabe(2, 5)))              ' (0.738 * 200 + 0.1 * 800) / 1000
     End Sub
 
+    Private Shared Function ShownFactors(p As Form) As String
+        Dim v As Form_ParameterVegetation = p
+        Return String.Join(" ", {v.InputNumericBox_a, v.InputNumericBox_g, v.InputNumericBox_v}.Select(Function(x) CDbl(x.Value)))
+    End Function
+
     <Fact>
     Public Sub VegetationFormRefusesToCloseWhileTheSharesDoNotSumTo100()
         Dim f = StartMainForm()
@@ -30,10 +35,11 @@ Public Class ElementParameterTests
         ElementJobs.TypeInto(g, 1, "ElementTypCaption", "Vegetation: Hausgärten")
         ElementJobs.TypeInto(g, 1, "Groesse_m2", "300")
         Dim garden = WABILA_Main_RibbonForm1.project.VariantenListe(0).SystemelementeListe(0)
-        Dim refusal = "", shownA As Decimal
+        Dim refusal = "", shownA As Decimal, before = "", moved = ""
         Using d As New DialogAnswerer(
             New Action(Of Form)(
                 Sub(p)
+                    before = ShownFactors(p)
                     ElementJobs.Enter(CType(p, Form_ParameterVegetation).InputNumericBox_Nadel, "10")   ' 110 %
                     p.BeginInvoke(New Action(AddressOf p.Close))
                 End Sub),
@@ -46,6 +52,7 @@ Public Class ElementParameterTests
                 Sub(p)
                     Dim v As Form_ParameterVegetation = p
                     ElementJobs.Enter(v.InputNumericBox_Acker, "20")          ' 100 % again
+                    moved = ShownFactors(p)
                     v.InputRadioButton_LageSonnig.Checked = True
                     v.InputRadioButton_halbschattig.Checked = True
                     shownA = v.InputNumericBox_a.Value
@@ -54,6 +61,9 @@ Public Class ElementParameterTests
             CallPrivate(f, "fg_Eingabe_CellButtonClick", g, New C1.Win.C1FlexGrid.RowColEventArgs(1, g.Cols("Paras").Index))
         End Using
         Assert.Equal("Fehler", refusal)
+        ' 10 % moved from Acker to Nadelwald (tables' rule): RD 54.8 → 50.2 mm, ETa 360 → 370 mm of P 800.
+        Assert.Equal("0,0685 0,4815 0,45", before)
+        Assert.Equal("0,06275 0,47475 0,4625", moved)
         Assert.Equal({10.0, 50, 20, 10, 10, 1}, garden.Parameter.Take(6).Select(Function(x) x.Wert).ToArray())
         Assert.Equal(CDbl(shownA), garden.aAbfluss, 3)
         Assert.Equal("|  keine Fehler", f.RibbonLabel_CalcErr_Val.Text)

@@ -31,17 +31,23 @@ Public Class ReportJobTests
                 CallPrivate(preview, "BtnNextPage_Click", preview, EventArgs.Empty)
                 CallPrivate(preview, "BtnZoomIn_Click", preview, EventArgs.Empty)
                 zoom = CType(PrivateField(preview, "_cboZoom"), ToolStripComboBox).Text
+                CallPrivate(preview, "BtnPDF_Click", preview, EventArgs.Empty)
                 CallPrivate(preview, "BtnPrint_Click", preview, EventArgs.Empty)
                 preview.Close()
             End Sub,
+            ChooseFile(TempPath("Wasserbilanz_Report.pdf")),
+            DialogResult.OK,
             Sub(print) DialogAnswerer.Press(print, DialogResult.OK),
             Sub(preview)
             End Sub)
             CallPrivate(f, "RibbonButton_EIN_Report_Click", f, EventArgs.Empty)
             Assert.StartsWith("Wasserbilanz-Expert Report", answers.Seen(0))
-            Assert.Contains("PDF", answers.Seen(1)) ' the print dialog offers the default printer
+            ' PDF export: without the "Microsoft Print to PDF" printer the code's own message shows
+            Assert.StartsWith("PDF-Export: Der PDF-Drucker 'Microsoft Print to PDF' ist nicht verfügbar.", answers.Seen(2))
+            Assert.Contains("PDF", answers.Seen(3)) ' the print dialog offers the default printer
         End Using
 
+        Assert.False(f.IsDisposed)
         ' four fixed pages, then the element list and the parameters of each variant
         Assert.Equal(8, pages.Length)
         Assert.Equal({5, 6, 7, 8}, {"Elementliste_V0", "Elementliste_V1", "Parameter_V0", "Parameter_V1"}.Select(Function(k) map(k)))

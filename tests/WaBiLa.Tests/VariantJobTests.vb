@@ -10,10 +10,10 @@ Public Class VariantJobTests
     Public Sub AddCopyRenameAndChooseAVariantMoveGridLabelsAndResultRow()
         Dim f = StartMainForm()
         ImportElements(f, ThreeElements)
-        Using New DialogAnswerer(TypeText("bebaut"), TypeText("Kopie"), TypeText("Süd"))
-            CallPrivate(f, "VarianteAdd") ' a name in use gets " (ID)"
+        Using New DialogAnswerer(TypeText("BEBAUT"), TypeText("Kopie"), TypeText("Süd"))
+            CallPrivate(f, "VarianteAdd") ' a name in use, in any case, gets " (ID)"
             Dim added = f.RibbonComboBox_Variante.Text
-            Assert.Matches("^bebaut \(\d+\)$", added)
+            Assert.Matches("^BEBAUT \(\d+\)$", added)
             Assert.Equal(2, f.fg_eingabe.Rows.Count)
             Assert.Equal(added, HighlightedRow(f))
 
