@@ -55,8 +55,8 @@ internal class ChartBorderEditor : ComboButton
 		}
 		if (chartBorder.Thickness != thickness)
 		{
-			// Fields hold values converted by FillBrushFactory.c; d converts them back before
-			// assignment.
+			// Fields hold values converted by FillBrushFactory.ToUnitInfo; ToFloat converts them back
+			// before assignment.
 			chartBorder.Thickness = FillBrushFactory.ToFloat(thickness);
 		}
 		if (rounding.LeftTop != roundingLeftTop)

@@ -790,8 +790,8 @@ internal class ChartFieldDesigner2 : DesignSourceItem
             tabMask |= (C1.Win.C1Chart.PropertyPageFlags)UnboundGroup1Pages;
 
         // Every edit in the dialog is written back to the field at once, not only on OK. On Cancel
-        // the caller discards the undo state instead of restoring it, so the field keeps those
-        // edits.
+        // the dialog puts the chart back and raises this event again, so the field gets its old
+        // settings back; the caller only discards the undo state.
         chart.ChartChanged += new EventHandler(delegate(object s, EventArgs e)
         {
             Chart.BeginUpdate();

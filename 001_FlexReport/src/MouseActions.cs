@@ -50,7 +50,7 @@ internal abstract class MouseTool
 
   public virtual bool UpdateMouse(MouseEventArgs e, HitTestResult hitTestInfo, bool isDisplaySelected)
   {
-    // A SectionIndex of -1 means the point lies outside every band; EndState is then left as it
+    // A BandIndex of -1 means the point lies outside every band; EndState is then left as it
     // was and false is returned.
     if (hitTestInfo.BandIndex != -1)
     {

@@ -98,7 +98,8 @@ namespace FlexReportDesignerExample
             var services = new FlexDesignerHostServices();
             services.AddService(typeof(ITooltipService), new TooltipService());
             services.AddService(typeof(IScriptValueListService), new ValueListService());
-            services.AddService(typeof(IScriptEditorService), new ScriptEditor());
+            var scriptEditor = new ScriptEditor();
+            services.AddService(typeof(IScriptEditorService), scriptEditor);
             services.AddService(typeof(ISubreportDesignService), new SubreportService { Status = status });
             services.AddService(typeof(IPictureHolderEditorService), new PictureEditor());
             services.AddService(typeof(ISettingsPersisterService), new SettingsPersister());
@@ -106,6 +107,8 @@ namespace FlexReportDesignerExample
             Designer.Report = SampleReport.Build();
 
             Designer.CreateField += OnCreateField;
+            // The paragraph's in-place edit stays open while the expression dialog has the focus.
+            Designer.ParagraphEditorLostFocus += (s, e) => e.Cancel = scriptEditor.IsOpen;
             Designer.SelectionChanged += (s, e) => status.Text = Describe();
             Designer.ValuesChanged += (s, e) => status.Text = Describe();
             Designer.ZoomFactorChanged += (s, e) => status.Text = string.Format("Zoom {0:P0}", Designer.ZoomFactor);
@@ -286,6 +289,9 @@ namespace FlexReportDesignerExample
     /// <summary>Edits an expression in a plain text box and writes it to the property.</summary>
     public class ScriptEditor : IScriptEditorService
     {
+        /// <summary>True while the dialog shows.</summary>
+        public bool IsOpen { get; private set; }
+
         public bool EditScript(C1FlexReport report, string dataSourceName, ScriptEditorContextKind contextKind, object owner, string propertyName, string scriptName, bool allowEmpty, out object result)
         {
             result = null;
@@ -299,7 +305,10 @@ namespace FlexReportDesignerExample
                 f.Controls.Add(box);
                 f.Controls.Add(ok);
                 f.AcceptButton = ok;
-                if (f.ShowDialog() != DialogResult.OK || (!allowEmpty && box.Text.Length == 0) || box.Text == text) return false;
+                IsOpen = true;
+                var answer = f.ShowDialog();
+                IsOpen = false;
+                if (answer != DialogResult.OK || (!allowEmpty && box.Text.Length == 0) || box.Text == text) return false;
                 result = p.PropertyType == typeof(string) ? box.Text : p.PropertyType == typeof(ScriptStringValue)
                     ? new ScriptStringValue { Expression = box.Text } : (object)new ScriptObjectValue { Expression = box.Text };
             }

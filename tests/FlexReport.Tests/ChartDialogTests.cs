@@ -222,6 +222,19 @@ namespace FlexReport.Tests
         }
 
         [Fact]
+        public void CancelInThePropertyDialogsLeavesTheChartAsItWas()
+        {
+            using (var h = new Host())
+            {
+                Command(h, "Chart Properties...", f => { Edit<C1.Win.C1Chart.ChartGroup>(f, "Group0", g => g.ChartType = C1.Win.C1Chart.Chart2DTypeEnum.Pie); Press(f, "Cancel"); });
+                Assert.Equal(Chart2DType.XYPlot, Chart(h).ChartGroups2D.Group0.ChartType);
+                Chart(h).VisualizationType = ChartVisualizationType.Chart3D;
+                Command(h, "Chart Properties...", f => { Edit<C1.Win.C1Chart3D.Chart3DView>(f, "View", v => v.RotationX = 30); Press(f, "Cancel"); });
+                Assert.Equal(45, Chart(h).ChartArea3D.View.RotationX);
+            }
+        }
+
+        [Fact]
         public void VisualEffectsReachTheChartOnOkAndOpenWithTheChartsEffects()
         {
             using (var h = new Host())
@@ -236,6 +249,22 @@ namespace FlexReport.Tests
                 // Opened again and closed with OK, the effects stay.
                 Command(h, "Chart Visual Effects...", f => Press(f, "OK"));
                 Assert.Equal(30, effects().Colors.Brightness);
+            }
+        }
+
+        [Fact]
+        public void UndoTakesBackAVisualEffectsChange()
+        {
+            using (var h = new Host())
+            {
+                Action<float> angle = a => Command(h, "Chart Visual Effects...", f => { Edit<C1.Win.C1Chart.VisualEffectsStyle>(f, "Default", e => e.Angle = a); Press(f, "OK"); });
+                angle(30);
+                angle(60);
+                h.D.UndoUndo();
+                Assert.Equal(30, Chart(h).VisualEffects["Default"].Angle);
+                float shown = 0;
+                Command(h, "Chart Visual Effects...", f => { Edit<C1.Win.C1Chart.VisualEffectsStyle>(f, "Default", e => shown = e.Angle); Press(f, "Cancel"); });
+                Assert.Equal(30, shown);
             }
         }
 

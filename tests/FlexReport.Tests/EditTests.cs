@@ -1,6 +1,7 @@
 // Editing in place, tooltips, context menus and double-click, as the host joins them.
 using System.Drawing;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using C1.Win.FlexReport;
 using Xunit;
@@ -51,6 +52,26 @@ namespace FlexReport.Tests
                 Assert.EndsWith(" today", (string)((ParagraphText)p.Content.Last()).Text);
                 h.D.UndoUndo();
                 Assert.Equal("ProductName", ((ParagraphText)((ParagraphField)h.Field("Description")).Content[1]).Text.Expression);
+            }
+        }
+
+        [Fact]
+        public void AnExpressionInsertedWhileEditingAParagraphLandsInIt()
+        {
+            using (var h = new Host())
+            {
+                h.Rect("Description");
+                h.Key(Keys.F2);
+                var editor = h.D.ActiveInplaceEditor;
+                OnNextDialog(f =>
+                {
+                    f.Controls.OfType<TextBox>().Single().Text = "UnitPrice*2";
+                    f.Controls.OfType<Button>().Single().PerformClick();
+                });
+                typeof(Control).GetMethod("OnKeyDown", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(editor, new object[] { new KeyEventArgs(Keys.Control | Keys.N) });
+                h.D.EndInplaceEditing(false);
+                var p = (ParagraphField)h.Field("Description");
+                Assert.Contains("UnitPrice*2", string.Concat(p.Content.OfType<ParagraphText>().Select(t => (string)t.Text)));
             }
         }
 
@@ -115,6 +136,21 @@ namespace FlexReport.Tests
                 Assert.Equal("UnitPrice * 2", ((TextField)h.Field("Price")).Text.Expression);
                 h.D.UndoUndo();
                 Assert.Equal("UnitPrice", ((TextField)h.Field("Price")).Text.Expression);
+            }
+        }
+
+        [Fact]
+        public void AnUndoKeepsTheSubreport()
+        {
+            using (var h = new Host())
+            {
+                h.D.SelectField(h.Field("PageNo"), true, true);
+                h.D.DoSetFontStyle(true, null, null);
+                h.Key(Keys.Control | Keys.Z);
+                Assert.Equal("Suppliers", ((SubreportField)h.Field("Suppliers")).Subreport?.ReportName);
+                h.D.SelectField(h.Field("Suppliers"), true, true);
+                h.D.GetContextActions().Items[1].Invoke();
+                Assert.Equal("Go to subreport Suppliers", Status(h));
             }
         }
 

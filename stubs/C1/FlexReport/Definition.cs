@@ -105,7 +105,8 @@ namespace C1.Win.FlexReport.Serialization
             e.SetAttributeValue("type", obj.GetType().FullName);
             var text = ToText(obj, s);
             if (text != null || IsScalar(obj.GetType())) { e.SetAttributeValue("v", text); return e; }
-            if (obj is C1FlexReport rep && s != null && !s.EmbedSubReports) return e;
+            // A subreport that is not embedded is left out: it reads back as none.
+            if (obj is C1FlexReport rep && s != null && !s.EmbedSubReports) { e.SetAttributeValue("null", "1"); return e; }
             WriteProperties(e, obj, s);
             return e;
         }

@@ -634,7 +634,7 @@ namespace C1.Win.FlexReport
 
     public class SubreportField : FieldBase
     {
-        [XmlIgnore] public C1FlexReport Subreport { get; set; }
+        public C1FlexReport Subreport { get; set; }
         public ScriptStringValue SubreportFilter { get; set; } = new ScriptStringValue { Expression = string.Empty };
         public ReportParameterValues ParameterValues { get; } = new ReportParameterValues();
     }
@@ -648,7 +648,7 @@ namespace C1.Win.FlexReport
         public string Text { get; set; } = string.Empty;
         public bool Calculated { get; set; }
         public object Picture { get; set; }
-        [XmlIgnore] public C1FlexReport Subreport { get; set; }
+        public C1FlexReport Subreport { get; set; }
         public FontHolder Font { get; set; } = new FontHolder();
         public Color ForeColor { get; set; } = Color.Black;
         public Color BackColor { get; set; } = Color.Transparent;

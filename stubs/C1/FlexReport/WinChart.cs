@@ -109,6 +109,8 @@ namespace C1.Win.C1Chart
                 form.Controls.Add(buttons);
                 form.AcceptButton = ok;
                 form.CancelButton = cancel;
+                // Cancel puts back the settings the dialog was given and says so, as an edit does.
+                var restore = parts.Select(p => Keep(p.Item2)).ToList();
                 if (!bounds.IsEmpty)
                 {
                     form.StartPosition = FormStartPosition.Manual;
@@ -116,8 +118,18 @@ namespace C1.Win.C1Chart
                 }
                 var result = owner != null ? form.ShowDialog(owner) : form.ShowDialog();
                 bounds = form.Bounds;
+                if (result == DialogResult.Cancel) { restore.ForEach(r => r()); changed(); }
                 return result;
             }
+        }
+
+        /// <summary>Takes the values of o and of the settings it holds (not the chart control); the action puts them back.</summary>
+        private static Action Keep(object o)
+        {
+            var fields = o.GetType().GetFields(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic);
+            var values = fields.Select(f => f.GetValue(o)).ToArray();
+            var inner = values.Where(v => v != null && v.GetType().Assembly == typeof(PropertyDialog).Assembly && !(v is Control)).Select(Keep).ToList();
+            return () => { for (int i = 0; i < fields.Length; i++) fields[i].SetValue(o, values[i]); inner.ForEach(r => r()); };
         }
     }
 
