@@ -19,7 +19,7 @@ internal class ChartBorderEditor : ComboButton
 
 	/// <summary>
 	/// Write-only: assigning a style loads its border into the
-	/// fields and refreshes the caption; the base pressed state is reached through base.IsPressed.
+	/// fields and refreshes the caption.
 	/// </summary>
 	public ChartStyle Style
 	{

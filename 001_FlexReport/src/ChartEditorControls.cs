@@ -183,8 +183,7 @@ internal class StylePickerForm : DropDownDialog
 		Controls.Add(_choice);
 		Controls.Add(_color);
 		ClientSize = new Size(Math.Max(160, owner.Width), 80);
-		if (owner != null)
-			PopupForm.AlignFormToControl(owner, this);
+		PopupForm.AlignFormToControl(owner, this);
 	}
 
 	public Color Color { get { return _color.SelectedColor; } set { _color.SelectedColor = value; } }

@@ -37,7 +37,7 @@ using C1.Util.DX.Direct2D;
     public void BeginEdit(DesignTarget ua, char pressedChar)
     {
       int iSecIdx; int fieldIdx;
-      // Editing only starts when the target hits a field in a detail band whose designer allows
+      // Editing only starts when the target hits a field whose designer allows
       // editing.
       if (!ua.GetBandAndModelIndices(_designer, out iSecIdx, out fieldIdx))
         return;

@@ -53,7 +53,7 @@ internal class InsertionMarkersForRow : VisualObjectDesigner2
 
         C1Command cmdExpandAll = new C1Command();
         cmdExpandAll.Text = Strings.VisualObjectDesigner.Expand;
-        // Expand is enabled only if some sub-band is collapsed (Expanded true). Clicking clears
+        // Expand is enabled only if some sub-band is collapsed (IsCollapsed true). Clicking clears
         // the flag on every sub-band.
         if (band.GetSectionBands(this.Designer).Any(b_ => b_.IsCollapsed))
             cmdExpandAll.Click += (s_, e_) => band.GetSectionBands(this.Designer).ToList().ForEach(b_ => b_.IsCollapsed = false);
@@ -62,7 +62,7 @@ internal class InsertionMarkersForRow : VisualObjectDesigner2
 
         C1Command cmdCollapseAll = new C1Command();
         cmdCollapseAll.Text = Strings.VisualObjectDesigner.Collapse;
-        // Collapse is enabled only if some sub-band is open. Clicking sets Expanded on every
+        // Collapse is enabled only if some sub-band is open. Clicking sets IsCollapsed on every
         // sub-band.
         if (band.GetSectionBands(this.Designer).Any(b_ => !b_.IsCollapsed))
             cmdCollapseAll.Click += (s_, e_) => band.GetSectionBands(this.Designer).ToList().ForEach(b_ => b_.IsCollapsed = true);

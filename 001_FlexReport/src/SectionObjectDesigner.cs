@@ -62,8 +62,7 @@ internal class SectionObjectDesigner : VisualObjectDesigner2
         // Bands must hold a band for this subsection when the menu is built. The lambdas below
         // keep this band instance.
         ReportBand band = this.Designer.Bands.Find(b_ => b_.Layout.Designer == this);
-        // Here Expand clears Expanded and Collapse sets it, so Expanded stands for the collapsed
-        // state throughout these menus.
+        // Here Expand clears IsCollapsed and Collapse sets it, throughout these menus.
         if (band.IsCollapsed)
         {
             cmdExpand.Text = Strings.VisualObjectDesigner.Expand;

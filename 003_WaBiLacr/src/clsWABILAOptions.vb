@@ -131,7 +131,7 @@ Public Class clsWABILAOptions
                 Return ""
             End If
             Dim doc As System.Xml.Linq.XDocument = XDocument.Load(_PathOptions)
-            ' A missing element yields Nothing, which CInt, CDbl and CBool turn into 0 or False
+            ' A missing element yields Nothing, which CInt, Val and CBool turn into 0 or False
             ' without throwing. Text that does not convert throws and ends in the Catch.
             registration_key = doc.<wabila_options>.<registration_key>.Value
             last_projects_number = CInt(doc.<wabila_options>.<last_projects>.@number)

@@ -124,7 +124,7 @@ Public Class Form_unbebauterZustand
                         rbtnGWNeu.Checked = False
                         rbtnFläche.Checked = False
                         grpBerechnung.Enabled = True
-                        ' The sub-area tab is shown only for Bilanz_Fläche.
+                        ' The sub-area tab is shown only for ListeFlächen.
                         C1DockingTabPage_EingabeFlächen.TabVisible = False
                     Case Definitionen.BerechnungUnbebauterZustand.EineFläche_GWNeu
                         rbtnEingabe.Checked = False
@@ -314,7 +314,7 @@ Public Class Form_unbebauterZustand
 
     ''' <summary>
     ''' Setting Checked here raises FleachenRBTN, which writes the method back to the item and
-    ''' recalculates it. Any method other than Eingabe_Bilanz shows as GWNeu.
+    ''' recalculates it. Any method other than EineFläche_fixedFactors shows as GWNeu.
     ''' </summary>
     Private Sub InputDataNavigator_positionChanges()
         If InputDataNavigator1.Position < 0 Then Exit Sub ' No items in list

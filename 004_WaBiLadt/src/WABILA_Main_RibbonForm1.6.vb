@@ -314,8 +314,8 @@ Partial Public Class WABILA_Main_RibbonForm1
                         If Not sE.Fehlermeldung = "" Then
                             .Item(i, 0) = "Fehler!"
                         Else
-                            ' WB elements get a hollow marker and all others a filled one. For
-                            ' example, row 3 of type WB shows "3 ○".
+                            ' Measures (Maßnahme) get a hollow marker and all others a filled one. For
+                            ' example, row 3 of a measure shows "3 ○".
                             If sE.ObjektTyp = Definitionen.FlRWB.Maßnahme Then
                                 .Item(i, 0) = i.ToString & " ○"
                             Else

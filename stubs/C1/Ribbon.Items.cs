@@ -233,11 +233,9 @@ namespace C1.Win.Ribbon
             var r = new RadioButton { Appearance = Appearance.Button, FlatStyle = FlatStyle.Flat, TextAlign = ContentAlignment.MiddleCenter };
             r.FlatAppearance.BorderSize = 0;
             r.FlatAppearance.CheckedBackColor = Color.FromArgb(245, 246, 248);
-            r.CheckedChanged += (s, e) => { if (r.Checked && r.Parent?.Parent?.Parent is C1Ribbon ribbon) Select(ribbon); };
+            r.CheckedChanged += (s, e) => { if (r.Checked) C1Ribbon.Of(r)?.ShowTab(this); };
             return Register(r);
         }
-
-        internal void Select(C1Ribbon ribbon) => ribbon.ShowTab(this);
 
         internal override void Sync(Control v)
         {

@@ -110,7 +110,7 @@ namespace C1.Win.Ribbon
             }
             if (qat != null)
                 m.Items.Add(qat.BelowRibbon ? "Schnellzugriff über dem Menüband" : "Schnellzugriff unter dem Menüband", null,
-                    (s, e) => { qat.BelowRibbon = !qat.BelowRibbon; PerformLayout(); });
+                    (s, e) => qat.BelowRibbon = !qat.BelowRibbon);
             m.Items.Add(new ToolStripMenuItem("Menüband minimieren", null, (s, e) => Minimized = !Minimized) { Checked = minimized });
             m.Show(at, p);
         }
@@ -193,7 +193,7 @@ namespace C1.Win.Ribbon
             RibbonItem.Fill(tabHeads, Tabs.OfType<RibbonTab>().Select(t => t.HeadView()));
             RibbonItem.Fill(body, Tabs.OfType<RibbonTab>().Select(t => t.View()));
             if (!Tabs.Contains(SelectedTab)) SelectedTab = Tabs.OfType<RibbonTab>().FirstOrDefault();
-            SelectedTab?.Select(this);
+            if (SelectedTab != null) ShowTab(SelectedTab);
         }
 
         /// <summary>Shows this tab's groups and marks its header.</summary>

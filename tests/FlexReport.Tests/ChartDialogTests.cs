@@ -10,6 +10,7 @@ using System.Runtime.ExceptionServices;
 using System.Threading;
 using System.Windows.Forms;
 using C1.Win.FlexReport;
+using static FlexReport.Tests.Host;
 using C1.Win.FlexReport.Chart;
 using C1.Win.FlexReport.FlexObjectDesigners.Chart;
 using C1.Win.FlexReport.FlexObjectDesigners.Common;
@@ -84,23 +85,6 @@ namespace FlexReport.Tests
         }
 
         static void Click(ToolStripItem item) => Click(item.Owner, new Point(item.Bounds.X + 5, item.Bounds.Y + 5));
-
-        /// <summary>Runs answer on the next window of type T that opens (a picker drops down, a dialog shows).</summary>
-        static void OnNext<T>(Action<T> answer) where T : Form
-        {
-            var open = Application.OpenForms.Cast<Form>().ToList();
-            var t = new System.Windows.Forms.Timer { Interval = 50 };
-            t.Tick += (s, e) =>
-            {
-                var f = Application.OpenForms.OfType<T>().FirstOrDefault(x => x.Visible && !open.Contains(x));
-                if (f == null) return;
-                t.Dispose();
-                try { answer(f); }
-                // A window left open (no answer given, or the answer failed) is closed.
-                finally { if (f.Visible && f.DialogResult == DialogResult.None) f.Close(); }
-            };
-            t.Start();
-        }
 
         [Fact]
         public void DataEditorEditsACopyThatOkWritesBackAsOneUndoStep()

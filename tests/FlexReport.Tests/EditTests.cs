@@ -1,5 +1,4 @@
 // Editing in place, tooltips, context menus and double-click, as the host joins them.
-using System.Drawing;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -63,7 +62,7 @@ namespace FlexReport.Tests
                 h.Rect("Description");
                 h.Key(Keys.F2);
                 var editor = h.D.ActiveInplaceEditor;
-                OnNextDialog(f =>
+                OnNext<Form>(f =>
                 {
                     f.Controls.OfType<TextBox>().Single().Text = "UnitPrice*2";
                     f.Controls.OfType<Button>().Single().PerformClick();
@@ -127,7 +126,7 @@ namespace FlexReport.Tests
             using (var h = new Host())
             {
                 h.D.SelectField(h.Field("Price"), true, true);
-                OnNextDialog(f =>
+                OnNext<Form>(f =>
                 {
                     f.Controls.OfType<TextBox>().Single().Text = "UnitPrice * 2";
                     f.Controls.OfType<Button>().Single().PerformClick();

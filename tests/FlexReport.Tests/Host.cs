@@ -81,16 +81,19 @@ namespace FlexReport.Tests
             state[(int)Keys.ControlKey] = (byte)(down ? 0x80 : 0);
         }
 
-        /// <summary>Answers the next modal window that shows, so no dialog stays open.</summary>
-        public static void OnNextDialog(Action<Form> answer)
+        /// <summary>Runs answer on the next window of type T that opens (a picker drops down, a dialog shows).</summary>
+        public static void OnNext<T>(Action<T> answer) where T : Form
         {
+            var open = Application.OpenForms.Cast<Form>().ToList();
             var t = new Timer { Interval = 50 };
             t.Tick += (s, e) =>
             {
-                var f = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.Modal && x.Visible);
+                var f = Application.OpenForms.OfType<T>().FirstOrDefault(x => x.Visible && !open.Contains(x));
                 if (f == null) return;
                 t.Dispose();
-                answer(f);
+                try { answer(f); }
+                // A window left open (no answer given, or the answer failed) is closed.
+                finally { if (f.Visible && f.DialogResult == DialogResult.None) f.Close(); }
             };
             t.Start();
         }

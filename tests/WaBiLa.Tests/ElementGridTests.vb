@@ -1,4 +1,3 @@
-Imports WaBiLa_cr
 Imports WaBiLa_dt
 
 ''' <summary>The element grid: add, insert, delete, edit in the cells, and move rows by dragging.</summary>

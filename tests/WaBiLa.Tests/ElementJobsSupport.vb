@@ -46,9 +46,4 @@ Public NotInheritable Class ElementJobs
         cb.SelectedIndex = cb.FindStringExact(text)
         CallPrivate(cb, "OnSelectionChangeCommitted", EventArgs.Empty)
     End Sub
-
-    ''' <summary>The topmost modal dialog, e.g. a message box over a program dialog.</summary>
-    Public Shared Function TopDialog() As Form
-        Return Application.OpenForms.Cast(Of Form)().Last(Function(x) x.Modal AndAlso x.Visible)
-    End Function
 End Class

@@ -35,7 +35,7 @@ Public Class ElementParameterTests
         ElementJobs.TypeInto(g, 1, "ElementTypCaption", "Vegetation: Hausgärten")
         ElementJobs.TypeInto(g, 1, "Groesse_m2", "300")
         Dim garden = WABILA_Main_RibbonForm1.project.VariantenListe(0).SystemelementeListe(0)
-        Dim refusal = "", shownA As Decimal, before = "", moved = ""
+        Dim shownA As Decimal, before = "", moved = ""
         Using d As New DialogAnswerer(
             New Action(Of Form)(
                 Sub(p)
@@ -43,11 +43,7 @@ Public Class ElementParameterTests
                     ElementJobs.Enter(CType(p, Form_ParameterVegetation).InputNumericBox_Nadel, "10")   ' 110 %
                     p.BeginInvoke(New Action(AddressOf p.Close))
                 End Sub),
-            New Action(Of Form)(
-                Sub(p)
-                    refusal = ElementJobs.TopDialog().Text                      ' the message box over the form
-                    DialogAnswerer.Press(ElementJobs.TopDialog(), DialogResult.OK)
-                End Sub),
+            DialogResult.OK,                                                    ' the message box over the form
             New Action(Of Form)(
                 Sub(p)
                     Dim v As Form_ParameterVegetation = p
@@ -59,8 +55,8 @@ Public Class ElementParameterTests
                     p.BeginInvoke(New Action(AddressOf p.Close))
                 End Sub))
             CallPrivate(f, "fg_Eingabe_CellButtonClick", g, New C1.Win.C1FlexGrid.RowColEventArgs(1, g.Cols("Paras").Index))
+            Assert.StartsWith("Fehler: ", d.Seen(1))
         End Using
-        Assert.Equal("Fehler", refusal)
         ' 10 % moved from Acker to Nadelwald (tables' rule): RD 54.8 → 50.2 mm, ETa 360 → 370 mm of P 800.
         Assert.Equal("0,0685 0,4815 0,45", before)
         Assert.Equal("0,06275 0,47475 0,4625", moved)

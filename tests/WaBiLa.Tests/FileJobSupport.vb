@@ -1,4 +1,3 @@
-Imports WaBiLa_cr
 Imports WaBiLa_dt
 
 ''' <summary>Answers for the dialogs of the file and variant jobs, and files for them.</summary>

@@ -30,12 +30,7 @@ Public Class OptionsTests
                         Next
                         p.BeginInvoke(New Action(Sub() CallPrivate(o.InputButton1, "OnClick", EventArgs.Empty)))   ' logo "..."
                     End Sub),
-                New Action(Of Form)(
-                    Sub(p)
-                        Dim fd = ElementJobs.TopDialog()                      ' the file dialog
-                        DialogAnswerer.AllControls(fd).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = logo
-                        DialogAnswerer.AllControls(fd).OfType(Of Button)().First(Function(c) c.Text = "Open").PerformClick()
-                    End Sub),
+                ChooseFile(logo),                                             ' the file dialog
                 New Action(Of Form)(
                     Sub(p)
                         CType(p, Form_Einstellungen).C1Button_OK.PerformClick()

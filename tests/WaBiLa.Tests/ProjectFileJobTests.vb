@@ -121,7 +121,7 @@ Public Class ProjectFileJobTests
         Dim layout = IO.Path.Combine(CStr(CallPrivate(f, "GetUserSettingsDir")), "RibbonLayout.xml")
         Dim start = Date.Now.AddSeconds(-2)
 
-        Using a As New DialogAnswerer(Click("Cancel"))
+        Using a As New DialogAnswerer(DialogResult.Cancel)
             CallPrivate(f, "BeendenToolStripMenuItem_Click", f, EventArgs.Empty)
             Assert.Single(a.Seen)
         End Using

@@ -20,24 +20,23 @@ Public Class RegistrationJobTests
         Dim f = StartMainForm(True)
         Dim storedKey = clsWABILAOptions.settings.registration_key
         Dim id = "", afterRemoval = "x"
-        Dim ok As Action(Of Form) = Sub(m) DialogAnswerer.Press(m, DialogResult.OK)
         Using answers As New DialogAnswerer(
             Click("Registrierung"),
             Sub(d)
                 id = Box(d, False).Text
                 Register("ABC-123-XYZ")(d)
-            End Sub, ok,
-            Register(""), ok,
+            End Sub, DialogResult.OK,
+            Register(""), DialogResult.OK,
             Sub(d)
                 Box(d, True).Text = "ABC-123-XYZ"
                 Click("Registrierung entfernen")(d)
-            End Sub, ok,
+            End Sub, DialogResult.OK,
             Sub(d)
                 afterRemoval = Box(d, True).Text
                 Click("Schließen")(d)
             End Sub,
             Click("OK"),
-            Sub(m) DialogAnswerer.Press(m, DialogResult.Yes))
+            DialogResult.Yes)
             CallPrivate(f, "RibbonButton_Ein_Registry_Click", f, EventArgs.Empty)
 
             Dim seen = answers.Seen

@@ -37,7 +37,7 @@ Public Class ReportJobTests
             End Sub,
             ChooseFile(TempPath("Wasserbilanz_Report.pdf")),
             DialogResult.OK,
-            Sub(print) DialogAnswerer.Press(print, DialogResult.OK),
+            DialogResult.OK,
             Sub(preview)
             End Sub)
             CallPrivate(f, "RibbonButton_EIN_Report_Click", f, EventArgs.Empty)

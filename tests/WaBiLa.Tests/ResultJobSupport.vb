@@ -27,8 +27,4 @@ Public Module ResultJobSupport
     Public Sub SetCell(f As WABILA_Main_RibbonForm1, row As Integer, col As String, value As Object)
         f.fg_eingabe(row, f.fg_eingabe.Cols(col).Index) = value
     End Sub
-
-    Public Function VariantNamed(name As String) As clsSystemVariante
-        Return WABILA_Main_RibbonForm1.project.VariantenListe.Single(Function(v) v.NameVariante = name)
-    End Function
 End Module

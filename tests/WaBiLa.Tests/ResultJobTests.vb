@@ -1,4 +1,3 @@
-Imports WaBiLa_cr
 Imports WaBiLa_dt
 
 Public Class ResultJobTests
@@ -10,8 +9,8 @@ Public Class ResultJobTests
     Public Sub StatusLabelsResultRowsAndSumRowFollowTheCalculation()
         Dim f = TwoVariants()
         Dim p = WABILA_Main_RibbonForm1.project
-        Dim b = VariantNamed("bebaut").BebauterZustand
-        Dim v2 = VariantNamed("Variante 2").BebauterZustand
+        Dim b = p.Variante("bebaut").BebauterZustand
+        Dim v2 = p.Variante("Variante 2").BebauterZustand
 
         ' the copy is the current variant: its row is highlighted, its shares are on the status bar
         Assert.Equal({"Referenz (unbebaut)", "bebaut", "Variante 2"}, ResultNames(f))

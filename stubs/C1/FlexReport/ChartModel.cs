@@ -759,7 +759,7 @@ namespace C1.Win.FlexReport
             if (changed && _updates == 0) OnPropertyChanged();
         }
 
-        /// <summary>Copies the chart definition of source (position and name too unless chartOnly is false).</summary>
+        /// <summary>Copies the chart definition of source (position and name too unless withGeometry is false).</summary>
         public void AssignFrom(ChartField source, bool withGeometry = true)
         {
             if (source == null) return;

@@ -106,7 +106,7 @@ namespace C1.Win.FlexReport.Serialization
             var text = ToText(obj, s);
             if (text != null || IsScalar(obj.GetType())) { e.SetAttributeValue("v", text); return e; }
             // A subreport that is not embedded is left out: it reads back as none.
-            if (obj is C1FlexReport rep && s != null && !s.EmbedSubReports) { e.SetAttributeValue("null", "1"); return e; }
+            if (obj is C1FlexReport && s != null && !s.EmbedSubReports) { e.SetAttributeValue("null", "1"); return e; }
             WriteProperties(e, obj, s);
             return e;
         }

@@ -307,8 +307,6 @@ namespace C1.Win.FlexReport
     /// </summary>
     public partial class C1FlexReport
     {
-        private int _updates;
-
         public C1FlexReport()
         {
             Sections = new SectionCollection(this);
@@ -333,8 +331,8 @@ namespace C1.Win.FlexReport
         /// <summary>All fields of all sections (a snapshot; add fields through a subsection).</summary>
         public FieldCollection Fields => new FieldCollection(Sections.SelectMany(s => s.SubSections).SelectMany(ss => ss.Fields));
 
-        public void BeginUpdate() { _updates++; }
-        public void EndUpdate() { if (_updates > 0) _updates--; }
+        public void BeginUpdate() { }
+        public void EndUpdate() { }
 
         public string ValueToString(object value) => value == null ? string.Empty : Convert.ToString(value, ActualCulture);
 
@@ -404,7 +402,6 @@ namespace C1.Win.FlexReport
         {
             var list = SubSection?.Fields;
             if (list == null) return;
-            var owner = SubSection;
             list.Remove(this);
             if (front) list.Add(this); else list.Insert(0, this);
         }

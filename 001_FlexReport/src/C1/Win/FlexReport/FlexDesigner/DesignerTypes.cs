@@ -109,9 +109,7 @@ namespace C1.Win.FlexReport.FlexDesigner
 	/// </summary>
 	public class UserPrefs
 	{
-		private readonly C1FlexReportDesigner _designer;
-
-		public UserPrefs(C1FlexReportDesigner designer) { _designer = designer; }
+		public UserPrefs(C1FlexReportDesigner designer) { }
 
 		/// <summary>The preferences the designer's colours are made from.</summary>
 		public static readonly UserPrefs Default = new UserPrefs(null);
@@ -148,15 +146,13 @@ namespace C1.Win.FlexReport.FlexDesigner
 	/// <summary>The designer's state that a host may keep between sessions.</summary>
 	public class UserState
 	{
-		private readonly C1FlexReportDesigner _designer;
-		public UserState(C1FlexReportDesigner designer) { _designer = designer; }
+		public UserState(C1FlexReportDesigner designer) { }
 	}
 
 	/// <summary>The designer's state that is kept only while it runs.</summary>
 	public class TransientState
 	{
-		private readonly C1FlexReportDesigner _designer;
-		public TransientState(C1FlexReportDesigner designer) { _designer = designer; }
+		public TransientState(C1FlexReportDesigner designer) { }
 	}
 
 	/// <summary>The commands a selected object offers (e.g. for a context menu).</summary>
