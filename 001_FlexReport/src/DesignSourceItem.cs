@@ -79,17 +79,11 @@ internal class DesignSourceItem : VisualObjectDesigner2
     }
 
     /// <summary>
-    /// The designer item of a field: the one the designer shows, or, without a designer, a new one
-    /// for the field. Null for no field.
+    /// A new designer item for the field (its callers pass no designer). Null for no field.
     /// </summary>
     public static DesignSourceItem GetDesignerInfo(C1FlexReportDesigner designer, FieldBase field)
     {
-        if (field == null)
-            return null;
-        VisualObjectDesigner2 view;
-        if (designer != null && designer.VisualObjectViews.TryGetValue(field, out view))
-            return view as DesignSourceItem;
-        return Create(designer, field);
+        return field == null ? null : Create(designer, field);
     }
 
     public FieldBase Field => (FieldBase)VisualObject;

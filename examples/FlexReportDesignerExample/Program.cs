@@ -181,10 +181,7 @@ namespace FlexReportDesignerExample
         void OnCreateField(object sender, CreateFieldEventArgs e)
         {
             var f = ((Func<FieldBase>)e.CreateFieldInfo)();
-            var fields = Designer.Report.Fields;
-            int n = fields.Count + 1;
-            while (fields.Contains(f.GetType().Name + n)) n++;
-            f.Name = f.GetType().Name + n;
+            f.Name = DesignerUtil.MakeUniqueFieldName(Designer.Report, f.GetType().Name, false);
             f.Left = e.FieldBounds.X; f.Top = e.FieldBounds.Y; f.Width = e.FieldBounds.Width; f.Height = e.FieldBounds.Height;
             e.SubSection.Fields.Add(f);
             Designer.UpdateFromReport();

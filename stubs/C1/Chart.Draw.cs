@@ -9,7 +9,7 @@ namespace C1.Win.C1Chart
 {
     public partial class C1Chart
     {
-        static readonly Color[] PaletteDefault = { Color.SteelBlue, Color.DarkOrange, Color.SeaGreen, Color.Firebrick,
+        internal static readonly Color[] PaletteDefault = { Color.SteelBlue, Color.DarkOrange, Color.SeaGreen, Color.Firebrick,
             Color.MediumPurple, Color.Goldenrod, Color.Teal, Color.SlateGray };
         static readonly Color[] PaletteBright = { Color.RoyalBlue, Color.OrangeRed, Color.ForestGreen, Color.DarkViolet,
             Color.Gold, Color.DeepSkyBlue, Color.Sienna, Color.DimGray };

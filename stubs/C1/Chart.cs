@@ -6,7 +6,6 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.Globalization;
-using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 
@@ -73,7 +72,7 @@ namespace C1.Win.C1Chart
         public void BeginInit() { }
         public void EndInit() { Invalidate(); }
 
-        /// <summary>Renders the chart off-screen at the given size, whatever the control's own size.</summary>
+        /// <summary>Renders the chart off-screen at the given size, whatever the control's own size (the image drawn; format is not needed for that).</summary>
         public Image GetImage(ImageFormat format, Size size)
         {
             var bmp = new Bitmap(Math.Max(1, size.Width), Math.Max(1, size.Height));
@@ -82,11 +81,7 @@ namespace C1.Win.C1Chart
                 g.Clear(BackColor.A == 0 ? Color.White : BackColor);
                 Render(g, new Rectangle(Point.Empty, bmp.Size));
             }
-            if (format == null) return bmp;
-            var ms = new MemoryStream();
-            bmp.Save(ms, format);
-            bmp.Dispose();
-            return Image.FromStream(ms);
+            return bmp;
         }
 
         protected override void OnPaint(PaintEventArgs e)

@@ -436,7 +436,7 @@ namespace C1.Win.FlexReport.Chart
     /// <summary>The colours of series: the palette, or shades of the data colour, spread over a count.</summary>
     public class ColorGenerator
     {
-        private static readonly Color[] Standard = { Color.SteelBlue, Color.DarkOrange, Color.SeaGreen, Color.Firebrick, Color.MediumPurple, Color.Goldenrod, Color.Teal, Color.SlateGray };
+        private static readonly Color[] Standard = C1.Win.C1Chart.C1Chart.PaletteDefault;
         private readonly ColorGeneration _generation;
         private readonly Color _dataColor;
         private readonly Color[] _palette;
