@@ -93,6 +93,14 @@ namespace FlexReport.Tests
                 h.D.DoDeleteSubSection();
                 Assert.Equal(new[] { first }, detail.SubSections);
                 Assert.Equal(7, h.D.Bands.Count);
+                // The footer's only subsection stays and keeps the selection when a band before it goes.
+                h.D.SelectSubSection(first, true, true);
+                h.D.DoAddSubSection(720);
+                h.D.SelectSubSection(h.Report.Sections[SectionTypeEnum.Footer].SubSections[0], true, true);
+                h.D.SelectSubSection(detail.SubSections[1], false, false);
+                h.Key(Keys.Delete);
+                Assert.Equal(new[] { first }, detail.SubSections);
+                Assert.Equal(SectionTypeEnum.Footer, h.D.GetCurrentSection().Type);
             }
         }
 

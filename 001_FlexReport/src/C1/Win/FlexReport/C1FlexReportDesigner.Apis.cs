@@ -1442,9 +1442,15 @@ namespace C1.Win.FlexReport
                     {
                         RemoveItem(b, i);
                     }
-                    else if (RemoveBand(b) && b == snap)
+                    else if (RemoveBand(b))
                     {
-                        snap = -1;
+                        if (b == snap)
+                            snap = -1;
+                        else if (b < snap)
+                            snap--;
+
+                        if (b < defaultBand)
+                            defaultBand--;
                     }
                 }
             }
