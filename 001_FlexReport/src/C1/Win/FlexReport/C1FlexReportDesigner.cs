@@ -370,7 +370,6 @@ namespace C1.Win.FlexReport
 				var layoutWidth = GetLayoutWidth();
 
 				var xoffset = (int)System.Math.Round(-scrollOffset.X);
-				horizontalScrollBar.Value = xoffset;
 
 				if ((layoutWidth <= ContentRect.Width/2) && (xoffset <= 0))
 				{
@@ -384,6 +383,7 @@ namespace C1.Win.FlexReport
 					horizontalScrollBar.LargeChange = System.Math.Min(ContentRect.Width / 2, horizontalScrollBar.Maximum);
 					horizontalScrollBar.Enabled = true;
 				}
+				horizontalScrollBar.Value = xoffset > horizontalScrollBar.Maximum ? horizontalScrollBar.Maximum : xoffset;
 			}
 		}
 
