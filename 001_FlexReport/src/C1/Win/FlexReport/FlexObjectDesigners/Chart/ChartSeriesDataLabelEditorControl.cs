@@ -63,7 +63,7 @@ namespace C1.Win.FlexReport.FlexObjectDesigners.Chart
         void cmbText_DrawItem(object sender, DrawItemEventArgs e)
         {
             e.DrawBackground();
-            DataLabelTextItem item = cmbText.Items[e.Index] as DataLabelTextItem;
+            DataLabelTextItem item = e.Index < 0 ? null : cmbText.Items[e.Index] as DataLabelTextItem;
             if (item == null)
                 return;
 

@@ -143,7 +143,7 @@ namespace C1.Win.FlexReport.FlexObjectDesigners
 
         private void CmbExpression_DrawItem(object sender, DrawItemEventArgs e)
         {
-            if(!(cmbExpression.Items[e.Index] is IScriptValueListItem item))
+            if(e.Index < 0 || !(cmbExpression.Items[e.Index] is IScriptValueListItem item))
                 return;
 
             string text = item.DisplayText;
