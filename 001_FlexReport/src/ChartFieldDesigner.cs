@@ -57,9 +57,9 @@ class ChartFieldDesigner : ChartFieldDesignerBase
 		}
 		else
 		{
-			// Deeper counters restart at zero for each value at this level, since the array is
+			// This level's counter and deeper ones restart at zero on each call, since the array is
 			// shared across recursion.
-			for(int k = depth + 1; k < indices.Length; k++)
+			for(int k = depth; k < indices.Length; k++)
 				indices[k] = 0;
 			for(int i = 0; i < count; i++)
 			{
@@ -119,7 +119,7 @@ class ChartFieldDesigner : ChartFieldDesignerBase
 			return;
 		}
 
-		for(int k = depth + 1; k < indices.Length; k++)
+		for(int k = depth; k < indices.Length; k++)
 			indices[k] = 0;
 		for(int i = 0; i < count; i++)
 		{

@@ -2,6 +2,7 @@
 // bands and the grid.
 using System.Drawing;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using C1.Win.FlexReport;
 using C1.Win.FlexReport.FlexDesigner;
@@ -128,6 +129,24 @@ namespace FlexReport.Tests
                 Assert.True(PaperColours(h) > 1);
                 h.D.GridControl.Visible = false;
                 Assert.Equal(1, PaperColours(h));
+            }
+        }
+
+        [Fact]
+        public void AFlexChartPreviewsEveryCombinationOfItsCategoryGroups()
+        {
+            using (var h = new Host())
+            {
+                var f = new FlexChartField { Name = "Grouped", Left = 0, Top = 500, Width = 4000, Height = 1200 };
+                f.Series.Add(new C1.Win.FlexReport.FlexChart.Series());
+                for (int i = 0; i < 3; i++) f.CategoryGroups.Add(new C1.Win.FlexReport.FlexChart.ChartGroup());
+                h.Report.Sections[SectionTypeEnum.Detail].SubSections[0].Fields.Add(f);
+                h.D.UpdateFromReport();
+                PaperColours(h);
+                var item = h.D.Bands.SelectMany(b => b.Items).Single(p => p.Item.Field == f).Item.Designer;
+                var chart = (C1.Win.C1Document.FlexChart.Chart)typeof(ChartFieldDesignerBase).GetField("Chart", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(item);
+                // 4 top values, then 2 for each deeper group: 16 labels, none repeated.
+                Assert.Equal(16, chart.XItems.Distinct().Count());
             }
         }
     }
