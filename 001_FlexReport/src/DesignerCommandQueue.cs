@@ -85,7 +85,7 @@ internal class DesignerCommandQueue
             //save current pointer
             int curr = _currentPointer;//convenience
             Capture();
-            _currentPointer = curr;	//restore the pointer
+            _currentPointer = Math.Min(curr, _items.Count - 1);	//restore the pointer, allowing for a dropped oldest item
         }
         _currentPointer--;			//back the pointer up to the current state
 

@@ -165,6 +165,11 @@ namespace FlexReport.Tests
                 h.Key(Keys.Control | Keys.Y);
                 Assert.Equal("Courier New", h.D.GetFontName());
                 Assert.True(h.D.CanRedo);
+                // With the history full (40 steps), undo still takes back the last change.
+                for (float size = 11; size <= 51; size++)
+                    h.D.DoSetFontSize(size, true);
+                h.Key(Keys.Control | Keys.Z);
+                Assert.Equal(50f, h.D.GetFontSize());
             }
         }
 
