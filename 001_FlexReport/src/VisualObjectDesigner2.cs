@@ -181,7 +181,7 @@ internal abstract class VisualObjectDesigner2
 		double maxHeight = ctx.ActualBorder.BoundsPx.Height / 2;
 
 		RenderFlags opts = GetRenderFlags();
-		if ((opts & RenderFlags.RoundedCorners) == 0)
+		if ((opts & RenderFlags.RoundedCorners) != 0)
 		{
 			ctx.ActualBorder.CornerRadiusPx.TopLeftX = Math.Min(g.ToPixelsX(border.CornerRadius.TopLeftX, UnitTypeEnum.Pixels), maxWidth);
 			ctx.ActualBorder.CornerRadiusPx.TopLeftY = Math.Min(g.ToPixelsX(border.CornerRadius.TopLeftY, UnitTypeEnum.Pixels), maxHeight);
