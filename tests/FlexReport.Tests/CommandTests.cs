@@ -93,6 +93,14 @@ namespace FlexReport.Tests
                 h.D.DoDeleteSubSection();
                 Assert.Equal(new[] { first }, detail.SubSections);
                 Assert.Equal(7, h.D.Bands.Count);
+                // The footer's only subsection stays and keeps the selection when a band before it goes.
+                h.D.SelectSubSection(first, true, true);
+                h.D.DoAddSubSection(720);
+                h.D.SelectSubSection(h.Report.Sections[SectionTypeEnum.Footer].SubSections[0], true, true);
+                h.D.SelectSubSection(detail.SubSections[1], false, false);
+                h.Key(Keys.Delete);
+                Assert.Equal(new[] { first }, detail.SubSections);
+                Assert.Equal(SectionTypeEnum.Footer, h.D.GetCurrentSection().Type);
             }
         }
 
@@ -157,6 +165,11 @@ namespace FlexReport.Tests
                 h.Key(Keys.Control | Keys.Y);
                 Assert.Equal("Courier New", h.D.GetFontName());
                 Assert.True(h.D.CanRedo);
+                // With the history full (40 steps), undo still takes back the last change.
+                for (float size = 11; size <= 51; size++)
+                    h.D.DoSetFontSize(size, true);
+                h.Key(Keys.Control | Keys.Z);
+                Assert.Equal(50f, h.D.GetFontSize());
             }
         }
 
