@@ -132,7 +132,7 @@ namespace C1.Win.FlexReport
         }
 
         /// <summary>
-        /// Ensures band properties consistent with the geometry of real bricks in report.
+        /// Ensures band properties consistent with the geometry of real items in report.
         /// </summary>
         public void ValidateReportGeometry()
         {
@@ -455,19 +455,19 @@ namespace C1.Win.FlexReport
 
             DesignTarget pri = selectionManager.PrimarySelection;
 
-            int iband, ibrick;
-            if (!pri.GetBandAndModelIndices(this, out iband, out ibrick))
+            int iband, iitem;
+            if (!pri.GetBandAndModelIndices(this, out iband, out iitem))
                 return null;
 
             // Every selected target must lie in one of the bands of the primary's section. One
             // target from another section makes the result null.
-            var brickIds = bands[iband].GetSectionBands(this).Select((b_) => b_.Target).ToArray();
+            var sectionBandTargets = bands[iband].GetSectionBands(this).Select((b_) => b_.Target).ToArray();
 
             if (pri.IsBand)
             {
                 foreach (DesignTarget sel in selectionManager.SelectedBands)
                 {
-                    if (!brickIds.Contains(sel))
+                    if (!sectionBandTargets.Contains(sel))
                         return null;
                 }
             }
@@ -479,7 +479,7 @@ namespace C1.Win.FlexReport
                     if (!sel.GetBandAndModelIndices(this, out ib, out ib2))
                         return null;
 
-                    if (!(brickIds.Contains(bands[ib].Target)))
+                    if (!(sectionBandTargets.Contains(bands[ib].Target)))
                         return null;
                 }
             }
@@ -654,12 +654,12 @@ namespace C1.Win.FlexReport
                     }
 
                     // select containing subsection
-                    var pat = bands.Find((band_) =>
+                    var containingBand = bands.Find((band_) =>
                     {
-                        return band_.Items.Any(brick_ => brick_.Content == selectionManager.PrimarySelection);
+                        return band_.Items.Any(item_ => item_.Content == selectionManager.PrimarySelection);
                     });
 
-                    selectionManager.SelectBand(pat.Target, true, true);
+                    selectionManager.SelectBand(containingBand.Target, true, true);
                 }
                 else if (selectionManager.PrimarySelection.IsBand)
                 {
@@ -737,14 +737,14 @@ namespace C1.Win.FlexReport
         /// <param name="primary">Whether select marks object as primary selection.</param>
         public bool SelectSubSection(SubSection subSection, bool clear, bool primary)
         {
-            var tupl = bands.Find((band_) =>
+            var band = bands.Find((band_) =>
             {
                 return band_.Layout.Section == subSection;
             });
 
-            if (tupl != null)
+            if (band != null)
             {
-                selectionManager.SelectBand(tupl.Target, clear, primary);
+                selectionManager.SelectBand(band.Target, clear, primary);
                 return true;
             }
 
@@ -759,14 +759,14 @@ namespace C1.Win.FlexReport
         /// <param name="primary">Whether select marks object as primary selection.</param>
         public bool SelectSection(Section section, bool clear, bool primary)
         {
-            var tupl = bands.Find((band_) =>
+            var band = bands.Find((band_) =>
             {
                 return band_.Layout.Context.ReportSection == section;
             });
 
-            if (tupl != null)
+            if (band != null)
             {
-                selectionManager.SelectBandGroup(tupl.Target, clear, primary);
+                selectionManager.SelectBandGroup(band.Target, clear, primary);
                 return true;
             }
 
@@ -808,7 +808,7 @@ namespace C1.Win.FlexReport
             var primary = selectionManager.PrimarySelection;
             selectionManager.ClearSelection();
 
-            var brickIds = new List<DesignTarget>();
+            var itemTargets = new List<DesignTarget>();
 
             if (selBands.Count > 0)
             {
@@ -817,7 +817,7 @@ namespace C1.Win.FlexReport
                     ReportBand band = bid.GetBand(this);
                     if (band != null)
                     {
-                        brickIds.AddRange(band.GetSectionBands(this).SelectMany(bnd_ => bnd_.Items.Select((brick_) => brick_.Content)));
+                        itemTargets.AddRange(band.GetSectionBands(this).SelectMany(bnd_ => bnd_.Items.Select((item_) => item_.Content)));
                     }
                 }
             }
@@ -828,7 +828,7 @@ namespace C1.Win.FlexReport
                     ReportBand band = bid.GetBand(this);
                     if (band != null)
                     {
-                        brickIds.AddRange(band.Items.Select((brick_) => brick_.Content));
+                        itemTargets.AddRange(band.Items.Select((item_) => item_.Content));
                     }
                 }
             }
@@ -839,25 +839,25 @@ namespace C1.Win.FlexReport
                 ReportBand band = primary.GetBand(this);
                 if (band != null)
                 {
-                    brickIds.AddRange(band.Items.Select((brick_) => brick_.Content));
+                    itemTargets.AddRange(band.Items.Select((item_) => item_.Content));
                 }
                 else
                 {
                     bands.ForEach((band_) =>
                     {
-                        brickIds.AddRange(band_.Items.Select((brick_) => brick_.Content));
+                        itemTargets.AddRange(band_.Items.Select((item_) => item_.Content));
                     });
                 }
             }
 
             // Compares the current selection with the computed scope. If Select All is repeated on
             // a selection that already covers the scope, it widens to every item in the report.
-            bool identical = selFields.Count == brickIds.Count;
+            bool identical = selFields.Count == itemTargets.Count;
             if (identical)
             {
                 for (int i = 0; i < selFields.Count; i++)
                 {
-                    if (!brickIds.Contains(selFields[i]))
+                    if (!itemTargets.Contains(selFields[i]))
                     {
                         identical = false;
                         break;
@@ -867,18 +867,18 @@ namespace C1.Win.FlexReport
 
             if (!identical)
             {
-                foreach (var brickId in brickIds)
+                foreach (var itemTarget in itemTargets)
                 {
-                    selectionManager.SelectBand(brickId, false, false);
+                    selectionManager.SelectBand(itemTarget, false, false);
                 }
             }
             else
             {
                 foreach (var band in bands)
                 {
-                    foreach (var brick in band.Items)
+                    foreach (var item in band.Items)
                     {
-                        selectionManager.SelectBand(brick.Content, false, false);
+                        selectionManager.SelectBand(item.Content, false, false);
                     }
                 }
             }
@@ -1196,13 +1196,13 @@ namespace C1.Win.FlexReport
             {
                 // With no selected subsections, highlighted sections are expanded or collapsed as
                 // a whole, including all their bands.
-                var selectedRooms = selectionManager.HighlightedBands.Select(b_ => b_.GetBand(this));
+                var highlightedBands = selectionManager.HighlightedBands.Select(b_ => b_.GetBand(this));
 
-                if (selectedRooms.Any())
+                if (highlightedBands.Any())
                 {
-                    foreach (var room in selectedRooms)
+                    foreach (var highlighted in highlightedBands)
                     {
-                        foreach (var band in room.GetSectionBands(this))
+                        foreach (var band in highlighted.GetSectionBands(this))
                         {
                             band.IsCollapsed = collapse;
                         }
@@ -1264,19 +1264,19 @@ namespace C1.Win.FlexReport
 
                     if (bid.IsField)
                     {
-                        var brick = band.Items[i];
+                        var item = band.Items[i];
                         // Each size is clamped to 0, so a large negative delta collapses an item
                         // instead of giving it a negative size.
-                        brick.Item.SetSize(Math.Max(brick.Item.Bounds.Width + dx, 0), Math.Max(brick.Item.Bounds.Height + dy, 0));
+                        item.Item.SetSize(Math.Max(item.Item.Bounds.Width + dx, 0), Math.Max(item.Item.Bounds.Height + dy, 0));
                     }
                     else
                     {
                         // For a band target, dy changes the subsection height and dx changes the
                         // width of the containing section context. With several selected bands,
                         // each one applies dx again.
-                        var room = band.Layout;
-                        room.SetHeight(Math.Max(band.Height + dy, 0));
-                        room.Context.SetWidth(Math.Max(room.Context.Width + dx, 0));
+                        var layout = band.Layout;
+                        layout.SetHeight(Math.Max(band.Height + dy, 0));
+                        layout.Context.SetWidth(Math.Max(layout.Context.Width + dx, 0));
                     }
                 }
             }
@@ -1316,29 +1316,29 @@ namespace C1.Win.FlexReport
             suspendDepth++;
             // Only items are moved. Selected bands are skipped, and targets whose indices can't be
             // resolved give null and are ignored.
-            foreach (var defTuple in selectionManager.SelectedBands.Where(id_ => id_.IsField)
+            foreach (var indices in selectionManager.SelectedBands.Where(id_ => id_.IsField)
                 .Select(bid_ => bid_.GetBandAndModelIndices(this)))
             {
-                if (defTuple != null)
+                if (indices != null)
                 {
-                    var band = bands[defTuple.Item1];
-                    var brick = band.Items[defTuple.Item2];
-                    var rc = brick.Item.Bounds;
+                    var band = bands[indices.Item1];
+                    var item = band.Items[indices.Item2];
+                    var rc = item.Item.Bounds;
                     if (!tiled)
                     {
-                        brick.Item.SetLocation(rc.X + dx, rc.Y + dy);
+                        item.Item.SetLocation(rc.X + dx, rc.Y + dy);
                     }
                     else
                     {
-                        // Tiled move works on the brick's vertical centre: y is the new top plus
-                        // half the height, so the brick changes band only when its midpoint
-                        // crosses a band boundary. For example a 200-high brick moved to top 950
+                        // Tiled move works on the item's vertical centre: y is the new top plus
+                        // half the height, so the item changes band only when its midpoint
+                        // crosses a band boundary. For example a 200-high item moved to top 950
                         // has its centre at 1050.
                         float y = rc.Y + dy;
-                        float bricky = rc.Height / 2f;
-                        int bandId = defTuple.Item1;
+                        float halfHeight = rc.Height / 2f;
+                        int bandId = indices.Item1;
 
-                        y += bricky;
+                        y += halfHeight;
 
                         if (dy > 0)
                         {
@@ -1357,20 +1357,20 @@ namespace C1.Win.FlexReport
                                 bandybottom += bands[bandId].Height;
                             }
 
-                            // A brick is never moved into a collapsed band. Then it stays in its
+                            // An item is never moved into a collapsed band. Then it stays in its
                             // own band and is only shifted by dx and dy.
-                            if (bandId != defTuple.Item1 && !bands[bandId].IsCollapsed)
+                            if (bandId != indices.Item1 && !bands[bandId].IsCollapsed)
                             {
                                 // Rebases y to the target band's own top. bandybottom minus that
                                 // band's height is the offset of its top from the source band's
                                 // top, so subtracting it gives a y local to the target band.
                                 y += bands[bandId].Height - bandybottom;
-                                MoveItem(defTuple.Item1, defTuple.Item2, bandId);
+                                MoveItem(indices.Item1, indices.Item2, bandId);
                             }
 
-                            // bricky is subtracted again so the centre-based y becomes the brick's
+                            // halfHeight is subtracted again so the centre-based y becomes the item's
                             // new top.
-                            brick.Item.SetLocation(rc.X + dx, y - bricky);
+                            item.Item.SetLocation(rc.X + dx, y - halfHeight);
                         }
                         else if (dy < 0)
                         {
@@ -1394,21 +1394,21 @@ namespace C1.Win.FlexReport
                                 bandytop -= bands[bandId].Height;
                             }
 
-                            if (bandId != defTuple.Item1 && !bands[bandId].IsCollapsed)
+                            if (bandId != indices.Item1 && !bands[bandId].IsCollapsed)
                             {
                                 // bandytop is negative here, so subtracting it turns y into a
                                 // coordinate local to the target band's top.
                                 y -= bandytop;
-                                MoveItem(defTuple.Item1, defTuple.Item2, bandId);
+                                MoveItem(indices.Item1, indices.Item2, bandId);
                             }
 
-                            brick.Item.SetLocation(rc.X + dx, y - bricky);
+                            item.Item.SetLocation(rc.X + dx, y - halfHeight);
                         }
                         else
                         {
-                            // With dy equal to zero the brick can't cross bands, so this is a
+                            // With dy equal to zero the item can't cross bands, so this is a
                             // plain horizontal shift.
-                            brick.Item.SetLocation(rc.X + dx, rc.Y + dy);
+                            item.Item.SetLocation(rc.X + dx, rc.Y + dy);
                         }
                     }
                 }
