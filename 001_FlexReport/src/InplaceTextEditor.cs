@@ -18,7 +18,7 @@ using C1.Util.DX.Direct2D;
 		private C1FlexReportDesigner _designer;
 		private FieldLayoutItem _fld;
 		private bool _editing;
-		private bool _closeHalf;
+		private bool _editEnded;
 
 		public InplaceTextEditor(C1FlexReportDesigner designer)
 		{
@@ -34,16 +34,16 @@ using C1.Util.DX.Direct2D;
 			designer.Controls.Add(this);
 		}
 
-    public void BeginEdit(DesignTarget ua, char pressedChar)
+    public void BeginEdit(DesignTarget target, char pressedChar)
     {
       int iSecIdx; int fieldIdx;
       // Editing only starts when the target hits a field whose designer allows
       // editing.
-      if (!ua.GetBandAndModelIndices(_designer, out iSecIdx, out fieldIdx))
+      if (!target.GetBandAndModelIndices(_designer, out iSecIdx, out fieldIdx))
         return;
 
-      DesignItemPainter sv = _designer.Bands[iSecIdx].Items[fieldIdx];
-      _fld = (FieldLayoutItem)sv.Item;
+      DesignItemPainter cell = _designer.Bands[iSecIdx].Items[fieldIdx];
+      _fld = (FieldLayoutItem)cell.Item;
       DesignSourceItem fieldModel = _fld.Designer;
 
       if (!fieldModel.CanEditText)
@@ -52,16 +52,16 @@ using C1.Util.DX.Direct2D;
       _editing = true;
       // Clearing this lets EndEdit run once for this session; later calls from focus loss or keys
       // then return early.
-      _closeHalf = false;
+      _editEnded = false;
 
-      DragOffset hr = new DragOffset();
-      hr.BandIndex = iSecIdx;
-      hr.Location = sv.Bounds.Location;
-      Point2F ptTopLeft = _designer.GetLocationPoint(hr);
+      DragOffset offset = new DragOffset();
+      offset.BandIndex = iSecIdx;
+      offset.Location = cell.Bounds.Location;
+      Point2F ptTopLeft = _designer.GetLocationPoint(offset);
 
-      hr.Location.X = sv.Bounds.Right;
-      hr.Location.Y = sv.Bounds.Bottom;
-      Point2F ptLowerRight = _designer.GetLocationPoint(hr);
+      offset.Location.X = cell.Bounds.Right;
+      offset.Location.Y = cell.Bounds.Bottom;
+      Point2F ptLowerRight = _designer.GetLocationPoint(offset);
 
       // The one-pixel offset moves the box inside the item's outline.
       Rectangle rc = new Rectangle(
@@ -127,9 +127,9 @@ using C1.Util.DX.Direct2D;
 		/// </summary>
 		public void EndEdit(bool cancel)
 		{
-			if (_closeHalf)
+			if (_editEnded)
 				return;
-			_closeHalf = true;
+			_editEnded = true;
 			_editing = false;
 
 			if (!cancel && _fld != null && _fld.Designer != null && 

@@ -145,7 +145,7 @@ internal class ParagraphEditor : RichTextBox
 	private C1FlexReportDesigner _owner;
 	private FieldLayoutItem _curEditableProxy;
 	private bool _inplaceEditing;
-	private bool _cancelActionFalg;
+	private bool _editEnded;
 	private string _saveRtf;
 	private int _dragSelPos;
 	private int _curSelCellStart;
@@ -988,11 +988,11 @@ internal class ParagraphEditor : RichTextBox
 		object result;
 		if (newOrEdit)
 		{
-			ValueHolder expHolder1 = new ValueHolder { Value = string.Empty };
-			if (scriptSvc.EditScript(report, report.DataSourceName, ScriptEditorContextKind.ReportScript, expHolder1, 
+			ValueHolder expHolder = new ValueHolder { Value = string.Empty };
+			if (scriptSvc.EditScript(report, report.DataSourceName, ScriptEditorContextKind.ReportScript, expHolder, 
 				"Value", Strings.PagagraphEditor.ExpressionName, true, out result))
 			{
-				InsertExpression(expHolder1.Value);
+				InsertExpression(expHolder.Value);
 			}
 		}
 		else
@@ -1185,13 +1185,13 @@ internal class ParagraphEditor : RichTextBox
 			return;
 
 		_inplaceEditing = true;
-		_cancelActionFalg = false;
-		DragOffset pgc = new DragOffset { BandIndex = recordIndex, Location = curCell.Bounds.Location };
-		Point2F leftTop = _owner.GetLocationPoint(pgc);
-		pgc.Location.X = curCell.Bounds.Right;
-		pgc.Location.Y = curCell.Bounds.Bottom;
-		Point2F rightBottom = _owner.GetLocationPoint(pgc);
-		Rectangle vmr = new Rectangle((int)leftTop.X + 1, (int)leftTop.Y + 1, (int)(rightBottom.X - leftTop.X), (int)(rightBottom.Y - leftTop.Y));
+		_editEnded = false;
+		DragOffset offset = new DragOffset { BandIndex = recordIndex, Location = curCell.Bounds.Location };
+		Point2F leftTop = _owner.GetLocationPoint(offset);
+		offset.Location.X = curCell.Bounds.Right;
+		offset.Location.Y = curCell.Bounds.Bottom;
+		Point2F rightBottom = _owner.GetLocationPoint(offset);
+		Rectangle editorRect = new Rectangle((int)leftTop.X + 1, (int)leftTop.Y + 1, (int)(rightBottom.X - leftTop.X), (int)(rightBottom.Y - leftTop.Y));
 		if (!_owner.Preferences.UseInPlaceFixedFont)
 		{
 			// 调整容器矩形
@@ -1200,17 +1200,17 @@ internal class ParagraphEditor : RichTextBox
 			int t = (int)DesignerUtil.TwipsToDips(lField.MarginTop * _owner.ZoomFactor);
 			int r = (int)DesignerUtil.TwipsToDips(lField.MarginRight * _owner.ZoomFactor);
 			int b = (int)DesignerUtil.TwipsToDips(lField.MarginBottom * _owner.ZoomFactor);
-			vmr.X += l;
-			vmr.Width = vmr.Width - (l + r);
-			vmr.Y += t;
-			vmr.Height = vmr.Height - (t + b);
+			editorRect.X += l;
+			editorRect.Width = editorRect.Width - (l + r);
+			editorRect.Y += t;
+			editorRect.Height = editorRect.Height - (t + b);
 		}
-		Bounds = vmr;
-		vmr.Intersect(_owner.ContentRect.ToRectangle());
+		Bounds = editorRect;
+		editorRect.Intersect(_owner.ContentRect.ToRectangle());
 		// The region uses client coordinates, so the clipped rectangle is shifted by the editor
 		// position.
-		vmr.Offset(-Bounds.X, -Bounds.Y);
-		Region = new d.Region(vmr);
+		editorRect.Offset(-Bounds.X, -Bounds.Y);
+		Region = new d.Region(editorRect);
 
 		SetParagraphField(pgObject.Field);
 		ClearUndo();
@@ -1230,10 +1230,10 @@ internal class ParagraphEditor : RichTextBox
 	/// </summary>
 	public void EndInPlaceEditing(bool cancel)
 	{
-		if (_cancelActionFalg)
+		if (_editEnded)
 			return;
 
-		_cancelActionFalg = true;
+		_editEnded = true;
 		_inplaceEditing = false;
 		if (!cancel && _curEditableProxy != null && _curEditableProxy.Designer != null && _curEditableProxy.Designer is PictureObject)
 		{
@@ -1293,11 +1293,11 @@ internal class ParagraphEditor : RichTextBox
 		cmdNew.Click += (s_, e_) =>
 		{
 			object result;
-			ValueHolder expHolder1 = new ValueHolder { Value = string.Empty };
-			if (scriptSvc.EditScript(report, report.DataSourceName, ScriptEditorContextKind.ReportScript, expHolder1, 
+			ValueHolder expHolder = new ValueHolder { Value = string.Empty };
+			if (scriptSvc.EditScript(report, report.DataSourceName, ScriptEditorContextKind.ReportScript, expHolder, 
 				"Value", Strings.PagagraphEditor.ExpressionName, true, out result))
 			{
-				InsertExpression(expHolder1.Value);
+				InsertExpression(expHolder.Value);
 			}
 		};
 		C1.Win.C1Command.C1Command cmdEdit = new C1.Win.C1Command.C1Command();
