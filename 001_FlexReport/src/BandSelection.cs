@@ -13,7 +13,7 @@ internal class BandSelection
     #region ** fields
 
     C1FlexReportDesigner _designer;
-    int _lockrcount = 0;
+    int _lockCount = 0;
 
     List<DesignTarget> _selbands = new List<DesignTarget>();
     List<DesignTarget> _selsections = new List<DesignTarget>();
@@ -34,7 +34,7 @@ internal class BandSelection
     /// </summary>
     public void BeginUpdate()
     {
-        _lockrcount++;
+        _lockCount++;
     }
 
     /// <summary>
@@ -44,7 +44,7 @@ internal class BandSelection
     {
         // Calls must be paired with BeginUpdate. The event is raised only when the count returns
         // to zero, so nested updates raise it once.
-        _lockrcount--;
+        _lockCount--;
 
         this.OnCheckSelection();
     }
@@ -52,7 +52,7 @@ internal class BandSelection
     // Raises event OnSelectionChanged
     private void OnCheckSelection()
     {
-        if(_lockrcount == 0)
+        if(_lockCount == 0)
             _designer.OnSelectionChanged(EventArgs.Empty);
     }
 

@@ -12,7 +12,7 @@ using C1.Win.FlexReport;
 /// </summary>
 abstract class ChartFieldDesignerBase : DesignSourceItem
 {
-    bool foField;
+    bool chartDirty;
     protected string chartMessage;
     protected ChartBase Chart;
 
@@ -22,13 +22,13 @@ abstract class ChartFieldDesignerBase : DesignSourceItem
         : base(designer, field)
     {
         // Starts dirty so the first render builds the chart.
-        foField = true;
+        chartDirty = true;
         field.PropertyChanged += new EventHandler(OnFieldPropertyChanged);
     }
 
     protected void OnFieldPropertyChanged(object sender, EventArgs e)
     {
-        foField = true;
+        chartDirty = true;
     }
 
 	protected void Rebuild()
@@ -47,10 +47,10 @@ abstract class ChartFieldDesignerBase : DesignSourceItem
 			return;
 
 
-		if(foField)
+		if(chartDirty)
 		{
 			Rebuild();
-			foField = false;
+			chartDirty = false;
 		}
 
         using(painter.SetClip(element.ContentBounds))

@@ -4,12 +4,12 @@ using System;
 
 internal class ImageListBox : ListBox
 {
-    private ImageList _str = null;
-    private Size _ind = new Size(4, 4);
+    private ImageList _images = null;
+    private Size _indent = new Size(4, 4);
     /// <summary>
     /// When false, rows are drawn with only their background.
     /// </summary>
-    bool _isShowItemText = true;
+    bool _showImages = true;
 
     public ImageListBox()
     {
@@ -20,11 +20,11 @@ internal class ImageListBox : ListBox
     {
         get
         {
-            return _isShowItemText;
+            return _showImages;
         }
         set
         {
-            _isShowItemText = value;
+            _showImages = value;
         }
     }
 
@@ -33,19 +33,19 @@ internal class ImageListBox : ListBox
     /// </summary>
     public ImageList Images
     {
-        get { return _str; }
+        get { return _images; }
         set
         {
-            if (_str == value) return;
-            _str = value;
+            if (_images == value) return;
+            _images = value;
 
             // Items are filled with the image indices only when the counts differ, so a list that
             // already has matching items keeps its entries.
-            if (_str != null && _str.Images.Count != Items.Count && !this.DesignMode)
+            if (_images != null && _images.Images.Count != Items.Count && !this.DesignMode)
             {
                 BeginUpdate();
                 Items.Clear();
-                for (int i = 0; i < _str.Images.Count; i++)
+                for (int i = 0; i < _images.Images.Count; i++)
                 {
                     Items.Add(i);
                 }
@@ -62,17 +62,17 @@ internal class ImageListBox : ListBox
 
         RectangleF rcTxt = e.Bounds;
         e.DrawBackground();
-        if (!_isShowItemText) return;
+        if (!_showImages) return;
 
-        if (_str != null && _str.Images.Count > 0 && e.Index >= 0 && e.Index < _str.Images.Count)
+        if (_images != null && _images.Images.Count > 0 && e.Index >= 0 && e.Index < _images.Images.Count)
         {
             Rectangle rcIco = new Rectangle(
-                e.Bounds.X + _ind.Width, e.Bounds.Y + _ind.Height, _str.Images[e.Index].Width,
-                _str.Images[e.Index].Height);
-            e.Graphics.DrawImage(_str.Images[e.Index], rcIco);
+                e.Bounds.X + _indent.Width, e.Bounds.Y + _indent.Height, _images.Images[e.Index].Width,
+                _images.Images[e.Index].Height);
+            e.Graphics.DrawImage(_images.Images[e.Index], rcIco);
             rcTxt = new RectangleF(
-                rcIco.Right + _ind.Width, e.Bounds.Y,
-                e.Bounds.Width - rcIco.Width - _ind.Width * 2, e.Bounds.Height);
+                rcIco.Right + _indent.Width, e.Bounds.Y,
+                e.Bounds.Width - rcIco.Width - _indent.Width * 2, e.Bounds.Height);
         }
         // Without images, the text uses the full row bounds.
         if (rcTxt.Width > 0 && e.Index >= 0 && e.Index < Items.Count)
@@ -94,10 +94,10 @@ internal class ImageListBox : ListBox
     protected override void Dispose(bool disposing)
     {
         // The listbox takes ownership of the ImageList and disposes it along with itself.
-        if (disposing && _str != null)
+        if (disposing && _images != null)
         {
-            _str.Dispose();
-            _str = null;
+            _images.Dispose();
+            _images = null;
         }
 
         base.Dispose(disposing);

@@ -19,12 +19,12 @@ internal abstract class LayoutItem
 	/// Current bounds in DIPs, in the owner's coordinates. For field items this is recalculated
 	/// from the field's twip values.
 	/// </summary>
-	private RectF			_rcfCurr;
+	private RectF			_bounds;
 
 	/// <summary>
 	/// Designer object that draws this item. Derived classes assign it.
 	/// </summary>
-	private DesignSourceItem	    _brSharp;
+	private DesignSourceItem	    _designer;
 	
 	//++++++++ public abstracts +++++++++
 
@@ -82,12 +82,12 @@ internal abstract class LayoutItem
 	{ 
 		get
 		{
-			return _rcfCurr;
+			return _bounds;
 		}
 
 		protected set
 		{
-			_rcfCurr = value;
+			_bounds = value;
 		}
 	}
 
@@ -98,12 +98,12 @@ internal abstract class LayoutItem
 	{
 		get 
 		{
-			return _brSharp;
+			return _designer;
 		}
 
 		protected set
 		{
-			_brSharp = value;
+			_designer = value;
 		}
 	}
 

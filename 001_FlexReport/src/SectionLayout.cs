@@ -23,28 +23,28 @@ internal class SectionLayout
 	/// Height in DIPs, always derived from the sub-section's twip height.
 	/// </summary>
 	private float		_rangeHeight;
-    private SectionObjectDesigner _brSharpWithFlavor;
+    private SectionObjectDesigner _designer;
 
 	//+++++ ctor +++++
 
-	public SectionLayout(SubSection itemAutLib, SectionDesigner owner)
+	public SectionLayout(SubSection subSection, SectionDesigner owner)
 	{
-		Section = itemAutLib;
+		Section = subSection;
 		Context = owner;
 		// The list must exist before fields are added, because each FieldLayoutItem registers
 		// itself with the report designer.
 		Items = new List<LayoutItem>();
-        HeightDips = DesignerUtil.TwipsToDips(itemAutLib.Height);
+        HeightDips = DesignerUtil.TwipsToDips(subSection.Height);
         C1FlexReportDesigner designer;
         // One item is created per field, in collection order. Each item registers its own designer
         // view.
-        foreach (FieldBase item in itemAutLib.Fields)
+        foreach (FieldBase item in subSection.Fields)
 			Items.Add(new FieldLayoutItem(item, this));
         designer = owner.Owner.Designer;
 
-        Designer = new SectionObjectDesigner(designer, itemAutLib);
+        Designer = new SectionObjectDesigner(designer, subSection);
         // The sub-section's own designer is registered after its fields' designers.
-        designer.VisualObjectViews.Add((VisualReportObject)itemAutLib, (VisualObjectDesigner2)Designer);
+        designer.VisualObjectViews.Add((VisualReportObject)subSection, (VisualObjectDesigner2)Designer);
     }
 
 	//+++++ public props +++++
@@ -82,8 +82,8 @@ internal class SectionLayout
 
     public SectionObjectDesigner Designer
     {
-        get { return _brSharpWithFlavor; }
-        private set { _brSharpWithFlavor = value; }
+        get { return _designer; }
+        private set { _designer = value; }
     }
 
     //+++++ public methods +++++
