@@ -732,10 +732,10 @@ internal class ChartFieldDesigner2 : DesignSourceItem
         {
             if (string.IsNullOrEmpty(str)) return null;
             string[] parsedValues = str.Split(',');
-            int resultVaslueLength = parsedValues.Length;
-            float[] result = new float[resultVaslueLength];
+            int valueCount = parsedValues.Length;
+            float[] result = new float[valueCount];
 
-            for (int i = 0; i < resultVaslueLength; i++)
+            for (int i = 0; i < valueCount; i++)
             {
                 // A value that fails to parse leaves 0 in its place. Parsing uses the invariant
                 // culture, so the decimal point does not depend on the user's locale.

@@ -283,8 +283,8 @@ internal class DesignSourceItem : VisualObjectDesigner2
             return;
         }
 
-        var texttf = CreateTextFormat(txtFont, txtFg);
-        var renderer = new BarcodeExRenderer(gr, barCodeOptions, texttf, UnitTypeEnum.Pixel, false, Field.ActualRightToLeft);
+        var textFormat = CreateTextFormat(txtFont, txtFg);
+        var renderer = new BarcodeExRenderer(gr, barCodeOptions, textFormat, UnitTypeEnum.Pixel, false, Field.ActualRightToLeft);
 
         BarcodeAlign bcAlign, bcTextAlign;
         Utils.PictureAlignToBarCodeAlign(txtAlign, out bcAlign, out bcTextAlign);

@@ -112,15 +112,15 @@ internal class PopupForm : Form
         }
     }
 
-    private Color MixColor(Color _mix, float k)
+    private Color MixColor(Color color, float k)
     {
         // k is a percentage that is added to each channel and then clamped to 0–255; for example,
         // 40 adds 102.
         int i = (int)(255 * (k) / 100);
-        int r = System.Math.Min(255, System.Math.Max(0, _mix.R + i));
-        int g = System.Math.Min(255, System.Math.Max(0, _mix.G + i));
-        int b = System.Math.Min(255, System.Math.Max(0, _mix.B + i));
-        return Color.FromArgb(_mix.A, r, g, b);
+        int r = System.Math.Min(255, System.Math.Max(0, color.R + i));
+        int g = System.Math.Min(255, System.Math.Max(0, color.G + i));
+        int b = System.Math.Min(255, System.Math.Max(0, color.B + i));
+        return Color.FromArgb(color.A, r, g, b);
     }
 
     private void DrawCloseIcon(Graphics g, int dx, int dy, Brush brush)

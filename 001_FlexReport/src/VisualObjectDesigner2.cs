@@ -313,20 +313,20 @@ internal abstract class VisualObjectDesigner2
 			}
 
 			//Cache rendering configuration
-			RenderFlags ro = GetRenderFlags();
+			RenderFlags renderFlags = GetRenderFlags();
 			using (g.SetClip(textureClip))
 			{
 				// Background and content are clipped to the rounded path, but borders are drawn
 				// outside it so their outer half is not cut off.
 				using (g.SetClip(ctx.ActualBorder.RoundBordersPath))
 				{
-					if ((ro & RenderFlags.Background) != 0)							
+					if ((renderFlags & RenderFlags.Background) != 0)							
 						g.DrawBackground(ctx.VisualBoundsDeflated, ctx.ClipBounds, (IC1Background)GetBackground());							
 
 					OnDrawContent(g, ref ctx);
 				}
 
-				if ((ro & RenderFlags.Borders) != 0)
+				if ((renderFlags & RenderFlags.Borders) != 0)
                     g.DrawBorders(ctx.ActualBorder);							
 			}
 		}

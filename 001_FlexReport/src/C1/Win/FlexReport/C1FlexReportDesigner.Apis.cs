@@ -714,15 +714,15 @@ namespace C1.Win.FlexReport
         /// <param name="primary">Whether select marks object as primary selection.</param>
         public bool SelectField(FieldBase field, bool clear, bool primary, bool toggle = true)
         {
-            var bv = FindItemForField(field);
-            if (bv != null)
+            var item = FindItemForField(field);
+            if (item != null)
             {
                 // Without clear and without toggle, an item that is already selected is left alone
                 // rather than toggled off.
-                if (!clear && !toggle && selectionManager.IsSelected(bv.Content))
+                if (!clear && !toggle && selectionManager.IsSelected(item.Content))
                     return true;
 
-                selectionManager.SelectBand(bv.Content, clear, primary);
+                selectionManager.SelectBand(item.Content, clear, primary);
                 return true;
             }
 

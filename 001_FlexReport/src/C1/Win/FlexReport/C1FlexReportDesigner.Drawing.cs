@@ -91,10 +91,10 @@ namespace C1.Win.FlexReport
                 // drawn in a band's transform, so GetLocationPoint must give control-space points.
                 dc.SetTransform(ref matrix);
                 var topleft = GetLocationPoint(activeAction.StartState);
-                var rightbottm = GetLocationPoint(activeAction.EndState);
+                var rightBottom = GetLocationPoint(activeAction.EndState);
                 // The width and height are end minus start and may be negative when the drag goes
                 // up or left. No normalising is done here.
-                var rect = new RectF(topleft.X, topleft.Y, rightbottm.X - topleft.X, rightbottm.Y - topleft.Y);
+                var rect = new RectF(topleft.X, topleft.Y, rightBottom.X - topleft.X, rightBottom.Y - topleft.Y);
                 brush.SetColor(SelectionTheme.PrimaryLight);
                 dc.FillRectangle(rect, brush);
                 brush.SetColor(SelectionTheme.PanelShadow);

@@ -10,7 +10,7 @@ namespace C1.Win.FlexReport
 {
 	public partial class C1FlexReportDesigner : DxControlBase, IRenderResourcesProvider
 	{
-		private void DrawPageAndRulers(DeviceContext context, Matrix3x2 verticalTranstion, bool isLeftRulerHorizontal)
+		private void DrawPageAndRulers(DeviceContext context, Matrix3x2 verticalTransform, bool isLeftRulerHorizontal)
 		{
 			Tuple<int, float>[] rulerMarks;
 			float rulerDiv;
@@ -298,7 +298,7 @@ namespace C1.Win.FlexReport
 
 			// The left ruler is drawn once per band through DrawBands; lastBandBottom holds the
 			// value from the final band.
-			DrawBands(context, verticalTranstion, (dc__, tr__, i, oy, d) => drawVR(dc__, tr__, i, oy, d), null, false);
+			DrawBands(context, verticalTransform, (dc__, tr__, i, oy, d) => drawVR(dc__, tr__, i, oy, d), null, false);
 			tf.Dispose();
 
 			if (showScreenDelayPoint)
@@ -396,10 +396,10 @@ namespace C1.Win.FlexReport
 			context.PopAxisAlignedClip();
 		}
 
-		private void DrawBandSideBar(DeviceContext context, Matrix3x2 verticalTranstion, int i, float y)
+		private void DrawBandSideBar(DeviceContext context, Matrix3x2 verticalTransform, int i, float y)
 		{
 			var layout = bands[i];
-			var d = verticalTranstion;
+			var d = verticalTransform;
 			d.M31 = Geometry.IndicatorRect.Left;
 			d.M32 = y;
 			context.SetTransform(ref d);
@@ -433,11 +433,11 @@ namespace C1.Win.FlexReport
 			}
 		}
 
-		private void InvokeBandPainter(DeviceContext context, Matrix3x2 verticalTranstion, int i, float oy, Action<DeviceContext, int> drawer)
+		private void InvokeBandPainter(DeviceContext context, Matrix3x2 verticalTransform, int i, float oy, Action<DeviceContext, int> drawer)
 		{
 			if (bands[i].IsCollapsed) return;
 
-			var lcDest = verticalTranstion;
+			var lcDest = verticalTransform;
 			lcDest.M31 = ContentRect.Left + scrollOffset.X;
 			lcDest.M32 = oy + bands[i].CaptionHeight;
 			// Zoom goes into the transform here, so the drawer works in unzoomed DIPs.
@@ -447,10 +447,10 @@ namespace C1.Win.FlexReport
 			drawer(context, i);
 		}
 
-		private void DrawBand(DeviceContext context, Matrix3x2 verticalTranstion, int i, float y, IRenderResourcesProvider resourcesProvider)
+		private void DrawBand(DeviceContext context, Matrix3x2 verticalTransform, int i, float y, IRenderResourcesProvider resourcesProvider)
 		{
 			var layout = bands[i];
-			var d = verticalTranstion;
+			var d = verticalTransform;
 			d.M31 = ContentRect.Left;
 			d.M32 = y;
 			context.SetTransform(ref d);
@@ -461,7 +461,7 @@ namespace C1.Win.FlexReport
 				context.FillRectangle(new RectF(0, layout.CaptionHeight, ContentRect.Width, layout.Height * currentZoom), brush);
 			}
 
-			var d1 = verticalTranstion;
+			var d1 = verticalTransform;
 			d1.M31 = ContentRect.Left + scrollOffset.X;
 			d1.M32 = y + layout.CaptionHeight;
 			context.SetTransform(ref d1);
@@ -494,7 +494,7 @@ namespace C1.Win.FlexReport
 				}
 				else if (IsInplaceEditing2)
 				{
-					var d2 = verticalTranstion;
+					var d2 = verticalTransform;
 					d2.M31 = ContentRect.Left + scrollOffset.X;
 					d2.M32 = y + layout.CaptionHeight;
 					d2.M11 = currentZoom;
