@@ -460,9 +460,9 @@ namespace C1.Win.FlexReport
         {
             // While an in-place text editor is open, font changes go to the editor's selected text
             // instead of the field. No undo state is saved here.
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                fieldSelector.SelectionFontName = fontName;
+                paragraphEditor.SelectionFontName = fontName;
                 return;
             }
             var fields = GetSelectedObjects();
@@ -485,16 +485,16 @@ namespace C1.Win.FlexReport
         /// </summary>
         public void DoSetFontSize(float size, bool absolute)
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                if (absolute) fieldSelector.SelectionFontSize = size;
+                if (absolute) paragraphEditor.SelectionFontSize = size;
                 else
                 {
                     // For a relative change, 9 is assumed when the editor selection has mixed
                     // sizes. A step of -2 gives 7.
-                    var oldSize = fieldSelector.SelectionFontSize ?? 9f;
+                    var oldSize = paragraphEditor.SelectionFontSize ?? 9f;
                     // Changes that would bring the size to zero or below are ignored.
-                    if (oldSize + size > 0) fieldSelector.SelectionFontSize = oldSize + size;
+                    if (oldSize + size > 0) paragraphEditor.SelectionFontSize = oldSize + size;
                 }
                 return;
             }
@@ -518,11 +518,11 @@ namespace C1.Win.FlexReport
         /// </summary>
         public void DoSetFontStyle(bool? bold, bool? italic, bool? underline)
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                if (bold.HasValue) fieldSelector.IsBold = bold.Value;
-                if (italic.HasValue) fieldSelector.IsItalic = italic.Value;
-                if (underline.HasValue) fieldSelector.IsUnderlined = underline.Value;
+                if (bold.HasValue) paragraphEditor.IsBold = bold.Value;
+                if (italic.HasValue) paragraphEditor.IsItalic = italic.Value;
+                if (underline.HasValue) paragraphEditor.IsUnderlined = underline.Value;
                 return;
             }
             var fields = GetSelectedObjects();
@@ -545,9 +545,9 @@ namespace C1.Win.FlexReport
         /// </summary>
         public void DoSetForeColor(Color color)
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                fieldSelector.SelectionTextColor = color;
+                paragraphEditor.SelectionTextColor = color;
                 return;
             }
             var fields = GetSelectedObjects();
@@ -591,10 +591,10 @@ namespace C1.Win.FlexReport
         /// </summary>
         public void DoSetBackground(C1Brush background, bool clone)
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
                 var sb = background as C1SolidBrush;
-                if (sb != null) fieldSelector.SelectionHighlightColor = sb.Color;
+                if (sb != null) paragraphEditor.SelectionHighlightColor = sb.Color;
                 return;
             }
             var fields = GetSelectedViews();
@@ -727,7 +727,7 @@ namespace C1.Win.FlexReport
         {
             // While editing, the value comes from the editor selection rather than the field
             // objects.
-            if (fieldSelector.IsEditing) return fieldSelector.SelectionFontName;
+            if (paragraphEditor.IsEditing) return paragraphEditor.SelectionFontName;
             string fontName = null;
             foreach (var d in GetSelectedObjects())
             {
@@ -751,7 +751,7 @@ namespace C1.Win.FlexReport
         /// </summary>
         public float? GetFontSize()
         {
-            if (fieldSelector.IsEditing) return fieldSelector.SelectionFontSize;
+            if (paragraphEditor.IsEditing) return paragraphEditor.SelectionFontSize;
             float? fontSize = null;
             foreach (var d in GetSelectedObjects())
             {
@@ -770,11 +770,11 @@ namespace C1.Win.FlexReport
         /// </summary>
         public void GetFontStyle(out bool? bold, out bool? italic, out bool? underline)
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                bold = fieldSelector.IsBold;
-                italic = fieldSelector.IsItalic;
-                underline = fieldSelector.IsUnderlined;
+                bold = paragraphEditor.IsBold;
+                italic = paragraphEditor.IsItalic;
+                underline = paragraphEditor.IsUnderlined;
                 return;
             }
             // Each flag is tracked on its own. Once one flag turns out to be mixed it stays null,
@@ -808,7 +808,7 @@ namespace C1.Win.FlexReport
         /// </summary>
         public Color? GetForeColor()
         {
-            if (fieldSelector.IsEditing) return fieldSelector.SelectionTextColor;
+            if (paragraphEditor.IsEditing) return paragraphEditor.SelectionTextColor;
             Color? foreColor = null;
             foreach (var d in GetSelectedObjects())
             {
@@ -845,9 +845,9 @@ namespace C1.Win.FlexReport
         /// </summary>
         public C1Brush GetBackground()
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                Color? bg = fieldSelector.SelectionHighlightColor;
+                Color? bg = paragraphEditor.SelectionHighlightColor;
                 // An editor selection with no single highlight colour is reported as a null brush.
                 return bg == null ? null : new C1SolidBrush(bg.Value);
             }

@@ -55,7 +55,7 @@ namespace C1.Win.FlexReport
         {
             get
             {
-                return fieldSelector.IsEditing;
+                return paragraphEditor.IsEditing;
             }
         }
 
@@ -67,11 +67,10 @@ namespace C1.Win.FlexReport
         /// </param>
         public void EndInplaceParagraphEditing(bool cancel)
         {
-            var ipe = fieldSelector;
-            if (!ipe.IsEditing)
+            if (!paragraphEditor.IsEditing)
                 return;
 
-            ipe.EndInPlaceEditing(cancel);
+            paragraphEditor.EndInPlaceEditing(cancel);
         }
 
         /// <summary>
@@ -82,7 +81,7 @@ namespace C1.Win.FlexReport
         {
             get
             {
-                return alignmentHelper.IsEditing || fieldSelector.IsEditing;
+                return textEditor.IsEditing || paragraphEditor.IsEditing;
             }
         }
 
@@ -94,17 +93,16 @@ namespace C1.Win.FlexReport
         /// </param>
         public void EndInplaceEditing(bool cancel)
         {
-            if (alignmentHelper.IsEditing)
+            if (textEditor.IsEditing)
             {
-                alignmentHelper.EndEdit(cancel);
+                textEditor.EndEdit(cancel);
             }
             else
             {
-                var ipe = fieldSelector;
-                if (!ipe.IsEditing)
+                if (!paragraphEditor.IsEditing)
                     return;
 
-                ipe.EndInPlaceEditing(cancel);
+                paragraphEditor.EndInPlaceEditing(cancel);
             }
         }
 
@@ -121,11 +119,11 @@ namespace C1.Win.FlexReport
         {
             get
             {
-                if (alignmentHelper.IsEditing)
-                    return alignmentHelper;
+                if (textEditor.IsEditing)
+                    return textEditor;
 
-                if (fieldSelector.IsEditing)
-                    return fieldSelector;
+                if (paragraphEditor.IsEditing)
+                    return paragraphEditor;
 
                 return null;
             }
@@ -379,8 +377,8 @@ namespace C1.Win.FlexReport
         /// </returns>
         public ContextActionCollection GetContextActions()
         {
-            if (fieldSelector.IsEditing)
-                return fieldSelector.BuildContextActions();
+            if (paragraphEditor.IsEditing)
+                return paragraphEditor.BuildContextActions();
 
             var fld = GetSelectedViews();
             if (fld.Count != 1)
@@ -786,9 +784,9 @@ namespace C1.Win.FlexReport
         /// </summary>
         public void SelectAll()
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                fieldSelector.SelectAll();
+                paragraphEditor.SelectAll();
             }
             else
             {
@@ -956,8 +954,8 @@ namespace C1.Win.FlexReport
         {
             get
             {
-                if (fieldSelector.IsEditing)
-                    return fieldSelector.CanUndo;
+                if (paragraphEditor.IsEditing)
+                    return paragraphEditor.CanUndo;
 
                 return reportHost.CanUndo;
             }
@@ -968,8 +966,8 @@ namespace C1.Win.FlexReport
         {
             get
             {
-                if (fieldSelector.IsEditing)
-                    return fieldSelector.CanRedo;
+                if (paragraphEditor.IsEditing)
+                    return paragraphEditor.CanRedo;
 
                 return reportHost.CanRedo;
             }
@@ -984,15 +982,15 @@ namespace C1.Win.FlexReport
         {
             // Undo goes to the active in-place editor first. Redo has no label-editor branch and
             // goes to the paragraph editor or to the report history.
-            if (alignmentHelper.IsEditing)
+            if (textEditor.IsEditing)
             {
-                alignmentHelper.Undo();
+                textEditor.Undo();
                 return;
             }
 
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                fieldSelector.Undo();
+                paragraphEditor.Undo();
                 return;
             }
 
@@ -1021,9 +1019,9 @@ namespace C1.Win.FlexReport
 
         public void UndoRedo()
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                fieldSelector.Redo();
+                paragraphEditor.Redo();
                 return;
             }
 
@@ -1482,8 +1480,8 @@ namespace C1.Win.FlexReport
         {
             get
             {
-                if (fieldSelector.IsEditing)
-                    return !string.IsNullOrEmpty(fieldSelector.SelectedText);
+                if (paragraphEditor.IsEditing)
+                    return !string.IsNullOrEmpty(paragraphEditor.SelectedText);
 
                 return clipboard.CanCut;
             }
@@ -1494,8 +1492,8 @@ namespace C1.Win.FlexReport
         {
             get
             {
-                if (fieldSelector.IsEditing)
-                    return !string.IsNullOrEmpty(fieldSelector.SelectedText);
+                if (paragraphEditor.IsEditing)
+                    return !string.IsNullOrEmpty(paragraphEditor.SelectedText);
 
                 return clipboard.CanCopy;
             }
@@ -1506,17 +1504,17 @@ namespace C1.Win.FlexReport
         {
             get
             {
-                if (fieldSelector.IsEditing)
+                if (paragraphEditor.IsEditing)
                 {
                     // Paste is allowed while editing if the editor accepts either plain text or
                     // RTF.
                     var textFormat = DataFormats.GetFormat(DataFormats.Text);
-                    if (fieldSelector.CanPaste(textFormat))
+                    if (paragraphEditor.CanPaste(textFormat))
                     {
                         return true;
                     }
                     var rtfFormat = DataFormats.GetFormat(DataFormats.Rtf);
-                    if (fieldSelector.CanPaste(rtfFormat))
+                    if (paragraphEditor.CanPaste(rtfFormat))
                     {
                         return true;
                     }
@@ -1538,9 +1536,9 @@ namespace C1.Win.FlexReport
 
         public void DoCut()
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                fieldSelector.CutSelection(); return;
+                paragraphEditor.CutSelection(); return;
             }
 
             // An undo state is saved only when the clipboard reports the action is possible, so an
@@ -1555,9 +1553,9 @@ namespace C1.Win.FlexReport
 
         public void DoCopy()
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                fieldSelector.CopySelection(); return;
+                paragraphEditor.CopySelection(); return;
             }
 
             clipboard.Copy();
@@ -1565,9 +1563,9 @@ namespace C1.Win.FlexReport
 
         public void DoPaste()
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
-                fieldSelector.Paste(); return;
+                paragraphEditor.Paste(); return;
             }
 
             if (clipboard.CanPaste)
@@ -1580,12 +1578,12 @@ namespace C1.Win.FlexReport
 
         public void DoDeleteSelection()
         {
-            if (fieldSelector.IsEditing)
+            if (paragraphEditor.IsEditing)
             {
                 // In text editing, delete clears only selected text and never removes report
                 // objects.
-                if (!string.IsNullOrEmpty(fieldSelector.SelectedText))
-                    fieldSelector.SelectedText = string.Empty;
+                if (!string.IsNullOrEmpty(paragraphEditor.SelectedText))
+                    paragraphEditor.SelectedText = string.Empty;
 
                 return;
             }

@@ -964,10 +964,10 @@ namespace C1.Win.FlexReport
                 }
                 if (this.IsPictureTarget(this.selectionManager.PrimarySelection))
                 {
-                    this.fieldSelector.ShowInPlaceEditor(this.selectionManager.PrimarySelection, key);
+                    this.paragraphEditor.ShowInPlaceEditor(this.selectionManager.PrimarySelection, key);
                     return;
                 }
-                this.alignmentHelper.BeginEdit(this.selectionManager.PrimarySelection, key);
+                this.textEditor.BeginEdit(this.selectionManager.PrimarySelection, key);
             }
         }
 

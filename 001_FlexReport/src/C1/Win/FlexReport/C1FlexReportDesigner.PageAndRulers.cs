@@ -379,7 +379,7 @@ namespace C1.Win.FlexReport
 			context.DrawRectangle(RectF.FromLTRB(ClientRectangle.Left, ClientRectangle.Top, ClientRectangle.Right, ClientRectangle.Bottom), brush, 1, null);
 			// The content frame is shown in the focus style when either the designer or one of its
 			// helper controls has focus.
-			if (Focused || alignmentHelper.Focused || fieldSelector.Focused)
+			if (Focused || textEditor.Focused || paragraphEditor.Focused)
 			{
 				brush.SetColor(SelectionTheme.HandleHover);
 				context.DrawRectangle(RectF.FromLTRB(ClientRectangle.Left, ClientRectangle.Top, ClientRectangle.Right, ClientRectangle.Bottom), brush, 3f, null);

@@ -45,8 +45,8 @@ namespace C1.Win.FlexReport
 		HitTestResult currentHit = new HitTestResult();
 		HitTestResult lastHitTest;
 		BandSelection selectionManager;
-		InplaceTextEditor alignmentHelper;
-		ParagraphEditor fieldSelector;
+		InplaceTextEditor textEditor;
+		ParagraphEditor paragraphEditor;
 		MouseTool activeAction;
 		MouseMoveAction mouseAction;
 		DesignTarget hoverInsertTarget = DesignTarget.Empty;
@@ -290,12 +290,12 @@ namespace C1.Win.FlexReport
 			selectionManager = new BandSelection(this);
 			clipboard = new ClipboardHandler(this);
 			grid = new Grid(this);
-			alignmentHelper = new InplaceTextEditor(this);
-			fieldSelector = new ParagraphEditor(this);
+			textEditor = new InplaceTextEditor(this);
+			paragraphEditor = new ParagraphEditor(this);
 			// Both paragraph-editor selection events are forwarded to this control's
 			// SelectionChanged subscribers.
-			fieldSelector.ParagraphSelectionChanged += FieldSelector_ParagraphSelectionChanged;
-			fieldSelector.SelectionChanged += FieldSelector_SelectionChanged;
+			paragraphEditor.ParagraphSelectionChanged += FieldSelector_ParagraphSelectionChanged;
+			paragraphEditor.SelectionChanged += FieldSelector_SelectionChanged;
 			// Layout is computed before the scroll bars are created, because CreateScrollBars
 			// immediately sizes them from the layout.
 			Geometry.UpdateLayout();
