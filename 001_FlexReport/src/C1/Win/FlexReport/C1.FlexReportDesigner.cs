@@ -128,22 +128,22 @@ namespace C1.Win.FlexReport
                 // determine topOffset using pre-zoom layout.
                 float topOffset = -scrollOffset.Y;
                 int bIndex;
-                Point2F? brickOffset, brickBottom;
-                if (FindBandAt(ContentRect.Left, ContentRect.Top, false, out bIndex, out brickOffset, out brickBottom))
+                Point2F? bandStartPoint, bandOffsetPoint;
+                if (FindBandAt(ContentRect.Left, ContentRect.Top, false, out bIndex, out bandStartPoint, out bandOffsetPoint))
                 {
                     // Each band above the anchor band is re-measured at the new zoom, so the top
                     // offset is expressed in post-zoom coordinates rather than scaled from the old
                     // scroll position.
                     topOffset = bands.Take(bIndex).Aggregate(0f, (s, b) => s + b.GetHeight(value));
-                    if (brickOffset.HasValue)
-                        topOffset += brickOffset.Value.Y;
+                    if (bandStartPoint.HasValue)
+                        topOffset += bandStartPoint.Value.Y;
                     else
                     {
                         topOffset += bands[bIndex].CaptionHeight;
-                        // With no brick at the view top, the distance into the band is scaled by
+                        // With no caption at the view top, the distance into the band is scaled by
                         // the zoom ratio. Going from 1 to 2 with 15 units into the band gives 30,
                         // rounded to a whole unit.
-                        topOffset += (int)Math.Round(brickBottom.Value.Y * (value / currentZoom));
+                        topOffset += (int)Math.Round(bandOffsetPoint.Value.Y * (value / currentZoom));
                     }
                 }
 
@@ -176,18 +176,18 @@ namespace C1.Win.FlexReport
             {
                 return;
             }
-            var bricks = GetSelectedItems();
-            if (bricks.Count == 0) 
+            var selectedItems = GetSelectedItems();
+            if (selectedItems.Count == 0) 
                 return;
 
             // Aligning, sizing and spacing need a reference plus at least one more field. Z-order
             // and grid snapping act per field, so one field is enough for them.
-            if (bricks.Count < 2 && ao != FieldAlignOperation.SendToBack && ao != FieldAlignOperation.BringToFront
+            if (selectedItems.Count < 2 && ao != FieldAlignOperation.SendToBack && ao != FieldAlignOperation.BringToFront
                 && ao != FieldAlignOperation.AlignToGrid && ao != FieldAlignOperation.SizeToGrid)
                 return;
             // The first selected field is the reference that alignment and sizing copy from.
             // Sorting later reorders the list but does not change this reference.
-            var src = bands[bricks[0].Item1].Items[bricks[0].Item2].Item;
+            var src = bands[selectedItems[0].Item1].Items[selectedItems[0].Item2].Item;
 
             // The undo state is saved once before any change, so the whole operation undoes as a
             // single step.
@@ -204,11 +204,11 @@ namespace C1.Win.FlexReport
                     case FieldAlignOperation.FormatAsTableRow:
                         // The comparison truncates to int, so fields whose Left values differ by
                         // less than one unit compare as equal and may keep an arbitrary order.
-                        bricks.Sort((t1_, t2_) => (int)(bands[t1_.Item1].Items[t1_.Item2].Bounds.Left - bands[t2_.Item1].Items[t2_.Item2].Bounds.Left));
+                        selectedItems.Sort((t1_, t2_) => (int)(bands[t1_.Item1].Items[t1_.Item2].Bounds.Left - bands[t2_.Item1].Items[t2_.Item2].Bounds.Left));
                         float left = 0f;
                         // Only fields in the same band as the leftmost field after sorting are
                         // laid out as a row. Fields in other bands are left untouched.
-                        foreach (var pair in bricks.Where(t_ => t_.Item1 == bricks[0].Item1))
+                        foreach (var pair in selectedItems.Where(t_ => t_.Item1 == selectedItems[0].Item1))
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             // Cells are packed from x = 0 with no gaps. Each takes the reference
@@ -224,7 +224,7 @@ namespace C1.Win.FlexReport
                     case FieldAlignOperation.BringToFront:
                     case FieldAlignOperation.SendToBack:
                         bool front = ao == FieldAlignOperation.BringToFront;
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.Field.SetZOrder(front);
@@ -235,7 +235,7 @@ namespace C1.Win.FlexReport
                         break;
 
                     case FieldAlignOperation.AlignToGrid:
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             // The band index is passed so the snap can use that band's grid
@@ -247,7 +247,7 @@ namespace C1.Win.FlexReport
 
                     case FieldAlignOperation.AlignCenter:
                         float center = src.Bounds.Center.X;
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             // This centres each field on the reference's horizontal centre. A
@@ -259,7 +259,7 @@ namespace C1.Win.FlexReport
 
                     case FieldAlignOperation.AlignMiddle:
                         float middle = src.Bounds.Center.Y;
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.SetLocation(item.Bounds.Left, middle - item.Bounds.Height / 2);
@@ -267,7 +267,7 @@ namespace C1.Win.FlexReport
                         break;
 
                     case FieldAlignOperation.AlignLeft:
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.SetLocation(src.Bounds.Left, item.Bounds.Top);
@@ -275,7 +275,7 @@ namespace C1.Win.FlexReport
                         break;
 
                     case FieldAlignOperation.AlignRight:
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.SetLocation(src.Bounds.Right - item.Bounds.Width, item.Bounds.Top);
@@ -283,14 +283,14 @@ namespace C1.Win.FlexReport
                         break;
 
                     case FieldAlignOperation.AlignTop:
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.SetLocation(item.Bounds.Left, src.Bounds.Top);
                         }
                         break;
                     case FieldAlignOperation.AlignBottom:
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.SetLocation(item.Bounds.Left, src.Bounds.Bottom - item.Bounds.Height);
@@ -298,7 +298,7 @@ namespace C1.Win.FlexReport
                         break;
 
                     case FieldAlignOperation.SizeToGrid:
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             var destination = GridControl.SnapRectToGrid(item.Bounds, pair.Item1);
@@ -307,32 +307,32 @@ namespace C1.Win.FlexReport
                         break;
 
                     case FieldAlignOperation.HeightToTallest:
-                        float maxHeight = bricks.Select(t_ => bands[t_.Item1].Items[t_.Item2].Bounds.Height).Max();
-                        foreach (var pair in bricks)
+                        float maxHeight = selectedItems.Select(t_ => bands[t_.Item1].Items[t_.Item2].Bounds.Height).Max();
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.SetSize(item.Bounds.Width, maxHeight);
                         }
                         break;
                     case FieldAlignOperation.HeightToShortest:
-                        float minHeight = bricks.Select(t_ => bands[t_.Item1].Items[t_.Item2].Bounds.Height).Min();
-                        foreach (var pair in bricks)
+                        float minHeight = selectedItems.Select(t_ => bands[t_.Item1].Items[t_.Item2].Bounds.Height).Min();
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.SetSize(item.Bounds.Width, minHeight);
                         }
                         break;
                     case FieldAlignOperation.WidthToWidest:
-                        float maxWidth = bricks.Select(t_ => bands[t_.Item1].Items[t_.Item2].Bounds.Width).Max();
-                        foreach (var pair in bricks)
+                        float maxWidth = selectedItems.Select(t_ => bands[t_.Item1].Items[t_.Item2].Bounds.Width).Max();
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.SetSize(maxWidth, item.Bounds.Height);
                         }
                         break;
                     case FieldAlignOperation.WidthToNarrowest:
-                        float minWidth = bricks.Select(t_ => bands[t_.Item1].Items[t_.Item2].Bounds.Width).Min();
-                        foreach (var pair in bricks)
+                        float minWidth = selectedItems.Select(t_ => bands[t_.Item1].Items[t_.Item2].Bounds.Width).Min();
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.SetSize(minWidth, item.Bounds.Height);
@@ -343,13 +343,13 @@ namespace C1.Win.FlexReport
                     case FieldAlignOperation.DecreaseHorizontalSpacing:
                         // This sorts left to right so that each field can be placed after its left
                         // neighbour.
-                        bricks.Sort((t1_, t2_) => (int)(bands[t1_.Item1].Items[t1_.Item2].Bounds.Left - bands[t2_.Item1].Items[t2_.Item2].Bounds.Left));
+                        selectedItems.Sort((t1_, t2_) => (int)(bands[t1_.Item1].Items[t1_.Item2].Bounds.Left - bands[t2_.Item1].Items[t2_.Item2].Bounds.Left));
                         float totalWidth = 0;
                         // The extent is seeded from the reference, which is itself in the list, so
                         // it covers all selected fields.
                         float completeMinCoord = src.Bounds.Left;
                         float completeMaxCoord = src.Bounds.Right;
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             totalWidth += item.Bounds.Width;
@@ -359,7 +359,7 @@ namespace C1.Win.FlexReport
                         // The gap is the free space divided by the number of gaps. For an extent
                         // of 300 containing widths summing to 240 across 4 fields, the gap is 60 /
                         // 3 = 20. Count is at least 2 here, so there is no division by zero.
-                        float gap = (completeMaxCoord - completeMinCoord - totalWidth) / (bricks.Count - 1);
+                        float gap = (completeMaxCoord - completeMinCoord - totalWidth) / (selectedItems.Count - 1);
                         if (ao == FieldAlignOperation.IncreaseHorizontalSpacing)
                             gap += 3;
                         else if (ao == FieldAlignOperation.DecreaseHorizontalSpacing)
@@ -370,10 +370,10 @@ namespace C1.Win.FlexReport
                             gap = 0;
                         // The first field stays in place. Each later field is positioned from the
                         // already moved bounds of its predecessor.
-                        for (var i = 1; i < bricks.Count; i++)
+                        for (var i = 1; i < selectedItems.Count; i++)
                         {
-                            var pair = bricks[i];
-                            var prevPair = bricks[i - 1];
+                            var pair = selectedItems[i];
+                            var prevPair = selectedItems[i - 1];
                             var item = bands[pair.Item1].Items[pair.Item2];
                             // Fields in different bands are chained by raw Right values, which are
                             // not offset by band position.
@@ -383,11 +383,11 @@ namespace C1.Win.FlexReport
                     case FieldAlignOperation.EqualVerticalSpacing:
                     case FieldAlignOperation.IncreaseVerticalSpacing:
                     case FieldAlignOperation.DecreaseVerticalSpacing:
-                        bricks.Sort((t1_, t2_) => (int)(bands[t1_.Item1].Items[t1_.Item2].Bounds.Top - bands[t2_.Item1].Items[t2_.Item2].Bounds.Top));
+                        selectedItems.Sort((t1_, t2_) => (int)(bands[t1_.Item1].Items[t1_.Item2].Bounds.Top - bands[t2_.Item1].Items[t2_.Item2].Bounds.Top));
                         float totalHeight = 0;
                         float completeMinCoordTop = src.Bounds.Top;
                         float completeMaxCoordBottom = src.Bounds.Bottom;
-                        foreach (var pair in bricks)
+                        foreach (var pair in selectedItems)
                         {
                             var item = bands[pair.Item1].Items[pair.Item2];
                             totalHeight += item.Bounds.Height;
@@ -396,17 +396,17 @@ namespace C1.Win.FlexReport
                         }
                         // Same scheme as the horizontal case. For an extent of 200 with heights
                         // summing to 170 across 4 fields, the gap is 30 / 3 = 10.
-                        float gapVert = (completeMaxCoordBottom - completeMinCoordTop - totalHeight) / (bricks.Count - 1);
+                        float gapVert = (completeMaxCoordBottom - completeMinCoordTop - totalHeight) / (selectedItems.Count - 1);
                         if (ao == FieldAlignOperation.IncreaseVerticalSpacing)
                             gapVert += 3;
                         if (ao == FieldAlignOperation.DecreaseVerticalSpacing)
                             gapVert -= 3;
                         if (gapVert < 0)
                             gapVert = 0;
-                        for (var i = 1; i < bricks.Count; i++)
+                        for (var i = 1; i < selectedItems.Count; i++)
                         {
-                            var pair = bricks[i];
-                            var prevPair = bricks[i - 1];
+                            var pair = selectedItems[i];
+                            var prevPair = selectedItems[i - 1];
                             var item = bands[pair.Item1].Items[pair.Item2];
                             item.Item.SetLocation(item.Bounds.Left, bands[prevPair.Item1].Items[prevPair.Item2].Bounds.Bottom + gapVert);
                         }
@@ -943,10 +943,10 @@ namespace C1.Win.FlexReport
         /// <returns>A subreport instance.</returns>
         public C1FlexReport GetSubreport(FieldBase field)
         {
-            var dBrick = FindItemForField(field);
+            var item = FindItemForField(field);
             // Returns null when the field has no item in this designer or the item has no
             // designer.
-            return dBrick != null && dBrick.Item.Designer != null ? dBrick.Item.Designer.GetReport() : null;
+            return item != null && item.Item.Designer != null ? item.Item.Designer.GetReport() : null;
         }
 
         public static C1FlexReport MetaGetSubreport(FieldBase field)
