@@ -946,7 +946,7 @@ namespace C1.Win.FlexReport
 
         public void UndoClear()
         {
-            reportHost.Clear();
+            undoQueue.Clear();
         }
 
         [Browsable(false)]
@@ -957,7 +957,7 @@ namespace C1.Win.FlexReport
                 if (paragraphEditor.IsEditing)
                     return paragraphEditor.CanUndo;
 
-                return reportHost.CanUndo;
+                return undoQueue.CanUndo;
             }
         }
 
@@ -969,13 +969,13 @@ namespace C1.Win.FlexReport
                 if (paragraphEditor.IsEditing)
                     return paragraphEditor.CanRedo;
 
-                return reportHost.CanRedo;
+                return undoQueue.CanRedo;
             }
         }
 
         public void UndoSaveState()
         {
-            reportHost.Capture();
+            undoQueue.Capture();
         }
 
         public void UndoUndo()
@@ -1003,7 +1003,7 @@ namespace C1.Win.FlexReport
             bool undone = true;
             try
             {
-                reportHost.Undo(out undone);
+                undoQueue.Undo(out undone);
             }
             finally
             {
@@ -1032,7 +1032,7 @@ namespace C1.Win.FlexReport
             bool redone = true;
             try
             {
-                reportHost.Redo(out redone);
+                undoQueue.Redo(out redone);
             }
             finally
             {
@@ -1057,7 +1057,7 @@ namespace C1.Win.FlexReport
                     throw new InvalidOperationException(Strings.Exception_Undo_CreateSavedState);
                 suspendDepth = 1;
             }
-            return reportHost.SaveState();
+            return undoQueue.SaveState();
         }
 
         public void Undo_PushSavedState(object state, bool suspendChanges = true)
@@ -1068,7 +1068,7 @@ namespace C1.Win.FlexReport
                     throw new InvalidOperationException(Strings.Exception_Undo_PushSavedState);
                 suspendDepth = 0;
             }
-            reportHost.RestoreState(state);
+            undoQueue.RestoreState(state);
 
             if (suspendChanges)
             {
@@ -1085,7 +1085,7 @@ namespace C1.Win.FlexReport
                     throw new InvalidOperationException(Strings.Exception_Undo_DiscardSavedState);
                 suspendDepth = 0;
             }
-            reportHost.ReleaseState(state);
+            undoQueue.ReleaseState(state);
         }
         #endregion
 

@@ -290,7 +290,7 @@ namespace C1.Win.FlexReport
         {
             if (this.DesignMode)
             {
-                this.reportHost.Clear();
+                this.undoQueue.Clear();
                 this.selectionManager.ClearSelection();
                 this.bands.ForEach(band => band.Selected = false);
 

@@ -39,7 +39,7 @@ namespace C1.Win.FlexReport
 				if (report != null) report.ReportRefresh -= OnReportRefresh;
 				report = value;
 				if (report != null) report.ReportRefresh += OnReportRefresh;
-				reportHost.Clear();
+				undoQueue.Clear();
 				selectionManager.ClearSelection();
 				ClampScrollOffset(0, 0);
 				// A new report is not an edit, so building its bands raises no ValuesChanged.
@@ -136,7 +136,7 @@ namespace C1.Win.FlexReport
 		{
 			EndInplaceEditing(false);
 			EndTrackSelection(true);
-			reportHost.Clear();
+			undoQueue.Clear();
 		}
 	}
 }

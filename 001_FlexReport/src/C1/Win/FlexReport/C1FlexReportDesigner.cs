@@ -39,7 +39,7 @@ namespace C1.Win.FlexReport
 		ImageStore imageStore;
 		C1.Win.C1ScrollBar.C1VScrollBar verticalScrollBar;
 		C1.Win.C1ScrollBar.C1HScrollBar horizontalScrollBar;
-		DesignerCommandQueue reportHost;
+		DesignerCommandQueue undoQueue;
 		bool isLoaded;
 		CaptionsVisibility captionVisibility = CaptionsVisibility.All;
 		HitTestResult currentHit = new HitTestResult();
@@ -286,7 +286,7 @@ namespace C1.Win.FlexReport
 			userState = new UserState(this);
 			transientData = new TransientState(this);
 			Geometry = new CaptionLayout(this);
-			reportHost = new DesignerCommandQueue(this);
+			undoQueue = new DesignerCommandQueue(this);
 			selectionManager = new BandSelection(this);
 			clipboard = new ClipboardHandler(this);
 			grid = new Grid(this);
@@ -807,8 +807,8 @@ namespace C1.Win.FlexReport
 								{
 									if (f.GetBandAndModelIndices(this, out foundSectionIdx, out foundObjectIdx))
 									{
-										var findSec = bands[foundSectionIdx];
-										var findItem = findSec.Items[foundObjectIdx].Item;
+										var foundBand = bands[foundSectionIdx];
+										var findItem = foundBand.Items[foundObjectIdx].Item;
 										// Ctrl with a move makes copies of the selected fields.
 										// The new copies become the selection, and the drag that
 										// follows moves the copies instead of the originals.
