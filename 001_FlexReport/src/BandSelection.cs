@@ -615,7 +615,7 @@ internal class BandSelection
     class SelectionMemento
     {
         private List<Tuple<SectionTypeEnum, int>> sectionsInfo;
-        private List<string> sectionsObjectsIndxs;
+        private List<string> fieldNames;
 
         /// <summary>
         /// Items are stored by section type, subsection index and field name rather than as
@@ -625,7 +625,7 @@ internal class BandSelection
         public SelectionMemento(BandSelection selection)
         {
             sectionsInfo = new List<Tuple<SectionTypeEnum, int>>();
-            sectionsObjectsIndxs = new List<string>();
+            fieldNames = new List<string>();
 
             var designer = selection._designer;
 
@@ -648,7 +648,7 @@ internal class BandSelection
                     }
                     else if (!band.Items[itemIndex].Item.IsPlaceholder)
                     {
-                        sectionsObjectsIndxs.Add(((ReportObject)band.Items[itemIndex].Item.Field).Name);
+                        fieldNames.Add(((ReportObject)band.Items[itemIndex].Item.Field).Name);
                     }
                 }
             }
@@ -688,7 +688,7 @@ internal class BandSelection
                 }
             }
 
-            foreach (var item in sectionsObjectsIndxs)
+            foreach (var item in fieldNames)
             {
                 var field = report.Fields.FindByName(item);
                 if (field != null)

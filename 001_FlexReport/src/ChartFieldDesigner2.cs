@@ -975,15 +975,15 @@ internal class ChartFieldDesigner2 : DesignSourceItem
         private readonly object _actionState;
         private int _triesCount;
 
-        public DialogWindowWatcher(Form pa, object state, Action<IntPtr, object> action)
+        public DialogWindowWatcher(Form parentForm, object state, Action<IntPtr, object> action)
         {
-            _parentForm = pa;
+            _parentForm = parentForm;
             _action = action;
             _actionState = state;
             // The search is posted rather than run here, so it runs inside the modal loop of the
             // dialog that the caller opens right after building this watcher, once that dialog
             // window exists.
-            pa.BeginInvoke(new MethodInvoker(FindAndTopMost));
+            parentForm.BeginInvoke(new MethodInvoker(FindAndTopMost));
         }
 
         public void Dispose()

@@ -12,12 +12,12 @@ internal class ComboButton : Button
         Paint += new PaintEventHandler(OnPaint);
     }
 
-    private bool _popuped;
+    private bool _isPressed;
 
     public bool IsPressed
     {
-        get { return _popuped; }
-        protected set { _popuped = value; }
+        get { return _isPressed; }
+        protected set { _isPressed = value; }
     }
 
     private void OnPaint(object sender, PaintEventArgs e)

@@ -82,13 +82,13 @@ using C1.Win;
       // becomes 4 layout units.
       float sizeLength = edgeLength / zoom;
 
-      RectF rcFram = rcSec;
+      RectF rcFrame = rcSec;
       rp.SolidBrush.SetColor(SelectionTheme.ForegroundLight);
       dc.DrawRectangle(rcSec, rp.SolidBrush, 1.0f / (zoom), null);
 
       // The frame is pushed out by half the pen width so the 2-unit corner strokes sit just
       // outside the item's thin outline.
-      rcFram.Inflate(((frameWidth / 2) / zoom), ((frameWidth / 2) / zoom));
+      rcFrame.Inflate(((frameWidth / 2) / zoom), ((frameWidth / 2) / zoom));
       rp.SolidBrush.SetColor(SelectionTheme.Foreground);
 
       float penWidth = frameWidth / zoom;
@@ -96,46 +96,46 @@ using C1.Win;
       // Each corner takes two strokes, and the horizontal one reaches half a pen width past the
       // corner so the two strokes meet without a notch.
       dc.DrawLine(
-        new Point2F(rcFram.Left - (penWidth / 2), rcFram.Top),
-        new Point2F(rcFram.Left + (sizeLength), rcFram.Top),
+        new Point2F(rcFrame.Left - (penWidth / 2), rcFrame.Top),
+        new Point2F(rcFrame.Left + (sizeLength), rcFrame.Top),
         rp.SolidBrush, penWidth, null
       );
       dc.DrawLine(
-        new Point2F(rcFram.Left, rcFram.Top - (penWidth / 2)),
-        new Point2F(rcFram.Left, rcFram.Top + (sizeLength)),
-        rp.SolidBrush, penWidth, null
-      );
-
-      dc.DrawLine(
-        new Point2F(rcFram.Right + (penWidth / 2), rcFram.Top),
-        new Point2F(rcFram.Right - (sizeLength), rcFram.Top),
-        rp.SolidBrush, penWidth, null
-      );
-      dc.DrawLine(
-        new Point2F(rcFram.Right, rcFram.Top - (penWidth / 2)),
-        new Point2F(rcFram.Right, rcFram.Top + (sizeLength)),
+        new Point2F(rcFrame.Left, rcFrame.Top - (penWidth / 2)),
+        new Point2F(rcFrame.Left, rcFrame.Top + (sizeLength)),
         rp.SolidBrush, penWidth, null
       );
 
       dc.DrawLine(
-        new Point2F(rcFram.Right + (penWidth / 2), rcFram.Bottom),
-        new Point2F(rcFram.Right - (sizeLength), rcFram.Bottom),
+        new Point2F(rcFrame.Right + (penWidth / 2), rcFrame.Top),
+        new Point2F(rcFrame.Right - (sizeLength), rcFrame.Top),
         rp.SolidBrush, penWidth, null
       );
       dc.DrawLine(
-        new Point2F(rcFram.Right, rcFram.Bottom + (penWidth / 2)),
-        new Point2F(rcFram.Right, rcFram.Bottom - (sizeLength)),
+        new Point2F(rcFrame.Right, rcFrame.Top - (penWidth / 2)),
+        new Point2F(rcFrame.Right, rcFrame.Top + (sizeLength)),
         rp.SolidBrush, penWidth, null
       );
 
       dc.DrawLine(
-        new Point2F(rcFram.Left - (penWidth / 2), rcFram.Bottom),
-        new Point2F(rcFram.Left + (sizeLength), rcFram.Bottom),
+        new Point2F(rcFrame.Right + (penWidth / 2), rcFrame.Bottom),
+        new Point2F(rcFrame.Right - (sizeLength), rcFrame.Bottom),
         rp.SolidBrush, penWidth, null
       );
       dc.DrawLine(
-        new Point2F(rcFram.Left, rcFram.Bottom + (penWidth / 2)),
-        new Point2F(rcFram.Left, rcFram.Bottom - (sizeLength)),
+        new Point2F(rcFrame.Right, rcFrame.Bottom + (penWidth / 2)),
+        new Point2F(rcFrame.Right, rcFrame.Bottom - (sizeLength)),
+        rp.SolidBrush, penWidth, null
+      );
+
+      dc.DrawLine(
+        new Point2F(rcFrame.Left - (penWidth / 2), rcFrame.Bottom),
+        new Point2F(rcFrame.Left + (sizeLength), rcFrame.Bottom),
+        rp.SolidBrush, penWidth, null
+      );
+      dc.DrawLine(
+        new Point2F(rcFrame.Left, rcFrame.Bottom + (penWidth / 2)),
+        new Point2F(rcFrame.Left, rcFrame.Bottom - (sizeLength)),
         rp.SolidBrush, penWidth, null
       );
 
@@ -148,7 +148,7 @@ using C1.Win;
           // The icon is scaled by zoom and drawn square, with width used for both sides, in the
           // top right corner of the frame.
           RectF rcIcon = new RectF(
-            rcFram.Right - icon.Width / zoom, rcFram.Y, icon.Width / zoom, icon.Width / zoom
+            rcFrame.Right - icon.Width / zoom, rcFrame.Y, icon.Width / zoom, icon.Width / zoom
           );
           dc.DrawBitmap(icon.Bitmap, rcIcon, SelectionTheme.FullOpacity, BitmapInterpolationMode.Linear);
         }

@@ -22,26 +22,26 @@ internal class PopupForm : Form
     /// Positioning of a window dropdown from a control.
     /// </summary>
     /// <param name="control">Selected control</param>
-    /// <param name="frm2">Popup form</param>
-    internal static void AlignFormToControl(Control control, Form frm2)
+    /// <param name="popup">Popup form</param>
+    internal static void AlignFormToControl(Control control, Form popup)
     {
         // The popup first drops just below the control's bottom-left corner and is then pushed
         // back inside the working area of that screen.
         if (control == null) return;
 
-        frm2.Location = control.PointToScreen(new Point(0, control.Height));
+        popup.Location = control.PointToScreen(new Point(0, control.Height));
 
         Rectangle rc = Screen.GetWorkingArea(control);
 
-        if (frm2.Location.X < rc.Left) frm2.Location = new Point(rc.Left, frm2.Location.Y);
-        if (frm2.Location.X + frm2.Size.Width > rc.Right) frm2.Location =
-            new Point(rc.Right - frm2.Size.Width, frm2.Location.Y);
+        if (popup.Location.X < rc.Left) popup.Location = new Point(rc.Left, popup.Location.Y);
+        if (popup.Location.X + popup.Size.Width > rc.Right) popup.Location =
+            new Point(rc.Right - popup.Size.Width, popup.Location.Y);
         // If the popup would run off the bottom, it flips so that its bottom edge meets the
         // control's top edge.
-        if (frm2.Location.Y + frm2.Size.Height > rc.Bottom)
+        if (popup.Location.Y + popup.Size.Height > rc.Bottom)
         {
             Point pnt = control.PointToScreen(new Point(0, 0));
-            frm2.Location = new Point(frm2.Location.X, pnt.Y - frm2.Size.Height);
+            popup.Location = new Point(popup.Location.X, pnt.Y - popup.Size.Height);
         }
     }
 

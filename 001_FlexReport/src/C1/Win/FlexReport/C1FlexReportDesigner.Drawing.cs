@@ -63,10 +63,10 @@ namespace C1.Win.FlexReport
             //Draw unselected items
             DrawBands(dc, matrix, (dc_, tr_, i_, oy_, d_) => InvokeBandPainter(dc_, tr_, i_, oy_, d_), (dc_, i_) =>
             {
-                bands[i_].Items.ForEach(sect_ =>
+                bands[i_].Items.ForEach(item_ =>
                 {
-                    if (!selectionManager.IsSelected(sect_.Content))
-                        sect_.Paint(dc_, false, this);
+                    if (!selectionManager.IsSelected(item_.Content))
+                        item_.Paint(dc_, false, this);
                 });
             });
 
@@ -77,10 +77,10 @@ namespace C1.Win.FlexReport
             //Draw selected items
             DrawBands(dc, matrix, (dc_, tr_, i_, oy_, d_) => InvokeBandPainter(dc_, tr_, i_, oy_, d_), (dc_, i_) =>
             {
-                bands[i_].Items.ForEach(sect_ =>
+                bands[i_].Items.ForEach(item_ =>
                 {
-                    if (selectionManager.IsSelected(sect_.Content))
-                        sect_.Paint(dc_, true, this);
+                    if (selectionManager.IsSelected(item_.Content))
+                        item_.Paint(dc_, true, this);
                 });
             });
 

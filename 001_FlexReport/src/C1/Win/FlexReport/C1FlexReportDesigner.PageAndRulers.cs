@@ -327,12 +327,12 @@ namespace C1.Win.FlexReport
 		private void DrawBandHighlight(DeviceContext context, int band, float vertOffset)
 		{
 			// Highlights only when the primary selection lies in this band.
-			if (!selectionManager.PrimarySelection.GetBandAndModelIndices(this, out int section, out int bnd) || section != band) return;
+			if (!selectionManager.PrimarySelection.GetBandAndModelIndices(this, out int section, out int item) || section != band) return;
 
 			RectF rc;
 			if (selectionManager.PrimarySelection.IsField)
 			{
-				rc = this.GetItemRect(section, bnd);
+				rc = this.GetItemRect(section, item);
 			}
 			else
 			{
