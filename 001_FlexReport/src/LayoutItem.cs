@@ -154,7 +154,7 @@ internal class FieldLayoutItem : LayoutItem
         // The field's designer is registered in the report designer's view map, so each field
         // should get exactly one FieldLayoutItem. A second one would add the same key again.
         Designer = DesignSourceItem.Create(designer, item);
-        designer.VisualObjectViews.Add((VisualReportObject)item, (VisualObjectDesigner2)Designer);
+        designer.VisualObjectViews.Add(item, Designer);
 	}
 
 	/// <summary>

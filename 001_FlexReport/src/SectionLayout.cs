@@ -44,7 +44,7 @@ internal class SectionLayout
 
         Designer = new SectionObjectDesigner(designer, subSection);
         // The sub-section's own designer is registered after its fields' designers.
-        designer.VisualObjectViews.Add((VisualReportObject)subSection, (VisualObjectDesigner2)Designer);
+        designer.VisualObjectViews.Add(subSection, Designer);
     }
 
 	//+++++ public props +++++
