@@ -648,7 +648,7 @@ internal class BandSelection
                     }
                     else if (!band.Items[itemIndex].Item.IsPlaceholder)
                     {
-                        fieldNames.Add(((ReportObject)band.Items[itemIndex].Item.Field).Name);
+                        fieldNames.Add(band.Items[itemIndex].Item.Field.Name);
                     }
                 }
             }

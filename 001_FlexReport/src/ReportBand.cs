@@ -223,7 +223,7 @@ internal class BandCaption
 	public TopCaptionVisibility Visibility;
 	public string Text = string.Empty;
 	/// <summary>The group text ("Name (GroupBy)") shown after the name.</summary>
-	public string CakeText = string.Empty;
+	public string GroupText = string.Empty;
 
 	public float Height
 	{
@@ -264,7 +264,7 @@ internal class BandCaption
 		var bi = designer.ImageStore.GetIcon(band.IsCollapsed ? ImageStore.Icons.BandCollapsed : ImageStore.Icons.BandExpanded);
 		dc.DrawBitmap(bi.Bitmap, new RectF(20, iy, bi.Width, bi.Height), 1, BitmapInterpolationMode.Linear);
 
-		var text = string.IsNullOrEmpty(CakeText) ? Text : Text + "   " + CakeText;
+		var text = string.IsNullOrEmpty(GroupText) ? Text : Text + "   " + GroupText;
 		using (var tf = C1.Util.DX.DirectWrite.TextFormat.Create(null, SelectionTheme.LabelFontFamily, null, SelectionTheme.LabelFontWeight, SelectionTheme.LabelFontStyle, SelectionTheme.LabelFontStretch, SelectionTheme.DefaultFontSize, System.Globalization.CultureInfo.CurrentUICulture.Name))
 		using (var tl = C1.Util.DX.DirectWrite.TextLayout1.Create(null, text ?? string.Empty, tf, float.PositiveInfinity, h))
 		{

@@ -218,7 +218,7 @@ namespace C1.Win.FlexReport
                             item.Item.Field.Anchor = AnchorEnum.TopLeft;
                             item.Item.Field.MarginLeft = 60;
                             item.Item.Field.MarginRight = 60;
-                            ((VisualReportObject)item.Item.Field).Border = new Border(1, Color.Black, DashStyle.Solid);
+                            item.Item.Field.Border = new Border(1, Color.Black, DashStyle.Solid);
                         }
                         break;
                     case FieldAlignOperation.BringToFront:

@@ -100,7 +100,7 @@ namespace C1.Win.FlexReport
                     // several, each band shows its subsection's display name.
                     if (section.SubSections.Count == 1)
                     {
-                        caption.Text = ((ReportObject)section.ReportSection).Name ?? string.Empty;
+                        caption.Text = section.ReportSection.Name ?? string.Empty;
                     }
                     else
                     {
@@ -111,11 +111,11 @@ namespace C1.Win.FlexReport
                     // as "Name (GroupBy)".
                     if (i == 0 && group != null)
                     {
-                        caption.CakeText = string.Format("{0} ({1})", ((ReportObject)group).Name, group.GroupBy);
+                        caption.GroupText = string.Format("{0} ({1})", group.Name, group.GroupBy);
                     }
                     else
                     {
-                        caption.CakeText = string.Empty;
+                        caption.GroupText = string.Empty;
                     }
                     break;
 
@@ -124,14 +124,14 @@ namespace C1.Win.FlexReport
                     if (i == 0)
                     {
                         caption.Visibility = TopCaptionVisibility.Visible;
-                        caption.Text = ((ReportObject)section.ReportSection).Name ?? string.Empty;
+                        caption.Text = section.ReportSection.Name ?? string.Empty;
                         if (group != null)
                         {
-                            caption.CakeText = string.Format("{0} ({1})", ((ReportObject)group).Name, group.GroupBy);
+                            caption.GroupText = string.Format("{0} ({1})", group.Name, group.GroupBy);
                         }
                         else
                         {
-                            caption.CakeText = string.Empty;
+                            caption.GroupText = string.Empty;
                         }
                     }
                     else
@@ -140,7 +140,7 @@ namespace C1.Win.FlexReport
                         // text.
                         caption.Visibility = TopCaptionVisibility.Hairline;
                         caption.Text = string.Empty;
-                        caption.CakeText = string.Empty;
+                        caption.GroupText = string.Empty;
                     }
                     break;
 
