@@ -13,7 +13,7 @@ internal class BandSelection
     #region ** fields
 
     C1FlexReportDesigner _designer;
-    int _lockrcount = 0;
+    int _lockCount = 0;
 
     List<DesignTarget> _selbands = new List<DesignTarget>();
     List<DesignTarget> _selsections = new List<DesignTarget>();
@@ -34,7 +34,7 @@ internal class BandSelection
     /// </summary>
     public void BeginUpdate()
     {
-        _lockrcount++;
+        _lockCount++;
     }
 
     /// <summary>
@@ -44,7 +44,7 @@ internal class BandSelection
     {
         // Calls must be paired with BeginUpdate. The event is raised only when the count returns
         // to zero, so nested updates raise it once.
-        _lockrcount--;
+        _lockCount--;
 
         this.OnCheckSelection();
     }
@@ -52,7 +52,7 @@ internal class BandSelection
     // Raises event OnSelectionChanged
     private void OnCheckSelection()
     {
-        if(_lockrcount == 0)
+        if(_lockCount == 0)
             _designer.OnSelectionChanged(EventArgs.Empty);
     }
 
@@ -615,7 +615,7 @@ internal class BandSelection
     class SelectionMemento
     {
         private List<Tuple<SectionTypeEnum, int>> sectionsInfo;
-        private List<string> sectionsObjectsIndxs;
+        private List<string> fieldNames;
 
         /// <summary>
         /// Items are stored by section type, subsection index and field name rather than as
@@ -625,7 +625,7 @@ internal class BandSelection
         public SelectionMemento(BandSelection selection)
         {
             sectionsInfo = new List<Tuple<SectionTypeEnum, int>>();
-            sectionsObjectsIndxs = new List<string>();
+            fieldNames = new List<string>();
 
             var designer = selection._designer;
 
@@ -648,7 +648,7 @@ internal class BandSelection
                     }
                     else if (!band.Items[itemIndex].Item.IsPlaceholder)
                     {
-                        sectionsObjectsIndxs.Add(((ReportObject)band.Items[itemIndex].Item.Field).Name);
+                        fieldNames.Add(band.Items[itemIndex].Item.Field.Name);
                     }
                 }
             }
@@ -688,7 +688,7 @@ internal class BandSelection
                 }
             }
 
-            foreach (var item in sectionsObjectsIndxs)
+            foreach (var item in fieldNames)
             {
                 var field = report.Fields.FindByName(item);
                 if (field != null)

@@ -732,10 +732,10 @@ internal class ChartFieldDesigner2 : DesignSourceItem
         {
             if (string.IsNullOrEmpty(str)) return null;
             string[] parsedValues = str.Split(',');
-            int resultVaslueLength = parsedValues.Length;
-            float[] result = new float[resultVaslueLength];
+            int valueCount = parsedValues.Length;
+            float[] result = new float[valueCount];
 
-            for (int i = 0; i < resultVaslueLength; i++)
+            for (int i = 0; i < valueCount; i++)
             {
                 // A value that fails to parse leaves 0 in its place. Parsing uses the invariant
                 // culture, so the decimal point does not depend on the user's locale.
@@ -975,15 +975,15 @@ internal class ChartFieldDesigner2 : DesignSourceItem
         private readonly object _actionState;
         private int _triesCount;
 
-        public DialogWindowWatcher(Form pa, object state, Action<IntPtr, object> action)
+        public DialogWindowWatcher(Form parentForm, object state, Action<IntPtr, object> action)
         {
-            _parentForm = pa;
+            _parentForm = parentForm;
             _action = action;
             _actionState = state;
             // The search is posted rather than run here, so it runs inside the modal loop of the
             // dialog that the caller opens right after building this watcher, once that dialog
             // window exists.
-            pa.BeginInvoke(new MethodInvoker(FindAndTopMost));
+            parentForm.BeginInvoke(new MethodInvoker(FindAndTopMost));
         }
 
         public void Dispose()

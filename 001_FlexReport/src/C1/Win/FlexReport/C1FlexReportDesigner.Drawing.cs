@@ -63,10 +63,10 @@ namespace C1.Win.FlexReport
             //Draw unselected items
             DrawBands(dc, matrix, (dc_, tr_, i_, oy_, d_) => InvokeBandPainter(dc_, tr_, i_, oy_, d_), (dc_, i_) =>
             {
-                bands[i_].Items.ForEach(sect_ =>
+                bands[i_].Items.ForEach(item_ =>
                 {
-                    if (!selectionManager.IsSelected(sect_.Content))
-                        sect_.Paint(dc_, false, this);
+                    if (!selectionManager.IsSelected(item_.Content))
+                        item_.Paint(dc_, false, this);
                 });
             });
 
@@ -77,10 +77,10 @@ namespace C1.Win.FlexReport
             //Draw selected items
             DrawBands(dc, matrix, (dc_, tr_, i_, oy_, d_) => InvokeBandPainter(dc_, tr_, i_, oy_, d_), (dc_, i_) =>
             {
-                bands[i_].Items.ForEach(sect_ =>
+                bands[i_].Items.ForEach(item_ =>
                 {
-                    if (selectionManager.IsSelected(sect_.Content))
-                        sect_.Paint(dc_, true, this);
+                    if (selectionManager.IsSelected(item_.Content))
+                        item_.Paint(dc_, true, this);
                 });
             });
 
@@ -91,10 +91,10 @@ namespace C1.Win.FlexReport
                 // drawn in a band's transform, so GetLocationPoint must give control-space points.
                 dc.SetTransform(ref matrix);
                 var topleft = GetLocationPoint(activeAction.StartState);
-                var rightbottm = GetLocationPoint(activeAction.EndState);
+                var rightBottom = GetLocationPoint(activeAction.EndState);
                 // The width and height are end minus start and may be negative when the drag goes
                 // up or left. No normalising is done here.
-                var rect = new RectF(topleft.X, topleft.Y, rightbottm.X - topleft.X, rightbottm.Y - topleft.Y);
+                var rect = new RectF(topleft.X, topleft.Y, rightBottom.X - topleft.X, rightBottom.Y - topleft.Y);
                 brush.SetColor(SelectionTheme.PrimaryLight);
                 dc.FillRectangle(rect, brush);
                 brush.SetColor(SelectionTheme.PanelShadow);
