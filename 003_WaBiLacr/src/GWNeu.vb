@@ -225,13 +225,13 @@ Public Class GWNeu
 
             'Verdunstung berechnen
             Dim iVerdunstungCode As Integer = CInt(codeKlima.ToString & codeBoden.ToString & codeGWF.ToString & codeNutzung.ToString)
-            Dim iDirektabflussCode As String = CStr(CInt(codeRelief.ToString & codeBoden.ToString & codeGWF.ToString & codeNutzung.ToString))
+            Dim iDirektabflussCode As Integer = CInt(codeRelief.ToString & codeBoden.ToString & codeGWF.ToString & codeNutzung.ToString)
             ' A key missing from the table throws KeyNotFoundException, which the Catch returns as
             ' text instead of "".
             Verdunstung_ETa_mm = GWNeu.Verdunstung(iVerdunstungCode)
 
             'Direktabfluss
-            Dim Abflussanteil As Double = GWNeu.Direktabfluss(CInt(iDirektabflussCode)) / 100
+            Dim Abflussanteil As Double = GWNeu.Direktabfluss(iDirektabflussCode) / 100
             Direktabfluss_mm = (Niederschlag_mm - Verdunstung_ETa_mm) * Abflussanteil
 
             'Grundwasserneubildung
@@ -377,8 +377,7 @@ Public Class GWNeu
     ''' </summary>
     Public Shared Function KlimaCode(ByVal ETp As Double, Optional ByRef ETp_Beschreibung As String = "") As Integer
         Dim i As Integer
-        Dim temp As Double = ETp
-        Select Case temp
+        Select Case ETp
             Case Is <= 480 '400 - 480
                 i = 0
                 ETp_Beschreibung = Klima(i)
@@ -472,49 +471,49 @@ Public Class GWNeu
 
             'Grundwasserflurstufen auswerten
             '-------------------------------
-            Dim SiliziumSchlüssel As Integer
-            Dim TonSchlüssel As Integer
+            Dim GWStufenSchlüssel As Integer
+            Dim SWStufenSchlüssel As Integer
             ' Any "-" in the text means no data and becomes key 0, which maps to "> 3".
             If GWStufe.Contains("-") Then
                 'keine Angabe
-                SiliziumSchlüssel = 0
+                GWStufenSchlüssel = 0
             Else
-                If Integer.TryParse(GWStufe, SiliziumSchlüssel) Then
+                If Integer.TryParse(GWStufe, GWStufenSchlüssel) Then
                 Else
                     'nur die letzte Ziffer (dominierende Stufe) auswerten
                     Dim Dezimeterangabe As String = GWStufe.Substring(GWStufe.Length - 1, 1)
-                    If Integer.TryParse(Dezimeterangabe, SiliziumSchlüssel) = False Then SiliziumSchlüssel = 0
+                    If Integer.TryParse(Dezimeterangabe, GWStufenSchlüssel) = False Then GWStufenSchlüssel = 0
                 End If
             End If
             'Staunässe-Tiefenstufen auswerten
             '-------------------------------
             If SWStufe = "-" Then
                 'keine Angabe
-                TonSchlüssel = 0
+                SWStufenSchlüssel = 0
             Else
-                If Integer.TryParse(SWStufe, TonSchlüssel) Then
+                If Integer.TryParse(SWStufe, SWStufenSchlüssel) Then
                 Else
                     'nur die letzte Ziffer (dominierende Stufe) auswerten
                     Dim Dezimeterangabe As String = SWStufe.Substring(SWStufe.Length - 1, 1)
-                    If Integer.TryParse(Dezimeterangabe, TonSchlüssel) = False Then TonSchlüssel = 0
+                    If Integer.TryParse(Dezimeterangabe, SWStufenSchlüssel) = False Then SWStufenSchlüssel = 0
                 End If
             End If
 
 
             'Bodenart nach nutzbarer Feldkapazität auswerten
             '-----------------------------------------------
-            If TonSchlüssel >= 3 Then
+            If SWStufenSchlüssel >= 3 Then
                 BodenBeschreibung = GWNeu.Boden(4)
             Else
                 ' This gives nFK per decimetre of depth, so 150 mm over 10 dm gives 15, which is
                 ' "lehmiger Sand nFK mittel". Depth 0 gives Infinity, which counts as Lössböden,
                 ' and 0/0 gives NaN, which fails every test and counts as Sand.
-                Dim woelbstaerke As Double = nFK / Tiefe
-                If woelbstaerke >= 20 Then
+                Dim nFKjeDezimeter As Double = nFK / Tiefe
+                If nFKjeDezimeter >= 20 Then
                     BodenBeschreibung = GWNeu.Boden(3)
-                ElseIf woelbstaerke >= 16 Then
+                ElseIf nFKjeDezimeter >= 16 Then
                     BodenBeschreibung = GWNeu.Boden(2)
-                ElseIf woelbstaerke >= 13 Then
+                ElseIf nFKjeDezimeter >= 13 Then
                     BodenBeschreibung = GWNeu.Boden(1)
                 Else
                     BodenBeschreibung = GWNeu.Boden(0)
@@ -525,11 +524,11 @@ Public Class GWNeu
 
             'Grundwasser-Flurabstand
             '-----------------------
-            If SiliziumSchlüssel = 1 Or SiliziumSchlüssel = 2 Then
+            If GWStufenSchlüssel = 1 Or GWStufenSchlüssel = 2 Then
                 GWFlurBeschreibung = GWFlurabstand(0)
-            ElseIf SiliziumSchlüssel = 3 Or SiliziumSchlüssel = 4 Then
+            ElseIf GWStufenSchlüssel = 3 Or GWStufenSchlüssel = 4 Then
                 GWFlurBeschreibung = GWFlurabstand(1)
-            ElseIf SiliziumSchlüssel = 5 Then
+            ElseIf GWStufenSchlüssel = 5 Then
                 GWFlurBeschreibung = GWFlurabstand(2)
             Else
                 GWFlurBeschreibung = GWFlurabstand(3)
