@@ -16,11 +16,10 @@ Public Class clsImportFromtxtFile
             If File.Exists(Datei) = False Then
                 Return ("Datei existiert nicht!")
             End If
-            Dim configFile As String = Datei
             Dim Fehlerzeile As New List(Of String)
             ' Encoding.Default is the system ANSI code page, so the file is expected in that
             ' encoding.
-            Using parser As New FileIO.TextFieldParser(configFile, System.Text.Encoding.Default)
+            Using parser As New FileIO.TextFieldParser(Datei, System.Text.Encoding.Default)
                 parser.TextFieldType = FieldType.Delimited
                 parser.SetDelimiters(vbTab)
                 While Not parser.EndOfData
