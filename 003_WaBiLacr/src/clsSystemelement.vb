@@ -133,8 +133,7 @@ Public Class clsSystemelement
     ''' Copies an element under a fresh ID.
     ''' </summary>
     Sub New(_se As clsSystemelement, SysVari As clsSystemVariante)
-        Dim FlMa As clsSystemelement = _se
-        With FlMa
+        With _se
 
             Me.ID = Me.GetID
             ' Runs before SysVari is stored, so the defaults and the name check below work against
@@ -507,25 +506,25 @@ Public Class clsSystemelement
 
                 Return MessageE
             End If
-            Dim ag As Double
-            Dim ahg As Double
-            Dim av As Double
+            Dim aUnbebaut As Double
+            Dim gUnbebaut As Double
+            Dim vUnbebaut As Double
 
             ' An error from the undeveloped state returns without setting Fehlermeldung, unlike
             ' errors of the inner element.
-            MessageE = SystemVariante.UnbebauterZustand.Get_agv(Me.ID_unbebauterZustand, ag, ahg, av)
+            MessageE = SystemVariante.UnbebauterZustand.Get_agv(Me.ID_unbebauterZustand, aUnbebaut, gUnbebaut, vUnbebaut)
             If MessageE <> "" Then
                 Return MessageE
             End If
             ' Factors are blended by area share. With AnteilFlaeche 0.6, inner a = 0.9 and
-            ' undeveloped ag = 0.1 this gives 0.6 × 0.9 + 0.4 × 0.1 = 0.58. The inner element must
+            ' undeveloped aUnbebaut = 0.1 this gives 0.6 × 0.9 + 0.4 × 0.1 = 0.58. The inner element must
             ' be calculated first because its factors feed this blend.
             Me.aAbfluss = se.aAbfluss * Me._AnteilFlaeche +
-                                                 (1 - Me._AnteilFlaeche) * ag
+                                                 (1 - Me._AnteilFlaeche) * aUnbebaut
             Me.aGWN = se.aGWN * Me._AnteilFlaeche +
-                                                 (1 - Me._AnteilFlaeche) * ahg
+                                                 (1 - Me._AnteilFlaeche) * gUnbebaut
             Me.aVerdunstung = se.aVerdunstung * Me._AnteilFlaeche +
-                                                 (1 - Me._AnteilFlaeche) * av
+                                                 (1 - Me._AnteilFlaeche) * vUnbebaut
             ' Properties passed ByRef are copied in and written back through their setters after
             ' the call. The three blended factors therefore leave here clamped to 0..1 and summing
             ' to 1. The withdrawal share is not passed and stays 0.
