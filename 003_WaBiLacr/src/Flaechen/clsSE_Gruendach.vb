@@ -52,14 +52,14 @@ Public Class clsSE_Gruendach
 
             ' The factors are written back from the locals only after normalisation. The fourth
             ' one enters as zero.
-            Dim dbAufteilungsfaktoren As Double = aAbfluss
-            Dim dbAufteilungsfaktoren1 As Double = aGWN
-            Dim dbAufteilungsfaktoren2 As Double = aVerdunstung
-            Dim dbAufteilungsfaktoren3 As Double = 0
-            clsSystemelement.NormlizeAufteilungsfaktoren(dbAufteilungsfaktoren, dbAufteilungsfaktoren1, dbAufteilungsfaktoren2, dbAufteilungsfaktoren3)
-            aVerdunstung = dbAufteilungsfaktoren2
-            aGWN = dbAufteilungsfaktoren1
-            aAbfluss = dbAufteilungsfaktoren
+            Dim dbAbfluss As Double = aAbfluss
+            Dim dbGWN As Double = aGWN
+            Dim dbVerdunstung As Double = aVerdunstung
+            Dim dbEntnahme As Double = 0
+            clsSystemelement.NormlizeAufteilungsfaktoren(dbAbfluss, dbGWN, dbVerdunstung, dbEntnahme)
+            aVerdunstung = dbVerdunstung
+            aGWN = dbGWN
+            aAbfluss = dbAbfluss
 
             ' The cubic-metre values scale the inflow volume, which is area times millimetres
             ' divided by 1000. They therefore match the millimetre results multiplied by the area.
