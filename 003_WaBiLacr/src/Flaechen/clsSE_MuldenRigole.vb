@@ -75,7 +75,7 @@ Public Class clsSE_MuldenRigole
             End If
 
             ' EZG
-            a_EZG = CDbl(Zufluss_m3) / (EZGGroesse_m2 - Groesse_m2) * 1000 / Niederschlag_mm 'unbekannt Teileinzugsgebiet in m2
+            a_EZG = Zufluss_m3 / (EZGGroesse_m2 - Groesse_m2) * 1000 / Niederschlag_mm 'unbekannt Teileinzugsgebiet in m2
 
             ' Einzugsgebiet Siehe Merkblatt DWA-M 178 Bemessung von Flächen für die Versickerung, Verdunstung, Regenwassernutzung
 
