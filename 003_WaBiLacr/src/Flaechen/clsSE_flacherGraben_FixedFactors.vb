@@ -73,11 +73,11 @@ Namespace Flaechen
                 ' Must run before the own rain is added below, so this reflects only upstream
                 ' inflow. Example: 50 m³ from 1000 m² upstream at 100 mm gives 50 / 1000 * 1000 /
                 ' 100 = 0.5.
-                Dim p_kf As Double = Me.Zufluss_m3 / (Me.EZGGroesse_m2 - Me.Groesse_m2) * 1000 / Me.Niederschlag_mm 'Regenwasserabfluss bezogen auf darüberliegende Fläche
+                Dim p_aEZG As Double = Me.Zufluss_m3 / (Me.EZGGroesse_m2 - Me.Groesse_m2) * 1000 / Me.Niederschlag_mm 'Regenwasserabfluss bezogen auf darüberliegende Fläche
                 ' Percent value. Example: 100 m² with 0.5 over 1000 m² upstream gives 100 / 500 *
                 ' 100 = 20. Double division does not throw, and a NaN result fails the comparison
                 ' below, so everything runs off.
-                Dim p_A1 As Double = Me.Groesse_m2 / (p_kf * (Me.EZGGroesse_m2 - Me.Groesse_m2)) * 100 'Anteil der Fläche an der entwässerten Fläche
+                Dim p_A1 As Double = Me.Groesse_m2 / (p_aEZG * (Me.EZGGroesse_m2 - Me.Groesse_m2)) * 100 'Anteil der Fläche an der entwässerten Fläche
                 ' Single throws if the parameter is missing or duplicated; the catch turns that
                 ' into returned error text.
                 Dim p_Grenzwert_A1 As Double = Me.Parameter.Where(Function(par) par.Name.ToLower = "grenzwert anteil fläche").Select(Function(par) par.Wert).Single
