@@ -67,14 +67,14 @@ Public Class clsWABILAOptions
               </a>.FirstAttribute)
 
         x.Add("")
-        Dim subclassesElem As System.Xml.Linq.XElement = x
+        Dim lastProjectsElem As System.Xml.Linq.XElement = x
         ' Each recent project becomes its own <path> child, the form LoadOptions expects under
         ' last_projects.
-        For Each subclass In last_projects
-            Dim subclassElem As XElement = New System.Xml.Linq.XElement(XName.Get("path", ""))
-            subclassElem.Add(subclass)
-            subclassesElem.Add(New System.Xml.Linq.XElement(<a>
-                                                                <%= subclassElem %>
+        For Each projectPath In last_projects
+            Dim pathElem As XElement = New System.Xml.Linq.XElement(XName.Get("path", ""))
+            pathElem.Add(projectPath)
+            lastProjectsElem.Add(New System.Xml.Linq.XElement(<a>
+                                                                <%= pathElem %>
                                                             </a>.FirstNode))
         Next
         x0.Add(x)
@@ -115,7 +115,7 @@ Public Class clsWABILAOptions
         x0.Add(New System.Xml.Linq.XElement(<a>
                                                 <%= x %>
                                             </a>.FirstNode))
-        subclassesElem = Nothing
+        lastProjectsElem = Nothing
         doc.Add(x0)
         doc.Save(_PathOptions)
     End Function
