@@ -153,7 +153,7 @@ Public Class clsWABILAOptions
             Dim potEvaporationValue As Double = Val(doc.<wabila_options>.<pot_evaporation>.Value)
 
             ' Validate precipitation value
-            If precipitationValue < 500 Or precipitationValue > 1700 Then
+            If precipitationValue < Definitionen.DefaultP_Min Or precipitationValue > Definitionen.DefaultP_Max Then
                 precipitation = 800
                 MsgBox("Der Wert für die Niederschlagsmenge liegt außerhalb des zulässigen Bereichs (500-1700 mm). Er wurde auf den Standardwert von 800 mm zurückgesetzt.", MsgBoxStyle.Exclamation, "Ungültiger Wert")
             Else
@@ -161,7 +161,7 @@ Public Class clsWABILAOptions
             End If
 
             ' Validate potential evaporation value
-            If potEvaporationValue < 450 Or potEvaporationValue > 700 Then
+            If potEvaporationValue < Definitionen.DefaultETp_Min Or potEvaporationValue > Definitionen.DefaultETp_Max Then
                 pot_evaporation = 550
                 MsgBox("Der Wert für die potenzielle Verdunstung liegt außerhalb des zulässigen Bereichs (450-700 mm). Er wurde auf den Standardwert von 550 mm zurückgesetzt.", MsgBoxStyle.Exclamation, "Ungültiger Wert")
             Else
@@ -202,8 +202,8 @@ Public Class clsWABILAOptions
         End Get
         Set(value As Double)
             ' Define minimum and maximum allowable values
-            Const minPrecipitation As Double = 500
-            Const maxPrecipitation As Double = 1700
+            Const minPrecipitation As Double = Definitionen.DefaultP_Min
+            Const maxPrecipitation As Double = Definitionen.DefaultP_Max
 
             ' Check if value is out of range
             If value < minPrecipitation Or value > maxPrecipitation Then
@@ -223,8 +223,8 @@ Public Class clsWABILAOptions
         End Get
         Set(value As Double)
             ' Define minimum and maximum allowable values
-            Const minEvaporation As Double = 450
-            Const maxEvaporation As Double = 700
+            Const minEvaporation As Double = Definitionen.DefaultETp_Min
+            Const maxEvaporation As Double = Definitionen.DefaultETp_Max
 
             ' Check if value is out of range
             If value < minEvaporation Or value > maxEvaporation Then
