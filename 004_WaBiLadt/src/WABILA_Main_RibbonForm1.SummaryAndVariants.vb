@@ -178,21 +178,21 @@ Partial Public Class WABILA_Main_RibbonForm1
 
         ' ===== Verbleibende Gebietsfläche (Referenzzustand) =====
         Dim remainingArea As Double = var.MissingArea
-        Dim aNiederschlagMM As Double = project.UnbebauterZustand.Niederschlag_mm
+        Dim niederschlagMM As Double = project.UnbebauterZustand.Niederschlag_mm
         Dim remainAbfluss As Double = 0.0
         Dim remainGWN As Double = 0.0
         Dim remainVerdunstung As Double = 0.0
         Dim remainEntnahme As Double = 0.0
         ' If either the area or the precipitation is zero or negative, all four volumes stay 0
         ' rather than going negative.
-        If remainingArea > 0.0 AndAlso aNiederschlagMM > 0.0 Then
+        If remainingArea > 0.0 AndAlso niederschlagMM > 0.0 Then
             ' Runoff volume in m³ is factor × precipitation in mm × area in m² / 1000, because mm
             ' × m² / 1000 = m³. Example: 0.2 × 600 mm × 1500 m² / 1000 = 180 m³. The other three
             ' components use the same formula.
-            remainAbfluss = project.UnbebauterZustand.aAbfluss * aNiederschlagMM * remainingArea / 1000.0
-            remainGWN = project.UnbebauterZustand.aGWN * aNiederschlagMM * remainingArea / 1000.0
-            remainVerdunstung = project.UnbebauterZustand.aVerdunstung * aNiederschlagMM * remainingArea / 1000.0
-            remainEntnahme = project.UnbebauterZustand.aEntnahme * aNiederschlagMM * remainingArea / 1000.0
+            remainAbfluss = project.UnbebauterZustand.aAbfluss * niederschlagMM * remainingArea / 1000.0
+            remainGWN = project.UnbebauterZustand.aGWN * niederschlagMM * remainingArea / 1000.0
+            remainVerdunstung = project.UnbebauterZustand.aVerdunstung * niederschlagMM * remainingArea / 1000.0
+            remainEntnahme = project.UnbebauterZustand.aEntnahme * niederschlagMM * remainingArea / 1000.0
         End If
 
         ' Zeile 0: Label setzen, dann Unbebaute-Zustand-Werte (positiv)
@@ -334,9 +334,8 @@ Partial Public Class WABILA_Main_RibbonForm1
         _isLayoutInitialized = False
 
         Calculate()
-        Dim ty As Column = fg_eingabe.Cols("ElementTypCaption")
         ' The type list is rebuilt after Calculate, for the current variant.
-        ty.ComboList = GetTypenComboString(FlRWB.Fläche)
+        fg_eingabe.Cols("ElementTypCaption").ComboList = GetTypenComboString(FlRWB.Fläche)
 
     End Sub
 
@@ -357,9 +356,9 @@ Partial Public Class WABILA_Main_RibbonForm1
     Private Sub VarianteAdd() Handles RibbonButton_VariAdd.Click
         Dim NameVariante = InputBox("Name der Variante", "WABILA", "")
         If String.IsNullOrWhiteSpace(NameVariante) Then Exit Sub
-        Dim currentID As Integer = 0
+        Dim newID As Integer = 0
         ' The combo box gets the name returned by the project, not necessarily the one typed in.
-        NameVariante = project.VarianteAdd(NameVariante, currentID)
+        NameVariante = project.VarianteAdd(NameVariante, newID)
         RibbonComboBox_Variante.Items.Add(NameVariante)
         RibbonComboBox_Variante.Text = NameVariante
         RibbonComboBox_Variante.SelectedIndex = RibbonComboBox_Variante.Items.Count - 1
@@ -446,20 +445,20 @@ Partial Public Class WABILA_Main_RibbonForm1
 
 
     Private Sub RibbonButton_EIN_Parameter_group_modify_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RibbonButton_EIN_Parameter_group_modify.Click
-        Dim p As String = ""
-        Dim gr As String = ""
-        Dim c As Double = 0.0
+        Dim elementTyp As String = ""
+        Dim parameterName As String = ""
+        Dim neuerWert As Double = 0.0
         ' Defaults to the current variant only. The dialog can switch it to all variants.
         Dim boChangeForActualVariantOnly As Boolean = True
-        Dim mr As String = Form_ModifyParameter.ModifyParameter(p, gr, c, boChangeForActualVariantOnly)
+        Dim mr As String = Form_ModifyParameter.ModifyParameter(elementTyp, parameterName, neuerWert, boChangeForActualVariantOnly)
         ' A non-empty return value means the dialog produced no change to apply.
         If mr <> "" Then Exit Sub
 
         If boChangeForActualVariantOnly Then
-            clsSystem.CurrentVariante.ModifyParmaeter(p, gr, c)
+            clsSystem.CurrentVariante.ModifyParmaeter(elementTyp, parameterName, neuerWert)
         Else
             For Each variante As clsSystemVariante In project.VariantenListe
-                variante.ModifyParmaeter(p, gr, c)
+                variante.ModifyParmaeter(elementTyp, parameterName, neuerWert)
             Next
         End If
         Calculate()
