@@ -48,8 +48,8 @@ Partial Public Class WABILA_Main_RibbonForm1
             Dim aEntnahme = 0.0
             ' Withdrawal is shown only if the current variant has at least one element of type
             ' "Regenwassernutzung"; otherwise the label shows 0.000 whatever aEntnahme holds.
-            Dim aRWN = project.Variante(CurrentVarianteID).SystemelementeListe.Where(Function(rwn) rwn.ElementTyp = "Regenwassernutzung").Count
-            If aRWN > 0 Then
+            Dim anzahlRWN = project.Variante(CurrentVarianteID).SystemelementeListe.Where(Function(rwn) rwn.ElementTyp = "Regenwassernutzung").Count
+            If anzahlRWN > 0 Then
                 aEntnahme = aBebauterzustand.aEntnahme
             End If
             RibbonLabel_Entnahme_Val.Text = String.Format("{0:0.000}", aEntnahme)
@@ -183,13 +183,11 @@ Partial Public Class WABILA_Main_RibbonForm1
 
             ' 4. Formatting
             grid.AutoSizeCols()
-            Dim c0 As Column = grid.Cols(0)
-            c0.TextAlign = TextAlignEnum.LeftCenter
+            grid.Cols(0).TextAlign = TextAlignEnum.LeftCenter
 
             ' Set text alignment for numbers to right
             For c As Integer = 1 To grid.Cols.Count - 1
-                Dim col As Column = grid.Cols(c)
-                col.TextAlign = TextAlignEnum.RightCenter
+                grid.Cols(c).TextAlign = TextAlignEnum.RightCenter
             Next
 
             grid.AllowEditing = False
@@ -516,14 +514,14 @@ Partial Public Class WABILA_Main_RibbonForm1
         If IsNothing(project) Then
             Exit Sub
         End If
-        Dim openFileDialog1 As New SaveFileDialog With {
+        Dim saveDialog As New SaveFileDialog With {
             .Filter = "WaBiLa Projekt | *.wxl"
             }
         ' On cancel, FileAndPath stays unchanged and nothing is saved.
-        If (openFileDialog1.ShowDialog() <> DialogResult.OK) Then Exit Sub
+        If (saveDialog.ShowDialog() <> DialogResult.OK) Then Exit Sub
 
         ' Erstelle ein neues FileInfo-Objekt fuer das ausgewaehlte Projekt und speichere es
-        project.FileAndPath = New IO.FileInfo(openFileDialog1.FileName)
+        project.FileAndPath = New IO.FileInfo(saveDialog.FileName)
         project.Save(project.VariantenListe)
         SetHeader()
         ' Only a save under a new name adds the file to the recent list.
