@@ -36,19 +36,19 @@ Public Class Form_Einstellungen
     End Sub
 
     Private Sub InputButton1_Click(sender As Object, e As EventArgs) Handles InputButton1.Click
-        Dim fileLauncher As New System.Windows.Forms.OpenFileDialog
-        fileLauncher.Title = "Auswahl eines Bildes / Logos"
-        fileLauncher.Filter = "Bilddateien(*.bmp;*.jpg;*.png)|*.BMP;*.JPG;*.PNG;*.GIF|alle Dateien (*.*)|*.*"
-        fileLauncher.Multiselect = False
+        Dim fileDialog As New System.Windows.Forms.OpenFileDialog
+        fileDialog.Title = "Auswahl eines Bildes / Logos"
+        fileDialog.Filter = "Bilddateien(*.bmp;*.jpg;*.png)|*.BMP;*.JPG;*.PNG;*.GIF|alle Dateien (*.*)|*.*"
+        fileDialog.Multiselect = False
 
-        If fileLauncher.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        If fileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-            If IsValidImage(fileLauncher.FileName) Then
+            If IsValidImage(fileDialog.FileName) Then
                 ' The logo goes into the shared clsWABILAOptions.settings object, not into the
                 ' options passed to Anzeigen. ResetBindings(False) then re-reads the bound values
                 ' so the new image shows.
-                WaBiLa_cr.clsWABILAOptions.settings.company_logo = Drawing.Image.FromFile(fileLauncher.FileName)
-                WaBiLa_cr.clsWABILAOptions.settings.company_logo_file = fileLauncher.FileName
+                WaBiLa_cr.clsWABILAOptions.settings.company_logo = Drawing.Image.FromFile(fileDialog.FileName)
+                WaBiLa_cr.clsWABILAOptions.settings.company_logo_file = fileDialog.FileName
 
                 BindingSource_Options.ResetBindings(False)
             Else
