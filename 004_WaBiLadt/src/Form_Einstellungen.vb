@@ -6,10 +6,10 @@ Public Class Form_Einstellungen
         BindingSource_Options.DataSource = wabilasettings
 
         ' The limits are in mm/a.
-        InputNumericBox_P.Minimum = 500
-        InputNumericBox_P.Maximum = 1700
-        InputNumericBox_ETP.Minimum = 450
-        InputNumericBox_ETP.Maximum = 700
+        InputNumericBox_P.Minimum = WaBiLa_cr.Definitionen.DefaultP_Min
+        InputNumericBox_P.Maximum = WaBiLa_cr.Definitionen.DefaultP_Max
+        InputNumericBox_ETP.Minimum = WaBiLa_cr.Definitionen.DefaultETp_Min
+        InputNumericBox_ETP.Maximum = WaBiLa_cr.Definitionen.DefaultETp_Max
 
         If Me.ShowDialog = Windows.Forms.DialogResult.Cancel Then
             Exit Sub

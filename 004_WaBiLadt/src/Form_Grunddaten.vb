@@ -12,10 +12,10 @@ Public Class Form_Grunddaten
         InputNumericBox_kf.Minimum = 0
         InputNumericBox_kf.Maximum = 10000
 
-        InputNumericBox_Pmm.Minimum = 500
-        InputNumericBox_Pmm.Maximum = 1700
-        InputNumericBox_ETpmm.Minimum = 450
-        InputNumericBox_ETpmm.Maximum = 700
+        InputNumericBox_Pmm.Minimum = WaBiLa_cr.Definitionen.DefaultP_Min
+        InputNumericBox_Pmm.Maximum = WaBiLa_cr.Definitionen.DefaultP_Max
+        InputNumericBox_ETpmm.Minimum = WaBiLa_cr.Definitionen.DefaultETp_Min
+        InputNumericBox_ETpmm.Maximum = WaBiLa_cr.Definitionen.DefaultETp_Max
 
 
         InputNumericBox_RDmm.Minimum = 0
