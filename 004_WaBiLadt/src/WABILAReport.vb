@@ -424,16 +424,16 @@ Public Class WABILAReport
             ' Fonts are tripled to 48 pt (labels 36 pt) because the image is rendered at 3600×2000
             ' and then shrunk onto the page, which shrinks the text with it.
             Dim scale As Single = 3
-            Dim origFont As New Font(origChartFont.FontFamily,
+            Dim chartFontLarge As New Font(origChartFont.FontFamily,
                                      16.0F * scale, origChartFont.Style)
-            Dim origAxisXFontLarge As New Font(origAxisXFont.FontFamily,
+            Dim axisXFontLarge As New Font(origAxisXFont.FontFamily,
                                                16.0F * scale, origAxisXFont.Style)
-            Dim origLegendFontLarge As New Font(origLegendFont.FontFamily,
+            Dim legendFontLarge As New Font(origLegendFont.FontFamily,
                                                16.0F * scale, origLegendFont.Style)
-            chart.Font = origFont
-            chart.ChartArea.AxisX.Font = origAxisXFontLarge
-            chart.ChartArea.AxisY.Font = origAxisXFontLarge
-            chart.Legend.Style.Font = origLegendFontLarge
+            chart.Font = chartFontLarge
+            chart.ChartArea.AxisX.Font = axisXFontLarge
+            chart.ChartArea.AxisY.Font = axisXFontLarge
+            chart.Legend.Style.Font = legendFontLarge
             ' Labels vergrößern
             Dim origLabelFonts As New List(Of Font)
             ' Label fonts are kept by position and restored by position below. The label
@@ -465,9 +465,9 @@ Public Class WABILAReport
                 If idx < origLabelFonts.Count Then lbl.Style.Font = origLabelFonts(idx)
                 idx += 1
             Next
-            origFont.Dispose()
-            origAxisXFontLarge.Dispose()
-            origLegendFontLarge.Dispose()
+            chartFontLarge.Dispose()
+            axisXFontLarge.Dispose()
+            legendFontLarge.Dispose()
             Return img
         Catch
             Return Nothing
@@ -489,15 +489,15 @@ Public Class WABILAReport
             Dim scale As Integer = 3
             ' Example: a 400×300 control gives a 1200×900 bitmap tagged 300 dpi, i.e. 4×3 inches.
             ' Its detail is still that of the 1:1 rendering.
-            Dim origW As Integer = ctrl.Width * scale
-            Dim origH As Integer = ctrl.Height * scale
+            Dim largeW As Integer = ctrl.Width * scale
+            Dim largeH As Integer = ctrl.Height * scale
 
             ' Step 1: Normal rendern (1:1)
             Dim normalBmp As New Bitmap(ctrl.Width, ctrl.Height)
             ctrl.DrawToBitmap(normalBmp, New System.Drawing.Rectangle(0, 0, ctrl.Width, ctrl.Height))
 
             ' Step 2: Hochauflösend skalieren mit Anti-Aliasing
-            Dim largeBmp As New Bitmap(origW, origH, Imaging.PixelFormat.Format32bppArgb)
+            Dim largeBmp As New Bitmap(largeW, largeH, Imaging.PixelFormat.Format32bppArgb)
             largeBmp.SetResolution(300, 300)
 
             Using g As Graphics = Graphics.FromImage(largeBmp)
@@ -506,7 +506,7 @@ Public Class WABILAReport
                 g.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
                 g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAliasGridFit
                 g.Clear(Color.White)
-                g.DrawImage(normalBmp, 0, 0, origW, origH)
+                g.DrawImage(normalBmp, 0, 0, largeW, largeH)
             End Using
 
             normalBmp.Dispose()
