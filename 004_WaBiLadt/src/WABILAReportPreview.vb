@@ -330,8 +330,8 @@ Public Class WABILAReportPreview : Inherits Form
 			Dim anzVarianten = varianten.Count
 
 			' Fallback-Page-Index für TreeNode-Tag: Seite der ersten gefundenen Varianten-Seite
-			Dim elEmlFallbackPage As Integer = GetPageTag(map, "Elementliste_V0", 4)
-			Dim t5 As New TreeNode("5. Elementliste") With {.Tag = elEmlFallbackPage}
+			Dim elFallbackPage As Integer = GetPageTag(map, "Elementliste_V0", 4)
+			Dim t5 As New TreeNode("5. Elementliste") With {.Tag = elFallbackPage}
 			For vi As Integer = 0 To anzVarianten - 1
 				Dim pageIdx As Integer = GetPageTag(map, "Elementliste_V" & vi.ToString(), 4 + vi)
 				t5.Nodes.Add(New TreeNode(varianten(vi).NameVariante & "  (S. " & (pageIdx + 1).ToString() & ")") With {.Tag = pageIdx})
