@@ -342,9 +342,9 @@ Public Class Form_ParameterVegetation
                 ElementVegetation.GWNeuData.ReliefGefalleProzentBeschreibung = InputComboBox_Gefälle.Text
                 ElementVegetation.GWNeuData.GWFlurBeschreibung = InputComboBox_GWFA.Text
                 ' The codes are read only after the three descriptions above have been assigned.
-                ElementVegetation.Parameter(7).Wert = CDbl(ElementVegetation.GWNeuData.codeBoden)
-                ElementVegetation.Parameter(8).Wert = CDbl(ElementVegetation.GWNeuData.codeRelief)
-                ElementVegetation.Parameter(9).Wert = CDbl(ElementVegetation.GWNeuData.codeGWF)
+                ElementVegetation.Parameter(7).Wert = ElementVegetation.GWNeuData.codeBoden
+                ElementVegetation.Parameter(8).Wert = ElementVegetation.GWNeuData.codeRelief
+                ElementVegetation.Parameter(9).Wert = ElementVegetation.GWNeuData.codeGWF
                 ' The shares are taken from the boxes rather than the bindings, because an
                 ' OnValidation binding may not have written yet.
                 ElementVegetation.Parameter(0).Wert = CDbl(InputNumericBox_vegetaionsloseFlaeche.Value)
