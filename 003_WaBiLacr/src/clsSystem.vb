@@ -256,7 +256,7 @@ Public Class clsSystem
                 For Each unbeb In UnbebauteBerechnungsMethode.ListeUnbebauterZustand
 
                     With unbeb
-                        Dim kf = <unbebauterZustand xmlns="WaBiLa"
+                        Dim unbebElement = <unbebauterZustand xmlns="WaBiLa"
                                      Groesse_m2=<%= .Groesse_m2 %>
                                      Berechnungsverfahren=<%= .BerechnungsMethodeBilanz.ToString %>
                                      Name=<%= .Name %>
@@ -276,7 +276,7 @@ Public Class clsSystem
                                          <Par ID="12" Name="NutzungBeschreibung" Wert=<%= .GWNeuData.GWNeuData.NutzungBeschreibung %> Min="" Max=""></Par>
                                      </Parameter>
                                  </unbebauterZustand>
-                        xel = kf
+                        xel = unbebElement
                         UnbebauteFlächen.Add(xel)
                     End With
                 Next
@@ -403,16 +403,16 @@ Public Class clsSystem
             Select Case buz
                 Case Definitionen.BerechnungUnbebauterZustand.EineFläche_fixedFactors, Definitionen.BerechnungUnbebauterZustand.EineFläche_GWNeu
 
-                    Dim kfs As XElement = (From xel In xdoc.Descendants(XName.Get("unbebauterZustand", "WaBiLa"))
+                    Dim unbebElement As XElement = (From xel In xdoc.Descendants(XName.Get("unbebauterZustand", "WaBiLa"))
                                            Select xel).Single
 
-                    _UnbebauterZustand = Me.ImportUnbebauterZustand(kfs)
+                    _UnbebauterZustand = Me.ImportUnbebauterZustand(unbebElement)
                     _UnbebauterZustand.CalculateAufteilungsfaktoren()
                 Case Definitionen.BerechnungUnbebauterZustand.ListeFlächen
-                    Dim kfs As IEnumerable(Of XElement) = From xel In xdoc.Descendants(XName.Get("unbebauterZustand", "WaBiLa"))
+                    Dim unbebElemente As IEnumerable(Of XElement) = From xel In xdoc.Descendants(XName.Get("unbebauterZustand", "WaBiLa"))
                                                           Select xel
                     _UnbebauterZustand.ListeUnbebauterZustand.Clear()
-                    For Each x In kfs
+                    For Each x In unbebElemente
                         _UnbebauterZustand.ListeUnbebauterZustand.Add(ImportUnbebauterZustand(x))
                     Next
             End Select
