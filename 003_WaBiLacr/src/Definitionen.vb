@@ -67,8 +67,8 @@ Public Module Definitionen
         Else
             listentypen = Anlagen()
         End If
-        For Each Liste As String In listentypen
-            ausgabe &= "|" & Liste
+        For Each Typname As String In listentypen
+            ausgabe &= "|" & Typname
         Next
         ' Drops the leading separator, so {"A","B"} becomes "|A|B" and then "A|B". Both source
         ' lists are non-empty, which keeps Substring(1) valid.
