@@ -758,7 +758,7 @@ Public Class WABILAReport
             ' bounds.Bottom ist die Unterkante der MarginBounds (50px Rand),
             ' FOOTER_HEIGHT reserviert den Bereich unten (Footer darf nicht überlappt werden)
             Dim availableH As Integer = CInt(bounds.Bottom - FOOTER_HEIGHT - yPos - SECTION_SPACING)
-            Dim availableW As Integer = CInt(bounds.Width)
+            Dim availableW As Integer = bounds.Width
             ' The image keeps its 3:2 shape. It is centered horizontally and aligned to the top
             ' under the title.
             Dim destRect = ScaleImageToFit(_ternaryImage,
