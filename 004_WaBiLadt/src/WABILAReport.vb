@@ -280,13 +280,13 @@ Public Class WABILAReport
         ' Mono: its printer graphics mixes units and drops text, and it ignores the page's Landscape.
         ' The page is drawn on a bitmap (3 pixels per unit for the printer), turned if landscape.
         If TypeOf sender Is PrintDocument AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
-            Dim s = If(CType(sender, PrintDocument).PrintController.IsPreview, 1, 3)
-            Dim p = If(e.PageSettings.Landscape, New Size(e.PageBounds.Height, e.PageBounds.Width), e.PageBounds.Size)
-            Using page As New Bitmap(p.Width * s, p.Height * s)
+            Dim scale = If(CType(sender, PrintDocument).PrintController.IsPreview, 1, 3)
+            Dim pageSize = If(e.PageSettings.Landscape, New Size(e.PageBounds.Height, e.PageBounds.Width), e.PageBounds.Size)
+            Using page As New Bitmap(pageSize.Width * scale, pageSize.Height * scale)
                 Using pg = Graphics.FromImage(page)
                     pg.Clear(Color.White)
-                    pg.ScaleTransform(s, s)
-                    Dim pe As New PrintPageEventArgs(pg, e.MarginBounds, New Rectangle(Point.Empty, p), e.PageSettings)
+                    pg.ScaleTransform(scale, scale)
+                    Dim pe As New PrintPageEventArgs(pg, e.MarginBounds, New Rectangle(Point.Empty, pageSize), e.PageSettings)
                     OnPrintPage(Me, pe)
                     e.HasMorePages = pe.HasMorePages
                 End Using
