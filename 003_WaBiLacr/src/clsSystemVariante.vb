@@ -115,8 +115,8 @@ Public Class clsSystemVariante
                     ' set found in the last pass.
                     While PotEntiesser.Count <> 0
                         AlleZuflüsse.AddRange(PotEntiesser)    'Jede mögliche Art des Hineinentwässerns berücksichtigen
-                        Dim sep As List(Of Integer) = (From rwb As clsSystemelement In PotEntiesser Select rwb.ID).ToList
-                        PotEntiesser = (From rwb As clsSystemelement In Entwaesserungsmöglichkeiten Where sep.Contains(rwb.EntwaessertIn) Select rwb).ToList
+                        Dim PotEntiesserIDs As List(Of Integer) = (From rwb As clsSystemelement In PotEntiesser Select rwb.ID).ToList
+                        PotEntiesser = (From rwb As clsSystemelement In Entwaesserungsmöglichkeiten Where PotEntiesserIDs.Contains(rwb.EntwaessertIn) Select rwb).ToList
                     End While
                     'Suchen aller Systemelemente, in welche die Maßnahme entwässern kann
                     QSE.Entwaesserungsoptionen_ID = (From rwb As clsSystemelement In Entwaesserungsmöglichkeiten Where Not AlleZuflüsse.Contains(rwb) AndAlso Not rwb.ID = QSE.ID Select rwb.ID).ToArray
