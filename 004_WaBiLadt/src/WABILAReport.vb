@@ -280,13 +280,13 @@ Public Class WABILAReport
         ' Mono: its printer graphics mixes units and drops text, and it ignores the page's Landscape.
         ' The page is drawn on a bitmap (3 pixels per unit for the printer), turned if landscape.
         If TypeOf sender Is PrintDocument AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
-            Dim s = If(CType(sender, PrintDocument).PrintController.IsPreview, 1, 3)
-            Dim p = If(e.PageSettings.Landscape, New Size(e.PageBounds.Height, e.PageBounds.Width), e.PageBounds.Size)
-            Using page As New Bitmap(p.Width * s, p.Height * s)
+            Dim scale = If(CType(sender, PrintDocument).PrintController.IsPreview, 1, 3)
+            Dim pageSize = If(e.PageSettings.Landscape, New Size(e.PageBounds.Height, e.PageBounds.Width), e.PageBounds.Size)
+            Using page As New Bitmap(pageSize.Width * scale, pageSize.Height * scale)
                 Using pg = Graphics.FromImage(page)
                     pg.Clear(Color.White)
-                    pg.ScaleTransform(s, s)
-                    Dim pe As New PrintPageEventArgs(pg, e.MarginBounds, New Rectangle(Point.Empty, p), e.PageSettings)
+                    pg.ScaleTransform(scale, scale)
+                    Dim pe As New PrintPageEventArgs(pg, e.MarginBounds, New Rectangle(Point.Empty, pageSize), e.PageSettings)
                     OnPrintPage(Me, pe)
                     e.HasMorePages = pe.HasMorePages
                 End Using
@@ -424,16 +424,16 @@ Public Class WABILAReport
             ' Fonts are tripled to 48 pt (labels 36 pt) because the image is rendered at 3600×2000
             ' and then shrunk onto the page, which shrinks the text with it.
             Dim scale As Single = 3
-            Dim origFont As New Font(origChartFont.FontFamily,
+            Dim chartFontLarge As New Font(origChartFont.FontFamily,
                                      16.0F * scale, origChartFont.Style)
-            Dim origAxisXFontLarge As New Font(origAxisXFont.FontFamily,
+            Dim axisXFontLarge As New Font(origAxisXFont.FontFamily,
                                                16.0F * scale, origAxisXFont.Style)
-            Dim origLegendFontLarge As New Font(origLegendFont.FontFamily,
+            Dim legendFontLarge As New Font(origLegendFont.FontFamily,
                                                16.0F * scale, origLegendFont.Style)
-            chart.Font = origFont
-            chart.ChartArea.AxisX.Font = origAxisXFontLarge
-            chart.ChartArea.AxisY.Font = origAxisXFontLarge
-            chart.Legend.Style.Font = origLegendFontLarge
+            chart.Font = chartFontLarge
+            chart.ChartArea.AxisX.Font = axisXFontLarge
+            chart.ChartArea.AxisY.Font = axisXFontLarge
+            chart.Legend.Style.Font = legendFontLarge
             ' Labels vergrößern
             Dim origLabelFonts As New List(Of Font)
             ' Label fonts are kept by position and restored by position below. The label
@@ -465,9 +465,9 @@ Public Class WABILAReport
                 If idx < origLabelFonts.Count Then lbl.Style.Font = origLabelFonts(idx)
                 idx += 1
             Next
-            origFont.Dispose()
-            origAxisXFontLarge.Dispose()
-            origLegendFontLarge.Dispose()
+            chartFontLarge.Dispose()
+            axisXFontLarge.Dispose()
+            legendFontLarge.Dispose()
             Return img
         Catch
             Return Nothing
@@ -489,15 +489,15 @@ Public Class WABILAReport
             Dim scale As Integer = 3
             ' Example: a 400×300 control gives a 1200×900 bitmap tagged 300 dpi, i.e. 4×3 inches.
             ' Its detail is still that of the 1:1 rendering.
-            Dim origW As Integer = ctrl.Width * scale
-            Dim origH As Integer = ctrl.Height * scale
+            Dim largeW As Integer = ctrl.Width * scale
+            Dim largeH As Integer = ctrl.Height * scale
 
             ' Step 1: Normal rendern (1:1)
             Dim normalBmp As New Bitmap(ctrl.Width, ctrl.Height)
             ctrl.DrawToBitmap(normalBmp, New System.Drawing.Rectangle(0, 0, ctrl.Width, ctrl.Height))
 
             ' Step 2: Hochauflösend skalieren mit Anti-Aliasing
-            Dim largeBmp As New Bitmap(origW, origH, Imaging.PixelFormat.Format32bppArgb)
+            Dim largeBmp As New Bitmap(largeW, largeH, Imaging.PixelFormat.Format32bppArgb)
             largeBmp.SetResolution(300, 300)
 
             Using g As Graphics = Graphics.FromImage(largeBmp)
@@ -506,7 +506,7 @@ Public Class WABILAReport
                 g.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
                 g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAliasGridFit
                 g.Clear(Color.White)
-                g.DrawImage(normalBmp, 0, 0, origW, origH)
+                g.DrawImage(normalBmp, 0, 0, largeW, largeH)
             End Using
 
             normalBmp.Dispose()
@@ -758,7 +758,7 @@ Public Class WABILAReport
             ' bounds.Bottom ist die Unterkante der MarginBounds (50px Rand),
             ' FOOTER_HEIGHT reserviert den Bereich unten (Footer darf nicht überlappt werden)
             Dim availableH As Integer = CInt(bounds.Bottom - FOOTER_HEIGHT - yPos - SECTION_SPACING)
-            Dim availableW As Integer = CInt(bounds.Width)
+            Dim availableW As Integer = bounds.Width
             ' The image keeps its 3:2 shape. It is centered horizontally and aligned to the top
             ' under the title.
             Dim destRect = ScaleImageToFit(_ternaryImage,
