@@ -142,6 +142,7 @@ namespace FlexReport.Tests
                 for (int i = 0; i < 3; i++) f.CategoryGroups.Add(new C1.Win.FlexReport.FlexChart.ChartGroup());
                 h.Report.Sections[SectionTypeEnum.Detail].SubSections[0].Fields.Add(f);
                 h.D.UpdateFromReport();
+                // Drawing the view builds the field's preview chart.
                 PaperColours(h);
                 var item = h.D.Bands.SelectMany(b => b.Items).Single(p => p.Item.Field == f).Item.Designer;
                 var chart = (C1.Win.C1Document.FlexChart.Chart)typeof(ChartFieldDesignerBase).GetField("Chart", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(item);
