@@ -63,6 +63,8 @@ Namespace Flaechen
                     Return "Die Mulde hat keinen Zufluss"
                 End If
 
+                If Double.IsNaN(_Groesse_m2) Then _Groesse_m2 = 0.0
+
                 ' Inflow depth relative to rain depth on the area draining in. Example: 400 m³
                 ' over 1000 m² is 400 mm; with 800 mm rain a_EZG = 0.5.
                 a_EZG = Me.Zufluss_m3 / (EZGGroesse_m2 - Groesse_m2) * 1000.0 / Me.Niederschlag_mm
