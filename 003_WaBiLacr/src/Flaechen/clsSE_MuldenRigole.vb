@@ -109,11 +109,17 @@ Public Class clsSE_MuldenRigole
             ' over the element area.
             Zufluss_mm = Zufluss_m3 / Groesse_m2 * 1000
 
-            ' The fixed factors return early, so the m³ and mm results keep their earlier values.
+            ' The fixed factors return early, after the m³ and mm results are computed from them.
             If Muldentiefe_cm < _Parameter(0).Min Then
                 aAbfluss = 0.8
                 aGWN = 0
                 aVerdunstung = 0.2
+                GWN_m3 = Me.Zufluss_m3 * aGWN
+                Abfluss_m3 = Me.Zufluss_m3 * aAbfluss
+                Verdunstung_m3 = Me.Zufluss_m3 * aVerdunstung
+                GWN_mm = Me.Zufluss_mm * aGWN
+                Abfluss_mm = Me.Zufluss_mm * aAbfluss
+                Verdunstung_mm = Me.Zufluss_mm * aVerdunstung
                 Fehlermeldung = "kf-Wert zu klein Muldenrigolenelement!"
                 Return Fehlermeldung
 
