@@ -71,7 +71,7 @@ Namespace Flaechen
                 Dim Qa As Double = QaEinheit * (EZGGroesse_m2 - Groesse_m2)
                 'annahmen aus der Matrix
                 Dim xV As Double = VSp / Qa * 1000 'spez. Gesamtspeichervolumen, an WaBiLa-Ausgabe angepasst
-                Dim fBr As Double = VBr * VBw / Qa    'spez. Gesamtbedarf
+                Dim fBr As Double = (VBr + VBw) / Qa    'spez. Gesamtbedarf
                 Dim fIo As Double = VIo / Qa * rOb    'spez. Abfluss-Intensität
                 ' The capped evaporation-related depth never exceeds the precipitation depth.
                 Dim GfVerdunstung As Double = Math.Min(Niederschlag_mm, 365 * fBr + fIo)
@@ -86,6 +86,10 @@ Namespace Flaechen
                 ' range-check result.
                 If Zufluss_m3 = 0 Then
                     Me.Fehlermeldung = "Die Regenwassernutzungsanlage hat keinen Zufluss!"
+                    aAbfluss = 0
+                    aGWN = 0
+                    aVerdunstung = 0
+                    aEntnahme = 0
                 ElseIf Fehlermeldung = "" Then
                     'Neue Berechnungsvariante in WaBiLa (ab 2022-05-20)
                     aGWN = 0
