@@ -29,10 +29,15 @@ Public Class clsSE_Teich
             ' runoff.
             GWN_m3 = 0
 
-            ' With no inflow this is 0/0, which gives NaN for both shares rather than an error.
-            aVerdunstung = (Verdunstung_m3 / Zufluss_m3)
+            ' With no inflow both shares are set to zero.
+            If Zufluss_m3 <> 0 Then
+                aVerdunstung = (Verdunstung_m3 / Zufluss_m3)
+                aAbfluss = (Abfluss_m3 / Zufluss_m3)
+            Else
+                aVerdunstung = 0
+                aAbfluss = 0
+            End If
             aGWN = 0
-            aAbfluss = (Abfluss_m3 / Zufluss_m3)
 
             ' The depths scale Zufluss_mm, which includes the inflow, so they can exceed
             ' Niederschlag_mm.
