@@ -213,9 +213,9 @@ Public Class clsSE_Vegetationsflaeche
             Next
 
             Dim s As Double
-            ' Compared exactly, without tolerance.
+            ' Compared with a small tolerance for floating-point rounding.
             s = Me.Parameter(0).Wert + Me.Parameter(1).Wert + Me.Parameter(2).Wert + Me.Parameter(3).Wert + Me.Parameter(4).Wert
-            If s <> 100 Then
+            If Math.Abs(s - 100) > 0.000000001 Then
                 Return "Die Summe der Flächenanteile muss 100% ergeben. Aktuell: " & s & "%"
             End If
 
