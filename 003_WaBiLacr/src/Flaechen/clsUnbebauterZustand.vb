@@ -159,12 +159,12 @@ Public Class clsUnbebauterZustand
                 se.Parameter(2).Empfohlenerwert = Math.Round(elUnbebaut.aVerdunstung, 3)
                 se.CalculateAufteilungsfaktoren()
             ElseIf GruenflaechenTypen.Contains(se.ElementTyp) Then
-                ' The codes come from this instance's GWNeuData after Berechnen, regardless of
-                ' which element was looked up above. Parameter needs at least 10 entries.
-                Me.GWNeuData.GWNeuData.Berechnen()
-                se.Parameter(7).Wert = Me.GWNeuData.GWNeuData.codeBoden
-                se.Parameter(8).Wert = Me.GWNeuData.GWNeuData.codeRelief
-                se.Parameter(9).Wert = Me.GWNeuData.GWNeuData.codeGWF
+                ' The codes come from the GWNeuData of the element looked up above, after
+                ' Berechnen. Parameter needs at least 10 entries.
+                elUnbebaut.GWNeuData.GWNeuData.Berechnen()
+                se.Parameter(7).Wert = elUnbebaut.GWNeuData.GWNeuData.codeBoden
+                se.Parameter(8).Wert = elUnbebaut.GWNeuData.GWNeuData.codeRelief
+                se.Parameter(9).Wert = elUnbebaut.GWNeuData.GWNeuData.codeGWF
             End If
             Return ""
         Catch ex As Exception
@@ -471,9 +471,9 @@ Public Class clsUnbebauterZustand
         End Set
     End Property
 
-    <Browsable(False)>
     Private _Zufluss_mm As Double = DefaultP
 
+    <Browsable(False)>
     Public Property Zufluss_mm() As Double Implements ISystemelement.Zufluss_mm
         Get
             Return _Zufluss_mm
