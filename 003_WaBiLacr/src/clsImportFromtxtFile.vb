@@ -23,12 +23,13 @@ Public Class clsImportFromtxtFile
                 parser.TextFieldType = FieldType.Delimited
                 parser.SetDelimiters(vbTab)
                 While Not parser.EndOfData
+                    Dim Zeilennummer As Long = parser.LineNumber
                     Try
                         Dim Zeile As String() = parser.ReadFields()
                         ' Each line must be name, second field and area, separated by tabs. Other
                         ' lines are skipped and their line number is collected.
                         If Zeile.Length <> 3 Then
-                            Throw New MalformedLineException
+                            Throw New MalformedLineException("", Zeilennummer)
                         End If
                         Dim se = New clsSystemelement(Definitionen.FlRWB.Fläche, Zeile(1))
                         ' Parsed with the current culture. A value that does not parse gives an
@@ -40,11 +41,14 @@ Public Class clsImportFromtxtFile
                         ' No check for duplicate names; importing twice adds every element twice.
                         clsSystem.CurrentVariante.SystemelementeListe.Add(se)
                     Catch ex As MalformedLineException
-                        Fehlerzeile.Add(CStr(parser.ErrorLineNumber))
+                        Fehlerzeile.Add(CStr(ex.LineNumber))
 
                     End Try
                 End While
             End Using
+            If Fehlerzeile.Count > 0 Then
+                Return ("Zeilen mit falschem Format übersprungen: " & String.Join(", ", Fehlerzeile))
+            End If
             Return ("")
         Catch ex As Exception
             Return (ex.ToString)
