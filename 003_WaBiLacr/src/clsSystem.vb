@@ -136,6 +136,7 @@ Public Class clsSystem
 
             Return NewName
         Catch ex As Exception
+            clsSystemVariante.IgnoreListChanges = False
             MsgBox(ex.Message)
             Return vbNullString
         End Try
@@ -483,6 +484,7 @@ Public Class clsSystem
 
             Return ""
         Catch ex As Exception
+            clsSystemVariante.IgnoreListChanges = False
             AddError(ex)
             Return ex.Message
         End Try
