@@ -64,6 +64,7 @@ Public Class Form_Einstellungen
             ' Only OutOfMemoryException is caught. Other errors, such as a missing file, reach the
             ' caller.
             Dim img As Image = Image.FromFile(filename)
+            img.Dispose()
             Return True
         Catch exception As OutOfMemoryException
             ' Image.FromFile throws an OutOfMemoryException
