@@ -6,9 +6,10 @@ Public Class Form_GUI_ternaryDiagram
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim myPictureBox As New PictureBox
         myPictureBox.Width = 300
-        myPictureBox.Height = 150
+        myPictureBox.Height = 200
         Me.Controls.Add(myPictureBox)
-        Dim myGraphics As System.Drawing.Graphics = myPictureBox.CreateGraphics()
+        myPictureBox.Image = New System.Drawing.Bitmap(myPictureBox.Width, myPictureBox.Height)
+        Dim myGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(myPictureBox.Image)
         Dim myPen As New System.Drawing.Pen(System.Drawing.Color.Black)
         Dim x0 As Integer = 150
         Dim y0 As Integer = 50
