@@ -171,7 +171,7 @@ Public Class Form_ParameterVegetation
             Try
                 ' Initialwerte setzen
                 InputComboBox_Bodenklasse.Text = ElementVegetation.GWNeuData.BodenBeschreibung
-                InputComboBox_Gefälle.Text = ElementVegetation.GWNeuData.ReliefBeschreibung
+                InputComboBox_Gefälle.Text = ElementVegetation.GWNeuData.ReliefGefalleProzentBeschreibung
                 InputComboBox_GWFA.Text = ElementVegetation.GWNeuData.GWFlurBeschreibung
                 InputComboBox_ETp.Text = ElementVegetation.GWNeuData.KlimaBeschreibung
                 InputNumericBox_Niederschlag.Value = CDec(ElementVegetation.GWNeuData.Niederschlag_mm)
