@@ -21,6 +21,7 @@ Public Class Form_unbebauterZustand
         ' Handle Navigator buttons called
 
         AddHandler InputDataNavigator1.PositionChanged, AddressOf InputDataNavigator_positionChanges
+        InputDataNavigator_positionChanges()
     End Sub
 
     ''' <summary>
@@ -28,13 +29,14 @@ Public Class Form_unbebauterZustand
     ''' </summary>
     ''' <param name="_naturlicherZustand"></param>
     Public Sub AnzeigenGesamtbilanz(ByRef _naturlicherZustand As clsUnbebauterZustand)
-        ' Only the multi-area option stays visible. Because Anzeigen is called with useExpertModus
-        ' False, grpBerechnung is then collapsed anyway.
+        ' Only the multi-area option stays visible, so the multi-area method is selected and
+        ' Anzeigen keeps the stored method instead of forcing direct input.
         rbtnEingabe.Visibility = Visibility.Hidden
         rbtnGWNeu.Visibility = Visibility.Hidden
         rbtnFläche.Visibility = Visibility.Visible
 
-        Anzeigen(_naturlicherZustand, False)
+        _naturlicherZustand.BerechnungsMethodeBilanz = Definitionen.BerechnungUnbebauterZustand.ListeFlächen
+        Anzeigen(_naturlicherZustand, True)
     End Sub
 
     ''' <summary>
