@@ -73,10 +73,10 @@ Public Class TernaryPictureBox
 
     Public Shared Function GetColorFromIndex(index As Integer) As Color
         ' Shifts by one so palette entry 0 stays free for the reference point. Index 0 maps to
-        ' entry 1, index 18 to entry 19, and index 19 wraps to entry 0, the reference color. Index
-        ' -1 also gives entry 0. Any index below -1 leaves a negative remainder and throws
-        ' IndexOutOfRangeException.
-        Return PointColors((index + 1) Mod PointColors.Length)
+        ' entry 1, index 18 to entry 19, and index 19 wraps to entry 1 again, the same cycle as
+        ' AddDataPoint. Index -1 gives entry 0. Any index below -1 leaves a negative remainder and
+        ' throws IndexOutOfRangeException.
+        Return PointColors(index Mod (PointColors.Length - 1) + 1)
     End Function
 
     Public Sub SetTargetPoint(a As Double, g As Double, v As Double)
@@ -85,10 +85,10 @@ Public Class TernaryPictureBox
     End Sub
 
     Public Sub AddDataPoint(a As Double, g As Double, v As Double, VarName As String)
-        ' The n-th point (0-based) gets palette entry (n Mod 20) + 1, wrapped. So the 20th point
-        ' (n = 19) shares the reference point's color, and the cycle restarts at entry 1 with n =
-        ' 20.
-        Dim colorIndex As Integer = dataPoints.Count Mod PointColors.Length
+        ' The n-th point (0-based) gets palette entry (n Mod 19) + 1. So entries 1 to 19 cycle and
+        ' entry 0 stays reserved for the reference point; the cycle restarts at entry 1 with n =
+        ' 19.
+        Dim colorIndex As Integer = dataPoints.Count Mod (PointColors.Length - 1)
         dataPoints.Add(Tuple.Create(a, g, v, TernaryPictureBox.GetColorFromIndex(colorIndex), VarName))
         Invalidate()
     End Sub
@@ -185,27 +185,31 @@ Public Class TernaryPictureBox
 
         ' Get triangle center for label positioning
         Dim triangleCenter = GetTriangleCenter(top, left, right)
+        Dim brushGWN As New SolidBrush(ColorGWN)
+        Dim brushAbfluss As New SolidBrush(ColorAbfluss)
+        Dim brushEvapo As New SolidBrush(ColorEvapo)
 
         ' Number of gridlines per axis (exclusive of far corners)
         Dim gridPercentages As Integer = 4
 
         ' Bottom axis - Grundwasserneubildung label
-        DrawRotatedText(g, "Grundwasserneubildung", fontAxisLabel, New SolidBrush(ColorGWN),
+        DrawRotatedText(g, "Grundwasserneubildung", fontAxisLabel, brushGWN,
                        ExtrapolateLabelOutside(left, right, triangleCenter, labelOffset),
                        left, right, 0) ' angle 0 for horizontal text
 
         ' Left axis - Abfluss label
-        DrawRotatedText(g, "Abfluss", fontAxisLabel, New SolidBrush(ColorAbfluss),
+        DrawRotatedText(g, "Abfluss", fontAxisLabel, brushAbfluss,
                        ExtrapolateLabelOutside(top, left, triangleCenter, labelOffset),
                        top, left, -60) ' -60 degrees to align with the left side
 
         ' Right axis - Evapotranspiration label
-        DrawRotatedText(g, "Evapotranspiration", fontAxisLabel, New SolidBrush(ColorEvapo),
+        DrawRotatedText(g, "Evapotranspiration", fontAxisLabel, brushEvapo,
                        ExtrapolateLabelOutside(top, right, triangleCenter, labelOffset),
                        top, right, 60) ' 60 degrees to align with the right side
 
         ' Gridline percentage labels, rotated per axis
         Dim gridLabelColor As Color = Color.FromArgb(100, 116, 139) ' Gray for percentage text
+        Dim gridLabelBrush As New SolidBrush(gridLabelColor)
         ' Runs six steps, t = 0, 0.2, ... 1, so the corners also get "0 %" and "100 %" labels,
         ' although no gridline ends there.
         For i As Integer = 0 To gridPercentages + 1 ' Include far corners
@@ -218,7 +222,7 @@ Public Class TernaryPictureBox
             Dim leftAxisLabelPos As PointF = OffsetLabelOutwards(leftAxisPoint, left, right, triangleCenter, gridLabelOffset)
             Dim evapoIncreasingPt1 As PointF = InterpolatePoint(top, left, t)
             Dim evapoIncreasingPt2 As PointF = InterpolatePoint(top, right, t)
-            DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, New SolidBrush(gridLabelColor), leftAxisLabelPos, evapoIncreasingPt1, evapoIncreasingPt2, 60)
+            DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, gridLabelBrush, leftAxisLabelPos, evapoIncreasingPt1, evapoIncreasingPt2, 60)
 
             ' Labels along the right side
             Dim rightAxisPoint As PointF = InterpolatePoint(top, right, t)
@@ -227,7 +231,7 @@ Public Class TernaryPictureBox
             Dim rightAxisLabelPos As PointF = OffsetLabelOutwards(rightAxisPoint, top, right, triangleCenter, gridLabelOffset)
             Dim abflussIncreasingPt1 As PointF = InterpolatePoint(left, right, t)
             Dim abflussIncreasingPt2 As PointF = InterpolatePoint(top, left, t)
-            DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, New SolidBrush(gridLabelColor), rightAxisLabelPos, abflussIncreasingPt1, abflussIncreasingPt2, -60)
+            DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, gridLabelBrush, rightAxisLabelPos, abflussIncreasingPt1, abflussIncreasingPt2, -60)
 
             ' Labels along the left side
             Dim bottomAxisPoint As PointF = InterpolatePoint(left, top, t)
@@ -237,8 +241,12 @@ Public Class TernaryPictureBox
             Dim bottomAxisLabelPos As PointF = OffsetLabelOutwards(bottomAxisPoint, left, top, triangleCenter, gridLabelOffset)
             Dim gwnIncreasingPt1 As PointF = InterpolatePoint(left, right, t)
             Dim gwnIncreasingPt2 As PointF = InterpolatePoint(top, right, t)
-            DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, New SolidBrush(gridLabelColor), bottomAxisLabelPos, gwnIncreasingPt1, gwnIncreasingPt2, 0)
+            DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, gridLabelBrush, bottomAxisLabelPos, gwnIncreasingPt1, gwnIncreasingPt2, 0)
         Next
+        gridLabelBrush.Dispose()
+        brushGWN.Dispose()
+        brushAbfluss.Dispose()
+        brushEvapo.Dispose()
     End Sub
 
     ''' <summary>
@@ -374,7 +382,7 @@ Public Class TernaryPictureBox
             End If
 
             Using brush As New SolidBrush(Color.FromArgb(&HFF334155))
-                g.DrawString(dp.Item5.ToString(), fontLegend, brush, legendX + 15, legendY - 2)
+                g.DrawString(varName, fontLegend, brush, legendX + 15, legendY - 2)
             End Using
 
             legendY += 20
@@ -655,32 +663,40 @@ Public Class TernaryPictureBox
             Dim labelOffset As Single = 60.0F * scaleFactor
             Dim gridLabelOffset As Single = 22.0F * scaleFactor
             Dim triangleCenter = GetTriangleCenter(top, left, right)
+            Dim brushGWN As New SolidBrush(ColorGWN)
+            Dim brushAbfluss As New SolidBrush(ColorAbfluss)
+            Dim brushEvapo As New SolidBrush(ColorEvapo)
 
-            DrawRotatedText(g, "Grundwasserneubildung", fontAxisLabel, New SolidBrush(ColorGWN),
+            DrawRotatedText(g, "Grundwasserneubildung", fontAxisLabel, brushGWN,
                            ExtrapolateLabelOutside(left, right, triangleCenter, labelOffset),
                            left, right, 0)
 
-            DrawRotatedText(g, "Abfluss", fontAxisLabel, New SolidBrush(ColorAbfluss),
+            DrawRotatedText(g, "Abfluss", fontAxisLabel, brushAbfluss,
                            ExtrapolateLabelOutside(top, left, triangleCenter, labelOffset),
                            top, left, -60)
 
-            DrawRotatedText(g, "Evapotranspiration", fontAxisLabel, New SolidBrush(ColorEvapo),
+            DrawRotatedText(g, "Evapotranspiration", fontAxisLabel, brushEvapo,
                            ExtrapolateLabelOutside(top, right, triangleCenter, labelOffset),
                            top, right, 60)
 
             Dim gridLabelColor As Color = Color.FromArgb(100, 116, 139)
+            Dim gridLabelBrush As New SolidBrush(gridLabelColor)
             For i As Integer = 0 To gridCount + 1
                 Dim t As Double = i / (gridCount + 1)
 
                 Dim leftAxisPoint As PointF = InterpolatePoint(right, left, t)
-                DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, New SolidBrush(gridLabelColor), OffsetLabelOutwards(leftAxisPoint, left, right, triangleCenter, gridLabelOffset), InterpolatePoint(top, left, t), InterpolatePoint(top, right, t), 60)
+                DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, gridLabelBrush, OffsetLabelOutwards(leftAxisPoint, left, right, triangleCenter, gridLabelOffset), InterpolatePoint(top, left, t), InterpolatePoint(top, right, t), 60)
 
                 Dim rightAxisPoint As PointF = InterpolatePoint(top, right, t)
-                DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, New SolidBrush(gridLabelColor), OffsetLabelOutwards(rightAxisPoint, top, right, triangleCenter, gridLabelOffset), InterpolatePoint(left, right, t), InterpolatePoint(top, left, t), -60)
+                DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, gridLabelBrush, OffsetLabelOutwards(rightAxisPoint, top, right, triangleCenter, gridLabelOffset), InterpolatePoint(left, right, t), InterpolatePoint(top, left, t), -60)
 
                 Dim bottomAxisPoint As PointF = InterpolatePoint(left, top, t)
-                DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, New SolidBrush(gridLabelColor), OffsetLabelOutwards(bottomAxisPoint, left, top, triangleCenter, gridLabelOffset), InterpolatePoint(left, right, t), InterpolatePoint(top, right, t), 0)
+                DrawRotatedText(g, $"{t * 100:0} %", fontSmallAxisLabel, gridLabelBrush, OffsetLabelOutwards(bottomAxisPoint, left, top, triangleCenter, gridLabelOffset), InterpolatePoint(left, right, t), InterpolatePoint(top, right, t), 0)
             Next
+            gridLabelBrush.Dispose()
+            brushGWN.Dispose()
+            brushAbfluss.Dispose()
+            brushEvapo.Dispose()
 
             ' Draw data points
             For Each dp In dataPoints
