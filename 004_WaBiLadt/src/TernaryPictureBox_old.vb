@@ -158,6 +158,9 @@ Public Class TernaryPictureBox_old
 
     Private Sub DrawAxisLabels(g As Graphics, top As PointF, left As PointF, right As PointF)
         Dim font As New Font("Arial", 12)
+        Dim brushGWN As New SolidBrush(ColorGWN)
+        Dim brushAbfluss As New SolidBrush(ColorAbfluss)
+        Dim brushEvapo As New SolidBrush(ColorEvapo)
         Dim labelOffset As Single = 60    ' Increased distance for general labels
         Dim numberOffset As Single = 22  ' Increased distance for grid numbers
         Dim gridNumberOffset As Single = 8 ' Negative Offset along the grid
@@ -167,9 +170,9 @@ Public Class TernaryPictureBox_old
         Dim labelInterval As Integer = 4 ' Show labels for each **main** gridline
 
         ' Main axis labels (centered on respective edges)
-        DrawRotatedText(g, "Grundwasserneubildung", font, New SolidBrush(ColorGWN), ExtrapolateLabelOutside(left, right, center, labelOffset), left, right, 0, False)
-        DrawRotatedText(g, "Abfluss", font, New SolidBrush(ColorAbfluss), ExtrapolateLabelOutside(top, left, center, labelOffset), top, left, -60, False)
-        DrawRotatedText(g, "Evapotranspiration", font, New SolidBrush(ColorEvapo), ExtrapolateLabelOutside(top, right, center, labelOffset), top, right, 60, False)
+        DrawRotatedText(g, "Grundwasserneubildung", font, brushGWN, ExtrapolateLabelOutside(left, right, center, labelOffset), left, right, 0, False)
+        DrawRotatedText(g, "Abfluss", font, brushAbfluss, ExtrapolateLabelOutside(top, left, center, labelOffset), top, left, -60, False)
+        DrawRotatedText(g, "Evapotranspiration", font, brushEvapo, ExtrapolateLabelOutside(top, right, center, labelOffset), top, right, 60, False)
 
         ' Add number labels for main grid divisions
         For i As Integer = 0 To labelInterval + 1
@@ -188,7 +191,7 @@ Public Class TernaryPictureBox_old
 
 
 
-            DrawRotatedText(g, $"{t * 100:0} %", font, New SolidBrush(ColorGWN), labelLeftOuter, startPt, endPt, 60.0F)
+            DrawRotatedText(g, $"{t * 100:0} %", font, brushGWN, labelLeftOuter, startPt, endPt, 60.0F)
 
             ' **Evapotranspiration** (right-top)
             Dim labelRight As PointF = InterpolatePoint(top, right, t)
@@ -196,16 +199,20 @@ Public Class TernaryPictureBox_old
             Dim startPoint As PointF = InterpolatePoint(left, right, t)  ' Start of gridline
             Dim endPoint As PointF = InterpolatePoint(top, left, t)      ' End of gridline
 
-            DrawRotatedText(g, $"{t * 100:0} %", font, New SolidBrush(ColorEvapo), labelRightOuter, startPoint, endPoint, -60)
+            DrawRotatedText(g, $"{t * 100:0} %", font, brushEvapo, labelRightOuter, startPoint, endPoint, -60)
 
             ' **Abfluss** (top-left)
             Dim labelBottom As PointF = InterpolatePoint(left, top, t)
             Dim labelBottomOuter As PointF = OffsetLabelOutwards(labelBottom, left, top, center, numberOffset)
             Dim startPointB As PointF = InterpolatePoint(left, right, t)  ' Start of gridline
             Dim endPointB As PointF = InterpolatePoint(top, right, t)      ' End of gridline
-            DrawRotatedText(g, $"{t * 100:0} %", font, New SolidBrush(ColorAbfluss), labelBottomOuter, startPointB, endPointB, 0)
+            DrawRotatedText(g, $"{t * 100:0} %", font, brushAbfluss, labelBottomOuter, startPointB, endPointB, 0)
 
         Next
+        font.Dispose()
+        brushGWN.Dispose()
+        brushAbfluss.Dispose()
+        brushEvapo.Dispose()
 
     End Sub
 
@@ -345,6 +352,7 @@ Public Class TernaryPictureBox_old
         ' Target point legend at the end - placed lower
         g.FillRectangle(Brushes.Black, x, y, 10, 10)
         g.DrawString("Referenz", font, Brushes.Black, x + 15, y - 2)
+        font.Dispose()
     End Sub
 
     ' --- COORDINATE CONVERSION ---------------------------------------------
