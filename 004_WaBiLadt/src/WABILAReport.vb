@@ -462,7 +462,11 @@ Public Class WABILAReport
             chart.Legend.Style.Font = origLegendFont
             Dim idx As Integer = 0
             For Each lbl As C1.Win.C1Chart.Label In chart.ChartLabels.LabelsCollection
-                If idx < origLabelFonts.Count Then lbl.Style.Font = origLabelFonts(idx)
+                If idx < origLabelFonts.Count Then
+                    Dim largeLabelFont As Font = lbl.Style.Font
+                    lbl.Style.Font = origLabelFonts(idx)
+                    largeLabelFont.Dispose()
+                End If
                 idx += 1
             Next
             chartFontLarge.Dispose()
@@ -967,6 +971,7 @@ Public Class WABILAReport
     Private Function DrawPage6_Parameterliste(g As Graphics, bounds As Rectangle,
                                               yPos As Single) As Single
         ' ─── 6. Parameterübersicht je Element (separate Phase) ───────────────
+        Dim yTop As Single = yPos
         If _paramFirstPage Then
             ' The section title is drawn once per pass, on the first parameter page.
             g.DrawString("6. Parameterübersicht je Element", _fontSectionHeader,
@@ -1020,7 +1025,7 @@ Public Class WABILAReport
 
             ' An element block is never split across pages. Returning keeps _paramElementIndex, so
             ' the whole block is retried on the next page, without the variant heading.
-            If yPos + blockHeight > yMax Then Return yPos
+            If yPos + blockHeight > yMax AndAlso yPos > yTop Then Return yPos
             ' Elementheader
             Dim headerText As String = el.NameElement & "  (" & el.ElementTypCaption & ")"
             If el.ObjektTyp = Definitionen.FlRWB.Maßnahme Then
