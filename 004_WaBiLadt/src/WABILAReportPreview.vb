@@ -179,7 +179,6 @@ Public Class WABILAReportPreview : Inherits Form
         ' -----------------------------------------------------------------------
         _splitContainer = New SplitContainer() With {
 			.Dock = DockStyle.Fill,
-			.SplitterDistance = 220,
 			.FixedPanel = FixedPanel.Panel1
 		}
 
@@ -222,6 +221,7 @@ Public Class WABILAReportPreview : Inherits Form
         ' Formular zusammenbauen (ToolStrip OBEN!)
         ' -----------------------------------------------------------------------
         Me.Controls.Add(_splitContainer)
+        _splitContainer.SplitterDistance = 220
         ' Added last so it is docked first and takes the top edge. The fill-docked split container
         ' gets the remaining area.
         Me.Controls.Add(_toolStrip)
