@@ -29,6 +29,7 @@ Public Class clsSE_MuldenRigolenSystem
 
                 Return "Das Muldenrigolensystem hat keinen Zufluss"
             End If
+            If Double.IsNaN(_Groesse_m2) Then _Groesse_m2 = 0
             ' Runoff coefficient of the contributing catchment, taken before the element's own
             ' rainfall is added below. Example: 500 m3 from 1000 m2 at 800 mm gives 0.625.
             Me.a_EZG = (Me.Zufluss_m3 / (EZGGroesse_m2 - Groesse_m2)) * 1000 / Me.Niederschlag_mm
