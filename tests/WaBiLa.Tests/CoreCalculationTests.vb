@@ -104,10 +104,19 @@ Public Class CoreCalculationTests
         veg.Parameter(5).Wert = 1.3
         Assert.Equal("", p.BerechnungBebauterZustand())
         Assert.Equal(468, veg.Verdunstung_m3, 9)
-        ' Shares must add up to 100 %.
+        ' Shares must add up to 100 %, up to rounding: 0.7 + 85.4 + 13.9 sums to 100.00000000000001.
+        veg.Parameter(0).Wert = 0.7 : veg.Parameter(1).Wert = 85.4 : veg.Parameter(2).Wert = 13.9 : veg.Parameter(3).Wert = 0
+        p.BerechnungBebauterZustand()
+        Assert.Equal("", veg.Fehlermeldung)
         veg.Parameter(0).Wert = 20
         p.BerechnungBebauterZustand()
         Assert.StartsWith("Die Summe der Flächenanteile muss 100% ergeben.", veg.Fehlermeldung)
+        ' On another undeveloped area the element takes that area's site codes: Lössböden 4.
+        Dim loess As New Flaechen.clsUnbebauterZustand(Definitionen.BerechnungUnbebauterZustand.EineFläche_GWNeu)
+        loess.GWNeuData.GWNeuData.BodenBeschreibung = "Lössböden"
+        p.UnbebauterZustand.ListeUnbebauterZustand.Add(loess)
+        veg.ID_unbebauterZustand = loess.ID
+        Assert.Equal(4.0, veg.Parameter(7).Wert)
     End Sub
 
     <Fact>
