@@ -1024,7 +1024,8 @@ Public Class WABILAReport
             Dim blockHeight As Single = LINE_HEIGHT + 20 + (paramCount * LINE_HEIGHT) + 7
 
             ' An element block is never split across pages. Returning keeps _paramElementIndex, so
-            ' the whole block is retried on the next page, without the variant heading.
+            ' the whole block is retried on the next page, without the variant heading. A block that
+            ' already starts the page is drawn even when it is taller.
             If yPos + blockHeight > yMax AndAlso yPos > yTop Then Return yPos
             ' Elementheader
             Dim headerText As String = el.NameElement & "  (" & el.ElementTypCaption & ")"
