@@ -63,9 +63,9 @@ internal abstract class MouseTool
       else if (hitTestInfo.CaptionPoint.HasValue)
       {
         var x = hitTestInfo.CaptionPoint.Value.X / designer.ZoomFactor;
-        // Y becomes relative to the top of the hit band; unlike X it is not divided by the zoom
-        // factor.
-        var y = hitTestInfo.CaptionPoint.Value.Y - designer.Bands[hitTestInfo.BandIndex].CaptionHeight;
+        // Y becomes relative to the top of the hit band's body; the caption is not zoomed, the
+        // distance is then divided by the zoom factor like X.
+        var y = (hitTestInfo.CaptionPoint.Value.Y - designer.Bands[hitTestInfo.BandIndex].CaptionHeight) / designer.ZoomFactor;
         pt = new Point(x, y);
       }
       else

@@ -195,6 +195,9 @@ namespace FlexReport.Tests
                 h.D.ValuesChanged += (s, e) => changes++;
                 h.Report.Clear();
                 Assert.Equal(1, changes);
+                // The bands are rebuilt for the cleared report: no band keeps a removed field.
+                Assert.Equal(h.Report.Sections.Sum(s => s.SubSections.Count), h.D.Bands.Count);
+                Assert.Equal(0, h.D.Bands.Sum(b => b.Items.Count));
             }
         }
     }

@@ -288,7 +288,7 @@ namespace C1.Win.FlexReport
 
         private void OnReportRefresh(object sender, EventArgs e)
         {
-            if (this.DesignMode)
+            if (!this.DesignMode)
             {
                 this.undoQueue.Clear();
                 this.selectionManager.ClearSelection();
@@ -298,7 +298,10 @@ namespace C1.Win.FlexReport
                 // top.
                 this.ClampScrollOffset(0, 0);
 
+                // As for a new report, the rebuild raises no ValuesChanged of its own.
+                this.suspendDepth++;
                 this.RebuildBands(this.Report);
+                this.suspendDepth--;
             }
 
             this.OnValuesChanged(ValuesChangedEventArgs.Default);
@@ -490,11 +493,11 @@ namespace C1.Win.FlexReport
                 }
                 else if (this.Geometry.TopRect.Contains(xPos, yPos))
                 {
-                    hitTestKind = HitTestKind.LeftRuler;
+                    hitTestKind = HitTestKind.TopRuler;
                 }
                 else if (this.Geometry.LeftRect.Contains(xPos, yPos))
                 {
-                    hitTestKind = HitTestKind.TopRuler;
+                    hitTestKind = HitTestKind.LeftRuler;
                 }
                 else if (this.Geometry.ShowCaptions && this.Geometry.IndicatorRect.Contains(xPos, yPos))
                 {
