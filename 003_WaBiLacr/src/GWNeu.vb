@@ -478,7 +478,7 @@ Public Class GWNeu
                 'keine Angabe
                 GWStufenSchlüssel = 0
             Else
-                If Integer.TryParse(GWStufe, GWStufenSchlüssel) Then
+                If GWStufe.Length = 1 AndAlso Integer.TryParse(GWStufe, GWStufenSchlüssel) Then
                 Else
                     'nur die letzte Ziffer (dominierende Stufe) auswerten
                     Dim Dezimeterangabe As String = GWStufe.Substring(GWStufe.Length - 1, 1)
@@ -491,7 +491,7 @@ Public Class GWNeu
                 'keine Angabe
                 SWStufenSchlüssel = 0
             Else
-                If Integer.TryParse(SWStufe, SWStufenSchlüssel) Then
+                If SWStufe.Length = 1 AndAlso Integer.TryParse(SWStufe, SWStufenSchlüssel) Then
                 Else
                     'nur die letzte Ziffer (dominierende Stufe) auswerten
                     Dim Dezimeterangabe As String = SWStufe.Substring(SWStufe.Length - 1, 1)

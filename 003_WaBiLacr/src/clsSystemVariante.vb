@@ -35,7 +35,8 @@ Public Class clsSystemVariante
             ' This shares the other variant's BindingList rather than copying it. Because the
             ' field is WithEvents, both variants now handle its ListChanged events.
             _SystemelementeListe = .SystemelementeListe
-            _BebauterZustand = .BebauterZustand
+            ' The copy gets its own developed state, so zeroing it below keeps the results of vari.
+            _BebauterZustand = New Flaechen.clsUnbebauterZustand(Definitionen.BerechnungUnbebauterZustand.BebauterZustand_fixedFactors)
             With _BebauterZustand
                 .Zufluss_mm = 0
                 .Abfluss_mm = 0

@@ -60,7 +60,8 @@ Public Class clsSystemelement
         Try
 
             ID = xel.@ID
-            SystemVariante = SysVari
+            ' Stored before IniSE, which ties the inner element to this variant.
+            Me._SystemVariante = SysVari
 
             Dim _ObjTyp As FlRWB = FlRWB.Fläche
             ' Without a valid Typ attribute the element becomes a surface of the first surface
@@ -146,6 +147,9 @@ Public Class clsSystemelement
 
             Me.Groesse_m2 = .Groesse_m2
             Me.ID_unbebauterZustand = .ID_unbebauterZustand
+            Me.Gebiet = .Gebiet
+            ' Set after Groesse_m2, as on loading, so that the share area is pushed inside.
+            Me.AnteilFlaeche = .AnteilFlaeche
             SystemVariante = SysVari
 
             ' Copies by index into the defaults that IniSE created for the same type. The target
@@ -338,8 +342,8 @@ Public Class clsSystemelement
             End Select
 
 
-            ' _SystemVariante is set only by the constructor taking SysVari. Otherwise the current
-            ' variant of clsSystem is used.
+            ' _SystemVariante is set only by the constructors that load or create an element for
+            ' SysVari. Otherwise the current variant of clsSystem is used.
             If IsNothing(Me._SystemVariante) Then
                 Me.SystemVariante = clsSystem.CurrentVariante
             Else
@@ -525,10 +529,12 @@ Public Class clsSystemelement
                                                  (1 - Me._AnteilFlaeche) * gUnbebaut
             Me.aVerdunstung = se.aVerdunstung * Me._AnteilFlaeche +
                                                  (1 - Me._AnteilFlaeche) * vUnbebaut
+            ' The undeveloped part withdraws nothing.
+            Me.aEntnahme = se.aEntnahme * Me._AnteilFlaeche
             ' Properties passed ByRef are copied in and written back through their setters after
-            ' the call. The three blended factors therefore leave here clamped to 0..1 and summing
-            ' to 1. The withdrawal share is not passed and stays 0.
-            NormlizeAufteilungsfaktoren(Me.aAbfluss, Me.aGWN, Me.aVerdunstung)
+            ' the call. The four blended factors therefore leave here clamped to 0..1 and summing
+            ' to 1.
+            NormlizeAufteilungsfaktoren(Me.aAbfluss, Me.aGWN, Me.aVerdunstung, Me.aEntnahme)
 
             'Anteil an Verzögerung enthalten
             Me._Zufluss_m3 = se.Zufluss_m3 + _
@@ -542,9 +548,7 @@ Public Class clsSystemelement
             Me._GWN_mm = Me._Zufluss_mm * Me.aGWN
             Me._Verdunstung_m3 = Me._Zufluss_m3 * Me.aVerdunstung
             Me._Verdunstung_mm = Me._Zufluss_mm * Me.aVerdunstung
-            ' aEntnahme is reset above and not blended, so Entnahme_mm is 0 in this branch. The
-            ' volume comes from the inner element.
-            Me._Entnahme_m3 = se.Entnahme_m3
+            Me._Entnahme_m3 = Me._Zufluss_m3 * Me.aEntnahme
             Me._Entnahme_mm = Me._Zufluss_mm * Me.aEntnahme
 
         Else
@@ -770,13 +774,13 @@ Public Class clsSystemelement
         End Get
         Set(value As Double)
             ' Reassigning the total pushes the new share area into the inner element. Out-of-range
-            ' values become 1 without that update.
+            ' values become 1.
             If value <= 1 And value >= 0 Then
                 Me._AnteilFlaeche = value
-                Me.Groesse_m2 = Me._GesamtFlaechenGroesse_m2
             Else
                 Me._AnteilFlaeche = 1 'Relativ in Bezug zur Gesamtfläche
             End If
+            Me.Groesse_m2 = Me._GesamtFlaechenGroesse_m2
 
         End Set
     End Property

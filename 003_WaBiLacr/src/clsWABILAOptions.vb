@@ -141,8 +141,13 @@ Public Class clsWABILAOptions
             ' overwriting.
             _company_logo_file = doc.<wabila_options>.<company_logo>.Value
             If File.Exists(_company_logo_file) = True Then
-                ' Image.FromFile keeps the file locked as long as the image exists.
-                company_logo = Image.FromFile(_company_logo_file)
+                ' Image.FromFile keeps the file locked as long as the image exists. A file that is
+                ' no image counts as missing; in the Catch below it would be saved and fail again.
+                Try
+                    company_logo = Image.FromFile(_company_logo_file)
+                Catch ex As OutOfMemoryException
+                    company_logo = Nothing
+                End Try
             Else
                 company_logo = Nothing
             End If

@@ -31,6 +31,12 @@ Public Class CoreCalculationTests
         Assert.Equal(73.8, uz.Abfluss_mm, 9)
         Assert.Equal(336.2, uz.GWN_mm, 9)
         Assert.Equal(390, uz.Verdunstung_mm, 9)
+        ' BK50 stage texts name the dominant stage last: "013" is GW stage 3, "021" waterlogging 1.
+        With uz.GWNeuData.GWNeuData
+            Assert.Equal("", .SetGISValues_BK50_P_ETp_LandUse_Slope(800, 500, 10, 150, "013", "021", 1, "Acker"))
+            Assert.Equal(GWNeu.GWFlurabstand(1), .GWFlurBeschreibung)
+            Assert.Equal(GWNeu.Boden(1), .BodenBeschreibung)
+        End With
     End Sub
 
     <Fact>
@@ -50,6 +56,11 @@ Public Class CoreCalculationTests
             Assert.Equal(1.0, .aAbfluss + .aGWN + .aVerdunstung, 9)
         End With
         Assert.Equal(0, v.VolFehler, 9)
+        ' A share above 1 counts as the whole roof again.
+        Element(v, "Dach").AnteilFlaeche = 0.5
+        Element(v, "Dach").AnteilFlaeche = 50
+        p.BerechnungBebauterZustand()
+        Assert.Equal(1402.11, Element(v, "Dach").Abfluss_m3, 2)
     End Sub
 
     <Fact>

@@ -31,7 +31,9 @@ Public Class CoreProjectTests
     Public Sub VariantCopyPointsDrainageAtItsOwnElements()
         Dim p = RoofPipeSwale(120)
         Dim original = p.Variante("bebaut")
+        Element(original, "Dach").AnteilFlaeche = 0.5
         Dim copy = p.Variante(p.VarianteCopy(original.IDVariante, "Kopie"))
+        Assert.Equal(0.5, Element(copy, "Dach").AnteilFlaeche)
         Assert.Equal(Element(copy, "Rinne").ID, Element(copy, "Dach").EntwaessertIn)
         Assert.DoesNotContain(Element(copy, "Dach").EntwaessertIn, original.SystemelementeListe.Select(Function(se) se.ID))
     End Sub
@@ -66,8 +68,17 @@ Public Class CoreProjectTests
             Dim loaded As New clsWABILAOptions
             loaded.LoadOptions()
             Assert.Equal(12.5, loaded.kf_value)
+            ' A logo file that is no image is left out; the other options still load.
+            Dim logo = Path.Combine(Path.GetTempPath(), "NoImage.png")
+            IO.File.WriteAllText(logo, "no image")
+            opt.company_logo_file = logo
+            opt.SaveOptions()
+            loaded.LoadOptions()
+            Assert.Null(loaded.company_logo)
+            Assert.Equal(12.5, loaded.kf_value)
         Finally
             IO.File.WriteAllBytes(opt.PathOptions, before)
+            IO.File.Delete(Path.Combine(Path.GetDirectoryName(opt.PathOptions), "NoImage.png"))
             clsWABILAOptions.settings = New clsWABILAOptions
             clsWABILAOptions.settings.LoadOptions()
         End Try

@@ -82,5 +82,9 @@ Public Class CoreSlipTests
         Assert.True(rwn.Entnahme_m3 > 100)
         Assert.Equal(rwn.Entnahme_m3, v.BebauterZustand.Entnahme_m3, 6)
         Assert.Equal(0, v.VolFehler, 9)
+        ' Partly covered, the withdrawal is one of the shares of the inflow, not added on top.
+        rwn.AnteilFlaeche = 0.5
+        p.BerechnungBebauterZustand()
+        Assert.Equal(rwn.Zufluss_m3, rwn.Abfluss_m3 + rwn.GWN_m3 + rwn.Verdunstung_m3 + rwn.Entnahme_m3, 6)
     End Sub
 End Class
