@@ -45,7 +45,8 @@ Partial Public Class WABILA_Main_RibbonForm1
     End Sub
     Private Sub ToolStripMenuItem_insert_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem_insert.Click
         ' Inserting at list index r2 places the new element directly below the last selected grid
-        ' row, because grid row n shows element n-1.
+        ' row, because grid row n shows element n-1. The add-new row and no selection are ignored.
+        If fg_eingabe.Selection.r2 < 0 OrElse fg_eingabe.Selection.r2 > project.Variante(CurrentVarianteID).SystemelementeListe.Count Then Exit Sub
         project.Variante(CurrentVarianteID).SystemelementeListe.Insert(fg_eingabe.Selection.r2, New WaBiLa_cr.clsSystemelement)
         Calculate()
     End Sub

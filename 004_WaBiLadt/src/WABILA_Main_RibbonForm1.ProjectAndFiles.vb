@@ -439,10 +439,11 @@ Partial Public Class WABILA_Main_RibbonForm1
                     ' nothing is saved and the form still closes.
                     SpeichernUnterToolStripMenuItem_Click()
                 Else
-                    project.Save(project.VariantenListe)
+                    ' A failed save has shown its error; the form stays open, so the work is not lost.
+                    If project.Save(project.VariantenListe) <> "" Then e.Cancel = True
                 End If
 
-                AllowCellChanges = False
+                If Not e.Cancel Then AllowCellChanges = False
             Else
                 project = Nothing
             End If

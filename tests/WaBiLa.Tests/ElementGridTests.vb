@@ -36,6 +36,9 @@ Public Class ElementGridTests
         CallPrivate(f, "ToolStripMenuItem_FlächeDelete_Click", Nothing, EventArgs.Empty) ' "löschen"
         Assert.Equal(2, list.Count)
         Assert.Same(swale, list(1))
+        ElementJobs.SelectRow(g, 3)                                                      ' the add-new row
+        CallPrivate(f, "ToolStripMenuItem_insert_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(2, list.Count)
     End Sub
 
     <Fact>

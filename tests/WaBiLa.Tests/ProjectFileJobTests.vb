@@ -121,6 +121,13 @@ Public Class ProjectFileJobTests
         Dim layout = IO.Path.Combine(CStr(CallPrivate(f, "GetUserSettingsDir")), "RibbonLayout.xml")
         Dim start = Date.Now.AddSeconds(-2)
 
+        ' Yes with a save that fails (its folder is missing): the error shows and the window stays.
+        WABILA_Main_RibbonForm1.project.FileAndPath = New IO.FileInfo(TempPath("fehlt/p.wxl"))
+        Using a As New DialogAnswerer(DialogResult.Yes, DialogResult.OK)
+            CallPrivate(f, "BeendenToolStripMenuItem_Click", f, EventArgs.Empty)
+            Assert.Equal(2, a.Seen.Count)
+        End Using
+        Assert.False(f.IsDisposed)
         Using a As New DialogAnswerer(DialogResult.Cancel)
             CallPrivate(f, "BeendenToolStripMenuItem_Click", f, EventArgs.Empty)
             Assert.Single(a.Seen)
